@@ -1,0 +1,402 @@
+Imports System
+Imports System.IO
+Imports System.Threading
+Imports System.Globalization
+Imports System.Collections.Generic
+
+Module Module1
+
+    ''' <summary>
+    ''' One curve point, used both for measurements and for solver output.
+    ''' </summary>
+    Public Class punto
+        Public X As Double
+        Public Y As Double
+    End Class
+
+    ''' <summary>
+    ''' orval is the original value, casi the number of cases, and prod the running product of
+    ''' dependent case counts.
+    ''' </summary>
+    Public Class param
+        Public name As String
+        Public orval As Double
+        Public type As String
+        Public min As Double
+        Public max As Double
+        Public stp As Double
+        Public casi As Integer
+        Public prod As Long = 0
+    End Class
+
+    Sub Main()
+        '----------------------------------------------------------------------
+        '--- Set dot as decimal number separator . 
+        '----------------------------------------------------------------------
+        Dim Deps As New Dictionary(Of Integer, param)
+        Dim Dips As New Dictionary(Of Integer, param)
+        Dim origparams As New Dictionary(Of String, Double)
+        Dim totalDcases As Long
+        Dim totalIcases As Long
+        Dim ncols As Integer
+        Dim ne As Integer
+        Dim x As String
+        Dim y As String
+        Dim v As Double
+        Dim totalcases As Long
+        Dim misure As New List(Of punto)
+        Dim dmis As String
+        Dim setlist As New List(Of String)
+        Dim alllist As New List(Of Dictionary(Of String, Double))
+        Dim actsty As String
+        Dim ciccio As String
+        Dim outfile As String
+        Dim line As String
+        Dim params As String
+        Dim now As Integer
+        Dim constraintsset As New List(Of String)
+        Dim Dcase As Long
+        Dim cpntr As Integer
+        Dim comm As String
+        Dim totalEn As Integer
+        Dim val As Double
+        Dim i As Integer
+        Dim Dcount As Integer
+        Dim Icount As Integer
+
+        Dcount = 0
+        Icount = 0
+
+        '' numeri con punti (Not IT)
+        Dim ci As CultureInfo = CultureInfo.CreateSpecificCulture("en-us")
+        ci.NumberFormat.NumberDecimalSeparator = "."
+        ' No group separator, so CStr values written into the solver input hold plain digits.
+        ci.NumberFormat.NumberGroupSeparator = ""
+        Thread.CurrentThread.CurrentCulture = ci
+        Thread.CurrentThread.CurrentUICulture = ci
+        Console.WriteLine("--------------------------------------------")
+        Console.WriteLine(" Scan Optimizer v.1.2 - G. Nortania 2013  ")
+        Console.WriteLine("--------------------------------------------")
+        If My.Application.CommandLineArgs.Count <= 2 Then
+            Console.WriteLine("Usage: ScanOpt inputParams.txt instructions.txt EnFlag[0 or 1]")
+            Exit Sub
+        End If
+
+        ' 0 selects RMS error. Any other value selects percent area difference.
+        totalEn = CInt(My.Application.CommandLineArgs.Item(2))
+
+        '--- Read the input file with the physical quantities given by the user and process 
+        '--- to see dependent and independent quantities ------------------------------------
+        Try
+            Dim sr As StreamReader = New StreamReader(My.Application.CommandLineArgs.Item(0), True)
+            Dim idx As Integer = 0
+            Do While sr.Peek() <> -1
+                Dim p As param
+                Dim temp As String() = sr.ReadLine().Split(vbTab.ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries)
+                ' Every line, excluded ones too, supplies an original value. A duplicate name
+                ' throws and the program quits.
+                origparams.Add(temp(0), CDbl(temp(1)))
+                ' Included lines need six tab-separated fields. Four or five make temp(4) or
+                ' temp(5) throw, which quits.
+                If temp.Length > 3 Then          ' if not commented out in param file
+                    If temp(2) <> "exclude" Then    ' if not commented out in param file
+                        p = New param
+                        p.name = temp(0)
+                        p.orval = CDbl(temp(1))
+                        p.type = temp(2)
+                        p.min = CDbl(temp(3))
+                        p.max = CDbl(temp(4))
+                        p.stp = CDbl(temp(5))
+                        ' Keys run 1..n over included parameters only, which the loops from 1 to
+                        ' ncols rely on.
+                        idx += 1
+                        Deps.Add(idx, p)
+                        If (p.type = "dependent") Then
+                            Dcount += 1
+                            Dips.Add(idx, p)
+                        End If
+                        If (p.type = "independent") Then
+                            Icount += 1
+                        End If
+                    End If
+                End If
+            Loop
+            sr.Close()
+        Catch E As Exception
+            MsgBox("Error in input file, the program quits")
+            Exit Sub
+        End Try
+
+        ' Zero dependent parameters is accepted. Only exactly one is rejected.
+        If Dcount = 1 Then
+            Console.WriteLine("There are only 1 dependent param, check input.")
+            Exit Sub
+        End If
+        Console.WriteLine("Dependent params: " & CStr(Dcount))
+        Console.WriteLine("Independent params: " & CStr(Icount))
+        Console.WriteLine("--------------------------------------------")
+
+        '--- Now check the total number of cases -------------------------------------------
+        ncols = Deps.Count
+        totalDcases = 1
+        totalIcases = 0
+        For ne = 1 To ncols
+            Dim minval As Double = Deps(ne).min
+            Dim maxval As Double = Deps(ne).max
+            Dim vstep As Double = Deps(ne).stp
+            ' Count includes both ends and CInt rounds. For example, min 0, max 1, step 0.25 gives
+            ' 5. A zero step makes the quotient infinite and CInt throws, outside any Try.
+            Dim numcases As Integer = CInt(Math.Abs(maxval - minval) / vstep + 1)
+            Console.WriteLine(Deps(ne).name & " " & CStr(numcases))
+            Deps(ne).casi = numcases
+            If Deps(ne).type = "dependent" Then
+                totalDcases = totalDcases * numcases
+                ' Running product of dependent case counts so far. Counts 3 then 4 give prod 3,
+                ' then 12, and totalDcases 12.
+                Deps(ne).prod = totalDcases
+                Dips(ne).prod = totalDcases
+            End If
+            If Deps(ne).type = "independent" Then
+                totalIcases = totalIcases + numcases
+            End If
+        Next
+        ' Independent parameters vary one at a time, so their counts add. Dependent ones combine,
+        ' so their counts multiply.
+        totalcases = totalDcases + totalIcases
+        Console.WriteLine("--------------------------------------------")
+        Console.WriteLine("Dependent cases: " & CStr(totalDcases))
+        Console.WriteLine("Independent cases: " & CStr(totalIcases))
+        Console.WriteLine("Looking into " & CStr(totalcases) & " cases")
+        Console.WriteLine("--------------------------------------------")
+
+        '--- Now read the instruction file
+        Try
+            Dim sr As StreamReader = New StreamReader(My.Application.CommandLineArgs.Item(1), True)
+            ' The file alternates a header line and a value line.
+            sr.ReadLine()  ' header line
+            y = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            params = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            x = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            actsty = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            outfile = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            dmis = sr.ReadLine()
+            sr.ReadLine()  ' header line
+            ciccio = sr.ReadLine()
+            sr.Close()
+        Catch E As Exception
+            MsgBox("Error in settings file, the program quits")
+            Exit Sub
+        End Try
+
+        '----------------------------------------------------------------------
+        '--- Open displacement file -------------------------------------------
+        '----------------------------------------------------------------------
+        If y <> "" Then
+            Try
+                Dim sr2 As StreamReader = New StreamReader(y, True)
+                Do While sr2.Peek() <> -1
+                    Dim mis As New punto
+                    Dim temp As String() = sr2.ReadLine().Split(";".ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries)
+                    mis.X = CDbl(temp(0))
+                    mis.Y = CDbl(temp(1))
+                    misure.Add(mis)
+                Loop
+                sr2.Close()
+            Catch E As Exception
+                MsgBox("Error in input disp. file, the program quits")
+                Exit Sub
+            End Try
+        End If
+
+        Dim out As New StreamWriter(dmis, False)
+        For now = 0 To misure.Count - 1
+            out.WriteLine(misure(now).X)
+        Next
+        out.Close()
+
+        '----------------------------------------------------------------------
+        '--- Read complete line sequence for input and output files
+        '----------------------------------------------------------------------
+        Try
+            Dim sr As StreamReader = New StreamReader(x, True)
+            Do While sr.Peek() <> -1
+                setlist.Add(sr.ReadLine())
+            Loop
+            sr.Close()
+        Catch E As Exception
+            MsgBox("Error in executable input file, the program quits")
+            Exit Sub
+        End Try
+
+        For i = 1 To ncols
+            If (Deps(i).type = "independent") Then
+                '--- First calcolo per le indipendenti
+                For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(Deps(i).max - Deps(i).min) / Deps(i).stp)))
+                    val = Deps(i).min + cpntr * Deps(i).stp
+                    Dim temp As New Dictionary(Of String, Double)
+                    ' Each case starts from a copy of every original value, so only the scanned
+                    ' parameter differs.
+                    temp = New Dictionary(Of String, Double)(origparams)
+                    ' CASE 0 marks an independent case and 1 a dependent one. It is also written
+                    ' as a column of the result line.
+                    temp.Add("CASE", 0)
+                    temp(Deps(i).name) = val
+                    alllist.Add(temp)
+                Next
+            End If
+        Next
+
+
+        '--- Ora tutti i casi delle dipendenti ----------------------------------
+        Dim ProdDiv(Dips.Count) As Long
+        For k = 0 To Dips.Count - 1
+            ProdDiv(k) = 0
+        Next
+        Dim Quoziente As Decimal
+        For Dcase = 1 To totalDcases
+            ' Zero-based case index that is split into one step index per dependent parameter.
+            Quoziente = Dcase - 1
+            Dim prevDiv As Long = 1
+            Dim temp As New Dictionary(Of String, Double)
+            temp = New Dictionary(Of String, Double)(origparams)
+            temp.Add("CASE", 1)
+            alllist.Add(temp)
+            For j = 1 To Dips.Count
+                Try
+                    ' Any exception in this step is swallowed, so that parameter keeps its value
+                    ' from origparams for this case.
+                    ProdDiv(j - 1) = CLng(Quoziente Mod Dips(j).prod)
+                    prevDiv = Dips(j).prod
+                    Quoziente = Quoziente / prevDiv
+                    Quoziente = Math.Truncate(Quoziente)
+                    temp(Dips(j).name) = Dips(j).min + Dips(j).stp * ProdDiv(j - 1)
+                Catch E As Exception
+                End Try
+            Next
+        Next
+
+        For cnt = 0 To alllist.Count - 1
+            line = ""
+            For Each pp As KeyValuePair(Of String, Double) In alllist(cnt)
+                line = line & CStr(pp.Value) & ";"
+            Next
+            If y <> "" Then
+                v = elabora(setlist, alllist(cnt), actsty, params, outfile, misure, totalEn)
+            End If
+            ' One result line holds all parameter values, then CASE, then the error.
+            constraintsset.Add(line & v)
+            comm = "IndepCase"
+            If (alllist(cnt)("CASE") = 1) Then
+                comm = "DepCase"
+            End If
+            Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & v)
+        Next
+
+        Console.WriteLine("End")
+
+        '--- Spill to std file ------------------------------------------------
+        Dim suso As StreamWriter = New StreamWriter(ciccio, False)
+        For j As Integer = 0 To constraintsset.Count - 1
+            suso.WriteLine(constraintsset(j))
+        Next
+        suso.Close()
+
+    End Sub
+
+    ''' <summary>
+    ''' Replaces each &lt;name&gt; placeholder in the template with that case's value, writes the
+    ''' solver input, runs the solver and scores its output against the measurements.
+    ''' </summary>
+    Function elabora(ByVal sti As List(Of String), ByVal props As Dictionary(Of String, Double), _
+                     ByVal inpcase As String, ByVal program As String, ByVal outfile As String, _
+                     ByVal punti As List(Of punto), ByVal totalEn As Integer) As Double
+        Dim tmp As New List(Of String)
+        For i As Integer = 0 To sti.Count - 1
+            tmp.Add(sti(i))
+        Next
+        For Each pp As KeyValuePair(Of String, Double) In props
+            For jj As Integer = 0 To tmp.Count - 1
+                If tmp(jj).Contains("<" & pp.Key & ">") Then
+                    tmp(jj) = tmp(jj).Replace("<" & pp.Key & ">", CStr(pp.Value))
+                End If
+            Next
+        Next
+        '--- Scrivo sul file inpcase temporaneo
+        Dim out As New StreamWriter(inpcase, False)
+        For k As Integer = 0 To tmp.Count - 1
+            out.WriteLine(tmp(k))
+        Next
+        out.Close()
+
+        Dim myProcess As New Process
+
+        ' 2. Definisco il nome di quel processo.
+        myProcess.StartInfo.FileName = program
+
+        myProcess.StartInfo.UseShellExecute = True
+        myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+
+        ' 6. Avvio il processo.
+        myProcess.Start()
+
+        ' Blocks with no timeout until the solver exits, so the output file is read only after it
+        ' is complete.
+        myProcess.WaitForExit()
+
+        Dim sr As StreamReader = New StreamReader(outfile, True)
+        Dim misure As New List(Of punto)
+        Do While sr.Peek() <> -1
+            Dim mis As New punto
+            Dim temp As String() = sr.ReadLine().Split(";".ToCharArray())
+            ' Only fields containing E, as in scientific notation, are kept. Any other field
+            ' counts as 0. A line with no semicolon makes temp(1) throw.
+            If Not (temp(0).Contains("E")) Then
+                temp(0) = "0"
+            End If
+            If Not (temp(1).Contains("E")) Then
+                temp(1) = "0"
+            End If
+            mis.X = CDbl(temp(0))
+            mis.Y = CDbl(temp(1))
+            misure.Add(mis)
+        Loop
+        sr.Close()
+
+        Dim val As Double = 0
+        Dim vabe As Double = 0
+        Dim j As Integer = 0
+
+        '-- Integral of the original data
+        For j = 1 To punti.Count - 1
+            ' Trapezoid area under the measurements. Points (0,0) and (2,4) give 0.5*(0+4)*2 = 4.
+            vabe = vabe + 0.5 * (punti(j).Y + punti(j - 1).Y) * (punti(j).X - punti(j - 1).X)
+        Next
+
+        If totalEn = 0 Then
+            Dim quantity As Double = 0
+            For j = 0 To misure.Count - 1
+                ' Points are paired by index and X is not compared. More solver points than
+                ' measurements throws.
+                quantity = quantity + (misure(j).Y - punti(j).Y) ^ 2
+            Next
+            ' An empty solver output gives 0/0, which is NaN.
+            val = Math.Sqrt(quantity / misure.Count)
+        Else
+            Dim val1 As Double = 0
+            For j = 1 To misure.Count - 1
+                val1 = val1 + 0.5 * (misure(j).Y + misure(j - 1).Y) * (misure(j).X - misure(j - 1).X)
+            Next
+            ' Percent relative area difference. Areas 4.4 against 4 give 10. A zero measured area
+            ' divides by zero.
+            val = Math.Abs((val1 - vabe) / vabe) * 100
+        End If
+
+        Return val
+    End Function
+
+End Module
