@@ -4,7 +4,6 @@ Imports System.IO
 Partial Public Class AnalysisForm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents cutValueInput As System.Windows.Forms.NumericUpDown
 
     ''' <summary>
     ''' An out-of-range index or any other failure returns an empty string instead of throwing.
@@ -133,8 +132,8 @@ Partial Public Class AnalysisForm
             ' second at least third.Rows.Count.
             target = Math.Min(Math.Min(CDbl(first.Rows(t + offset)(1)), CDbl(second.Rows(t)(1))), CDbl(third.Rows(t)(1)))
             If negative Then target = Math.Max(Math.Max(CDbl(first.Rows(t + offset)(1)), CDbl(second.Rows(t)(1))), CDbl(third.Rows(t)(1)))
-            If My.Forms.SettingsForm.UseEnvelopeCheckBox.Checked Then
-                Select Case My.Forms.SettingsForm.EnvelopeComboBox.SelectedIndex
+            If My.Forms.EnvelopeForm.UseEnvCheck.Checked Then
+                Select Case My.Forms.EnvelopeForm.EnvelopeNoCombo.SelectedIndex
                     Case 0
                         target = CDbl(first.Rows(t + offset)(1))
                     Case 1
@@ -143,8 +142,8 @@ Partial Public Class AnalysisForm
                         target = CDbl(third.Rows(t)(1))
                 End Select
             End If
-            tolerance = Convert.ToDouble(My.Forms.SettingsForm.ToleranceBox.Value)
-            range = Convert.ToInt32(My.Forms.SettingsForm.SearchRangeBox.Value)
+            tolerance = Convert.ToDouble(My.Forms.EnvelopeForm.ToleranceUpDown.Value)
+            range = Convert.ToInt32(My.Forms.EnvelopeForm.PtRangeUpDown.Value)
             firstMatch = -1
             firstFound = -1
             For i = 0 To reference.Rows.Count - 1

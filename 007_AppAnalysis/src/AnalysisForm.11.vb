@@ -77,7 +77,7 @@ Partial Public Class AnalysisForm
                 ' exits.
                 myProcess.WaitForExit()
                 myProcess.Close()
-                My.Forms.OptimizationForm.GetPicture.ImageLocation = My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization_complete.jpg"
+                My.Forms.OptimizationForm.box.ImageLocation = My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization_complete.jpg"
             Catch ex As Exception
             End Try
         End If
@@ -306,9 +306,9 @@ Partial Public Class AnalysisForm
             ExportPath = "abaqus"
             ' Only the Abaqus path writes to pivot; OpenSees output always goes to abtemp.
             If Me.GridCheckBox.Checked Then
-                Call WriteAbaqusInputFile(My.Application.Info.DirectoryPath + "\pivot", 0)
+                Call Impostamolle(My.Application.Info.DirectoryPath + "\pivot", 0)
             Else
-                Call WriteAbaqusInputFile(My.Application.Info.DirectoryPath + "\abtemp", 0)
+                Call Impostamolle(My.Application.Info.DirectoryPath + "\abtemp", 0)
             End If
         Else
             ExportPath = "opensees"
@@ -319,12 +319,12 @@ Partial Public Class AnalysisForm
             MsgBox("Remember to define W.panel and H.panel in parameters list!")
         End If
         If Me.GridCheckBox.Checked Then
-            My.Forms.ExecutionForm.mycurr = "pivot"
+            My.Forms.InpExportForm.InpBaseName = "pivot"
         Else
-            My.Forms.ExecutionForm.mycurr = "abtemp"
+            My.Forms.InpExportForm.InpBaseName = "abtemp"
         End If
-        My.Forms.ExecutionForm.myname = Me.Text
-        My.Forms.ExecutionForm.ShowDialog()
+        My.Forms.InpExportForm.TitleSuffix = Me.Text
+        My.Forms.InpExportForm.ShowDialog()
     End Sub
     'Code engine (Opensees)
     Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs)

@@ -250,7 +250,7 @@ Partial Public Class AnalysisForm
 
 
         'show della console di output
-        My.Forms.ReportForm.Show()
+        My.Forms.OptimizationForm.Show()
 
         RefreshTimer.Enabled = True
         RefreshTimer.Start()
@@ -260,7 +260,7 @@ Partial Public Class AnalysisForm
             Application.DoEvents()
 
 
-            If (My.Forms.ReportForm.lw = True) Or ProcessA.HasExited = True Then
+            If (My.Forms.OptimizationForm.Terminated = True) Or ProcessA.HasExited = True Then
                 Try
                     ' Kill throws on a process that has already exited; the empty Catch absorbs it
                     ' so the timer and report are still shut down.
@@ -272,7 +272,7 @@ Partial Public Class AnalysisForm
 
                 RefreshTimer.Stop()
                 RefreshTimer.Enabled = False
-                My.Forms.ReportForm.Close()
+                My.Forms.OptimizationForm.Close()
                 Exit While
                 'exit while per terminare il ciclo
             End If

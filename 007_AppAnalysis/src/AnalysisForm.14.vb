@@ -27,7 +27,7 @@ Partial Public Class AnalysisForm
             End If
         Next
         paramWriter.Close()
-        OptimizationDialog.SetMode("no")
+        ParameterEditorForm.AnalysisType = "no"
 
         If GridCheckBox.Checked = True Then
             Dim pivotWriter As New System.IO.StreamWriter(My.Application.Info.DirectoryPath & "\sparam-piv.txt", False)
@@ -35,14 +35,14 @@ Partial Public Class AnalysisForm
                 pivotWriter.WriteLine(SecondDataGrid.Rows(j).Cells(0).Value & vbTab & SecondDataGrid.Rows(j).Cells(1).Value & vbTab & "exclude" & vbTab & vbTab & vbTab)
             Next
             pivotWriter.Close()
-            ' This must come after SetMode("no") so that pivot mode wins when the box is checked.
-            OptimizationDialog.SetMode("pivot")
+            ' This must come after AnalysisType = "no" so that pivot mode wins when the box is checked.
+            ParameterEditorForm.AnalysisType = "pivot"
         End If
 
-        OptimizationDialog.ShowDialog()
+        ParameterEditorForm.ShowDialog()
 
         ' Nothing is written or run unless the dialog was accepted.
-        If OptimizationDialog.Accepted = True Then
+        If ParameterEditorForm.DialogAccepted = True Then
 
             Dim checkFile As String = "optimorig.csv" ' original part
             Dim executable, templateFile, inputName, exeOutput, displacementFile, suffix As String
@@ -133,7 +133,7 @@ Partial Public Class AnalysisForm
             settingsWriter.Close()
 
             Dim scanOption As Integer = 0
-            If PreferencesForm.ScanOptionCheckBox.Checked = True Then
+            If OptimizerSettingsForm.EnergyRadioButton.Checked = True Then
                 scanOption = 1
             Else
                 scanOption = 0

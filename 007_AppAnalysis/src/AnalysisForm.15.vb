@@ -89,7 +89,7 @@ Partial Public Class AnalysisForm
                     Next
                     BilinearTable.Rows.Add(du, fmax)
                 Next
-                My.Forms.ResultsForm.ResultsGrid.DataSource = BilinearTable
+                My.Forms.BackboneCurveForm.skelcurve.DataSource = BilinearTable
                 Cursor = Cursors.Default
                 I006 = Me.FindCrossingIndex(1, fcomp, 0, 1, 1)
                 ' Interpolates between rows I006-1 and I006 for the displacement at fcomp.

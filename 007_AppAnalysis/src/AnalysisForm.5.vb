@@ -33,12 +33,12 @@ Partial Public Class AnalysisForm
         ColorSplitButton.ToolTipText = "Runs the routine and plot the results over the graph"
         RunButton.ToolTipText = "Export the image with guide cycle and routine plot"
 
-        ConnectionType = My.Forms.MainWindow.ConnectionType
+        ConnectionType = My.Forms.MainWindow.CurveName
 
-        PrecisionBox.Value = My.Forms.MainWindow.Precision
-        MaxValueBox.Value = My.Forms.MainWindow.MaxValue
-        MinValueBox.Value = My.Forms.MainWindow.MinValue
-        StepCountBox.Value = My.Forms.MainWindow.StepCount
+        PrecisionBox.Value = My.Forms.MainWindow.PlotXMax
+        MaxValueBox.Value = My.Forms.MainWindow.PlotXMin
+        MinValueBox.Value = My.Forms.MainWindow.PlotYMax
+        StepCountBox.Value = My.Forms.MainWindow.PlotYMin
 
         ' A leftover image named after the connection type is removed on every load.
         If File.Exists(ConnectionType + "temp.bmp") Then

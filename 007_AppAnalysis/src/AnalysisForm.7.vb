@@ -67,7 +67,7 @@ Partial Public Class AnalysisForm
 
             ' VB evaluates And before Or. So this branch takes every "Angle bracket" whatever
             ' selectioncomp is, but takes "Diagonal" only when selectioncomp = 1.
-            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.fh)
+            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.VersionCode)
             outfile.WriteLine("** ")
             ' Values are joined with & as text, so numbers are written with the current culture's
             ' decimal separator.
@@ -102,7 +102,7 @@ Partial Public Class AnalysisForm
 
             ' This second element always follows the first. Only Ffric (row 18) comes from the
             ' table; every other value is fixed here.
-            outfile.Write(uelem & " V." & My.Forms.MainWindow.fh & vbNewLine & _
+            outfile.Write(uelem & " V." & My.Forms.MainWindow.VersionCode & vbNewLine & _
             "** " & vbNewLine & _
             "** Ffric , Fy , K1pl , Fmax , K2pl , ksc , RC , SC , " & vbNewLine & _
             ParameterTable.Rows(18).Item(1) & " , 100000.0 , 3.3 , 110000.0 , -1 , 4 , 0.54 , 0.74 , " & vbNewLine & _
@@ -116,7 +116,7 @@ Partial Public Class AnalysisForm
 
         ElseIf ConnectionType = "Hold-down" Then
 
-            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.fh)
+            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.VersionCode)
             outfile.WriteLine("** ")
             outfile.WriteLine("** " & ParameterTable.Rows(0).Item(0) & " , " & ParameterTable.Rows(1).Item(0) & " , " & ParameterTable.Rows(2).Item(0) & " , " & ParameterTable.Rows(3).Item(0) & " , " & ParameterTable.Rows(4).Item(0) & " , " & ParameterTable.Rows(5).Item(0) & " , " & ParameterTable.Rows(6).Item(0) & " , " & ParameterTable.Rows(7).Item(0) & " , ")
             outfile.WriteLine(ParameterTable.Rows(0).Item(1) & " , " & ParameterTable.Rows(1).Item(1) & " , " & ParameterTable.Rows(2).Item(1) & " , " & ParameterTable.Rows(3).Item(1) & " , " & ParameterTable.Rows(4).Item(1) & " , " & ParameterTable.Rows(5).Item(1) & " , " & ParameterTable.Rows(6).Item(1) & " , " & ParameterTable.Rows(7).Item(1) & " , ")
@@ -133,7 +133,7 @@ Partial Public Class AnalysisForm
             'Elemento vite
         ElseIf ConnectionType = "Screw" Then
 
-            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.fh)
+            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.VersionCode)
             outfile.WriteLine("** ")
             outfile.WriteLine("** " & ParameterTable.Rows(0).Item(0) & " , " & ParameterTable.Rows(1).Item(0) & " , " & ParameterTable.Rows(2).Item(0) & " , " & ParameterTable.Rows(3).Item(0) & " , " & ParameterTable.Rows(4).Item(0) & " , " & ParameterTable.Rows(5).Item(0) & " , " & ParameterTable.Rows(6).Item(0) & " , " & ParameterTable.Rows(7).Item(0) & " , ")
             outfile.WriteLine(ParameterTable.Rows(0).Item(1) & " , " & ParameterTable.Rows(1).Item(1) & " , " & ParameterTable.Rows(2).Item(1) & " , " & ParameterTable.Rows(3).Item(1) & " , " & ParameterTable.Rows(4).Item(1) & " , " & ParameterTable.Rows(5).Item(1) & " , " & ParameterTable.Rows(6).Item(1) & " , " & ParameterTable.Rows(7).Item(1) & " , ")
@@ -151,7 +151,7 @@ Partial Public Class AnalysisForm
             pivstiff = ParameterTable.Rows(21).Item(1) / ParameterTable.Rows(20).Item(1)
             skewangle = 1 / Math.Sqrt(1 + pivstiff ^ 2)
 
-            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.fh)
+            outfile.WriteLine("** " & ConnectionType & " V." & My.Forms.MainWindow.VersionCode)
             outfile.WriteLine("** ")
 
             outfile.WriteLine("** " & ParameterTable.Rows(0).Item(0) & " , " & ParameterTable.Rows(1).Item(0) & " , " & ParameterTable.Rows(2).Item(0) & " , " & ParameterTable.Rows(3).Item(0) & " , " & ParameterTable.Rows(4).Item(0) & " , " & ParameterTable.Rows(5).Item(0) & " , " & ParameterTable.Rows(6).Item(0) & " , " & ParameterTable.Rows(7).Item(0) & " , ")

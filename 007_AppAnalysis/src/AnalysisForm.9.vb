@@ -189,7 +189,7 @@ Partial Public Class AnalysisForm
 
         ' Matching alters only the tables of the selected mode; the other set stays as
         ' distributed.
-        If My.Forms.ResultsWindow.MatchCyclesCheckBox.Checked = True Then
+        If My.Forms.EnvelopeForm.ForceSameDispCheck.Checked = True Then
             If byDisplacement = True Then
                 MatchTriplets(CurveTable, I1p, I2p, I3p, cycleShift, False)
                 MatchTriplets(CurveTable, I1n, I2n, I3n, cycleShift, True)
@@ -620,10 +620,10 @@ Partial Public Class AnalysisForm
             AddCurveToPlot(GraphControl, xenv3, "Displacement envelopes", "", "", Color.Orange, 3.0F, -999, "3rd envelope")
         End If
 
-        My.Forms.ResultsWindow.ForceEnvelopeGrid.Rows.Clear()
-        My.Forms.ResultsWindow.DisplacementEnvelopeGrid.Rows.Clear()
-        My.Forms.ResultsWindow.RemanenceGrid.Rows.Clear()
-        My.Forms.ResultsWindow.NeqGrid.Rows.Clear()
+        My.Forms.EnvelopeForm.ForceGrid.Rows.Clear()
+        My.Forms.EnvelopeForm.DisplacementGrid.Rows.Clear()
+        My.Forms.EnvelopeForm.ImpairmentGrid.Rows.Clear()
+        My.Forms.EnvelopeForm.EquivalentGrid.Rows.Clear()
         Dim count1 As Integer = Math.Max(env1.Count, env2.Count)
 
         count1 = Math.Max(count1, env3.Count)
@@ -632,7 +632,7 @@ Partial Public Class AnalysisForm
         ' past the end of the shorter lists and must accept such indices.
         For i As Integer = 0 To count1 - 1
 
-            My.Forms.ResultsWindow.ForceEnvelopeGrid.Rows.Add(GetPointX(env1, i), GetPointY(env1, i), GetPointX(env2, i), GetPointY(env2, i), GetPointX(env3, i), GetPointY(env3, i))
+            My.Forms.EnvelopeForm.ForceGrid.Rows.Add(GetPointX(env1, i), GetPointY(env1, i), GetPointX(env2, i), GetPointY(env2, i), GetPointX(env3, i), GetPointY(env3, i))
 
         Next
 
@@ -642,20 +642,20 @@ Partial Public Class AnalysisForm
 
         For i As Integer = 0 To count1 - 1
 
-            My.Forms.ResultsWindow.DisplacementEnvelopeGrid.Rows.Add(GetPointX(xenv1, i), GetPointY(xenv1, i), GetPointX(xenv2, i), GetPointY(xenv2, i), GetPointX(xenv3, i), GetPointY(xenv3, i))
+            My.Forms.EnvelopeForm.DisplacementGrid.Rows.Add(GetPointX(xenv1, i), GetPointY(xenv1, i), GetPointX(xenv2, i), GetPointY(xenv2, i), GetPointX(xenv3, i), GetPointY(xenv3, i))
 
         Next
 
         For Each kvp In EMQES
             ' Rounding affects only the displayed value.
-            My.Forms.ResultsWindow.RemanenceGrid.Rows.Add(kvp.Key, Math.Round(kvp.Value, 3))
+            My.Forms.EnvelopeForm.ImpairmentGrid.Rows.Add(kvp.Key, Math.Round(kvp.Value, 3))
         Next
 
         For Each kvp In neq
-            My.Forms.ResultsWindow.NeqGrid.Rows.Add(kvp.Key, Math.Round(kvp.Value.DampingRatio, 3), Math.Round(kvp.Value.StrainEnergy, 3), Math.Round(kvp.Value.DissipatedEnergy, 3))
+            My.Forms.EnvelopeForm.EquivalentGrid.Rows.Add(kvp.Key, Math.Round(kvp.Value.DampingRatio, 3), Math.Round(kvp.Value.StrainEnergy, 3), Math.Round(kvp.Value.DissipatedEnergy, 3))
         Next
 
-        If Not My.Forms.ResultsWindow.Visible Then My.Forms.ResultsWindow.Show(Me)
+        If Not My.Forms.EnvelopeForm.Visible Then My.Forms.EnvelopeForm.Show(Me)
 
         My.Forms.MainWindow.LineIndex += 1
 

@@ -103,7 +103,7 @@ Partial Public Class BackboneForm
     End Sub
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowAllButton.Click
 
-        Load_Points.Show()
+        BackboneCurveForm.Show()
     End Sub
 
 End Class

@@ -1,6 +1,19 @@
 Public Class MainWindow
     Public AppVersion As Double
     Public VersionCode As String
+    ''' <summary>
+    ''' The date and time of the build, read off the program file that the build wrote.
+    ''' </summary>
+    Public ReadOnly Property compilationDATE() As String
+        Get
+            Return IO.File.GetLastWriteTime(Application.ExecutablePath).ToString("yyyyMMdd")
+        End Get
+    End Property
+    Public ReadOnly Property compilationTIME() As String
+        Get
+            Return IO.File.GetLastWriteTime(Application.ExecutablePath).ToString("HHmm")
+        End Get
+    End Property
     <STAThread()> _
     Public Shared Sub Main()
         ' The form run here is the My.Forms default instance, so other code that reaches
@@ -196,7 +209,7 @@ Public Class MainWindow
     End Sub
 
     Private Sub AboutMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
-        My.Forms.AboutWindow.ShowDialog()
+        My.Forms.AboutForm.ShowDialog()
     End Sub
     Private Sub DiagonalSpringMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DiagonalSpringMenuItem.Click
         Me.CurveName = "Diagonal"
@@ -311,10 +324,10 @@ Public Class MainWindow
         Me.LayoutMdi(MdiLayout.TileVertical)
     End Sub
     Private Sub AbaqusButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AbaqusButton.Click
-        My.Forms.ExportWindow.scName = "Composite spring"
-        ' scName is set and abtemp.inp is written and closed before the modal export dialog opens.
+        My.Forms.InpExportForm.TitleSuffix = "Composite spring"
+        ' TitleSuffix is set and abtemp.inp is written and closed before the modal export dialog opens.
         Me.SaveInputFile()
-        My.Forms.ExportWindow.ShowDialog()
+        My.Forms.InpExportForm.ShowDialog()
     End Sub
     Private Sub ScrewsComboMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScrewsComboMenuItem.Click
         Dim i As Int32
@@ -449,17 +462,17 @@ Public Class MainWindow
         writefile.Close()
     End Sub
     Private Sub OpenSeesButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenSeesButton.Click
-        My.Forms.ExportWindow.scName = "Composite spring"
+        My.Forms.InpExportForm.TitleSuffix = "Composite spring"
         ' This uses the space-separated layout, while the Abaqus button writes the comma layout to
         ' the same file.
         Me.SaveCompositeInputFile()
-        My.Forms.ExportWindow.ShowDialog()
+        My.Forms.InpExportForm.ShowDialog()
     End Sub
     Private Sub GeneticOptimizerMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GeneticOptimizerMenuItem.Click
-        My.Forms.OptimizerSettingsWindow.ShowDialog()
+        My.Forms.OptimizerSettingsForm.ShowDialog()
     End Sub
     Private Sub ShowSettingsWindow(ByVal sender As Object, ByVal e As System.EventArgs)
-        My.Forms.SettingsWindow.ShowDialog()
+        My.Forms.OptimizerSettingsForm.ShowDialog()
     End Sub
     Private Sub MasonryShearMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MasonryShearMenuItem.Click
         Me.CurveName = "Masonry - shear"
