@@ -73,7 +73,7 @@ namespace History_Plot
 				thechart1.ftXdivs = 5;
 				thechart1.ftYorigin = 0;
 				thechart1.ftYdivs   = 5;
-				thechart1.FileName = Directory.GetParent(inputFile).FullName+Path.AltDirectorySeparatorChar+Path.GetFileNameWithoutExtension(inputFile)+"_complete.jpg";
+				thechart1.FileName = Path.Combine(Directory.GetParent(inputFile).FullName, Path.GetFileNameWithoutExtension(inputFile)+"_complete.jpg");
 				ReadFromFile(TempFile, thechart1, true, 1);
 				thechart1.Draw(typeOfObjective);
 				
@@ -84,7 +84,7 @@ namespace History_Plot
 				thechart2.ftXdivs = 5;
 				thechart2.ftYorigin = 0;
 				thechart2.ftYdivs   = 5;
-				thechart2.FileName = Directory.GetParent(inputFile).FullName+Path.AltDirectorySeparatorChar+Path.GetFileNameWithoutExtension(inputFile)+"_feasable.jpg";
+				thechart2.FileName = Path.Combine(Directory.GetParent(inputFile).FullName, Path.GetFileNameWithoutExtension(inputFile)+"_feasable.jpg");
 				ReadFromFile(TempFile, thechart2, false, feasable_ratio);
 				thechart2.Draw(typeOfObjective);			
 			}   //#####

@@ -113,7 +113,7 @@ Module Module1
                         Deps.Add(idx, p)
                         If (p.type = "dependent") Then
                             Dcount += 1
-                            Dips.Add(idx, p)
+                            Dips.Add(Dcount, p)
                         End If
                         If (p.type = "independent") Then
                             Icount += 1
@@ -154,7 +154,6 @@ Module Module1
                 ' Running product of dependent case counts so far. Counts 3 then 4 give prod 3,
                 ' then 12, and totalDcases 12.
                 Deps(ne).prod = totalDcases
-                Dips(ne).prod = totalDcases
             End If
             If Deps(ne).type = "independent" Then
                 totalIcases = totalIcases + numcases
@@ -270,8 +269,8 @@ Module Module1
                 Try
                     ' Any exception in this step is swallowed, so that parameter keeps its value
                     ' from origparams for this case.
-                    ProdDiv(j - 1) = CLng(Quoziente Mod Dips(j).prod)
-                    prevDiv = Dips(j).prod
+                    ProdDiv(j - 1) = CLng(Quoziente Mod Dips(j).casi)
+                    prevDiv = Dips(j).casi
                     Quoziente = Quoziente / prevDiv
                     Quoziente = Math.Truncate(Quoziente)
                     temp(Dips(j).name) = Dips(j).min + Dips(j).stp * ProdDiv(j - 1)

@@ -6,12 +6,12 @@ Public Class MainWindow
     ''' </summary>
     Public ReadOnly Property compilationDATE() As String
         Get
-            Return IO.File.GetLastWriteTime(Application.ExecutablePath).ToString("yyyyMMdd")
+            Return IO.File.GetLastWriteTime(Reflection.Assembly.GetExecutingAssembly().Location).ToString("yyyyMMdd")
         End Get
     End Property
     Public ReadOnly Property compilationTIME() As String
         Get
-            Return IO.File.GetLastWriteTime(Application.ExecutablePath).ToString("HHmm")
+            Return IO.File.GetLastWriteTime(Reflection.Assembly.GetExecutingAssembly().Location).ToString("HHmm")
         End Get
     End Property
     <STAThread()> _

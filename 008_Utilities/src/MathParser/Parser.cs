@@ -212,7 +212,7 @@ namespace Utilities.MathParser
             if (matchStr[0] != '(' && matchStr[0] != ')')
             {
                 matchStr = "";
-                List<char> words = new List<char>(new char[] { '+', '-', '*', '/', '^', '%', '(', ')' });
+                List<char> words = new List<char>(new char[] { '+', '-', '*', '/', '^', '%', '(', ')', ';' });
 
                 for (int i = 0; i < expression.Length; i++)
                 {
