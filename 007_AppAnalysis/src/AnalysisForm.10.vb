@@ -109,7 +109,7 @@ Partial Public Class AnalysisForm
         AddCurveToPlot(GraphControl, points, "", "", "", Color.Brown, 1, 0, Nothing)
     End Sub
 
-    Private Sub OnApplyScale(ByVal send As Object, ByVal e As System.EventArgs)
+    Private Sub OnApplyScale(ByVal send As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
         Pane.XAxis.Scale.Max = Convert.ToDouble(Me.PrecisionBox.Value)  'Scale X+
         Pane.XAxis.Scale.Min = Convert.ToDouble(MaxValueBox.Value) 'Scale X-
         Pane.YAxis.Scale.Max = Convert.ToDouble(Me.MinValueBox.Value)  'Scale Y+
@@ -209,7 +209,7 @@ Partial Public Class AnalysisForm
         Next
     End Sub
 
-    Private Sub OnExecuteEClick(ByVal send As Object, ByVal e As System.EventArgs)
+    Private Sub OnExecuteEClick(ByVal send As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         ' Needs a data series. ExecuteMode 1 makes RunAnalysis write the measured displacements
         ' and compute both energies.
         If CurrentRow = 1 Then
@@ -221,7 +221,7 @@ Partial Public Class AnalysisForm
         End If
     End Sub
 
-    Private Sub RunAnalysis(ByVal send As Object, ByVal e As System.EventArgs)
+    Private Sub RunAnalysis(ByVal send As Object, ByVal e As System.EventArgs) Handles ColorSplitButton.ButtonClick
         Dim dispName As String
         Dim labelFont As System.Drawing.Font
         Dim curveLabel As String
@@ -407,13 +407,13 @@ Partial Public Class AnalysisForm
         End If
     End Sub
 
-    Private Sub OnExecuteClick(ByVal send As Object, ByVal e As System.EventArgs)
+    Private Sub OnExecuteClick(ByVal send As Object, ByVal e As System.EventArgs) Handles FileMenuItem.Click
         ExecuteMode = 0
         ColorSplitButton.Text = "Execute"
         RunAnalysis(Me, EventArgs.Empty)
     End Sub
 
-    Private Sub OnCheckChanged(ByVal send As Object, ByVal e As System.EventArgs)
+    Private Sub OnCheckChanged(ByVal send As Object, ByVal e As System.EventArgs) Handles ShowLegendCheckBox.CheckedChanged
         If ShowLegendCheckBox.Checked Then
             LineWidthBox.Enabled = True
         Else

@@ -11,7 +11,7 @@ Partial Public Class AnalysisForm
 #Region "Menu e cosi via"
 
     'Nuovo File
-    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
         CurveTable.Rows.Clear()
         ' CurrentRow goes back to the start of the emptied table.
         CurrentRow = 0 'imposta origine dati
@@ -47,7 +47,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Data importing method
-    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewMenuItem.Click
         Me.ExportAsDialog.ShowDialog()
         ' An empty file name means no file was chosen.
         If Me.ExportAsDialog.FileName <> "" Then
@@ -63,7 +63,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'IO FILE DI TESTO
-    Public Sub RunOptimization()
+    Public Sub RunOptimization() Handles RefreshTimer.Tick
         ' If Optimization.txt is absent nothing runs and the picture is not changed.
         If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization.txt") Then
             Dim myProcess As New System.Diagnostics.Process
@@ -96,7 +96,7 @@ Partial Public Class AnalysisForm
 #End Region
 
     'DROP DOWN MENU
-    Private Sub OnLoadSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnLoadSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearButton.Click
         ' Material is set before the modal dialog opens; Values is read only after it closes.
         My.Forms.LoadParametersForm.Material = ConnectionType
         My.Forms.LoadParametersForm.FileNameBox.Text = ""
@@ -223,7 +223,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Dat measure addition to grid
-    Private Sub OnModeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnModeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoScaleCheckBox.CheckedChanged
         If Me.AutoScaleCheckBox.Checked Then
             ' Checking rebuilds the backup from the full current curve; the first three columns
             ' are copied.
@@ -283,15 +283,15 @@ Partial Public Class AnalysisForm
         Call ReloadData(False)
     End Sub
     'Dat removal (click)
-    Private Sub OnSyncClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnSyncClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
         Call SyncRowCount()
     End Sub
     'Code engine (Complete)
-    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolSplitButton.ButtonClick
         Call Export()
     End Sub
     'Code engine (Abaqus)
-    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomMenuItem.Click
 
         ' The text is set before Export because Export reads it to choose the solver.
         Me.ToolSplitButton.Text = "Abaqus code"
@@ -327,7 +327,7 @@ Partial Public Class AnalysisForm
         My.Forms.InpExportForm.ShowDialog()
     End Sub
     'Code engine (Opensees)
-    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanMenuItem.Click
         Me.ToolSplitButton.Text = "OpenSees code"
         Export()
     End Sub

@@ -9,7 +9,7 @@ Partial Public Class AnalysisForm
     ''' application folder, starts the external optimizer, waits for it, then writes the
     ''' lowest-Scarto row back into the tables.
     ''' </summary>
-    Private Sub RunOptimization(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub RunOptimization(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsMenuItem.Click
         RunAnalysis(Me, EventArgs.Empty)
 
         'pulisco la cartella di optimization se esiste
@@ -360,7 +360,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub OnSecondaryAction(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnSecondaryAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
         RunOptimization2(Me, EventArgs.Empty)
     End Sub
 

@@ -274,7 +274,7 @@ Partial Public Class AnalysisForm
         InitializeTables()
     End Sub
 
-    Private Sub PivotModeChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PivotModeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridCheckBox.CheckedChanged
 
         If GridCheckBox.Checked = True Then
 
@@ -366,7 +366,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub PlotCurves(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PlotCurves(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
 
         If CurrentRow = 1 Then
 
@@ -395,7 +395,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub CopyActiveGrid(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub CopyActiveGrid(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurveMenuItem.Click
 
         ' This copies whichever grid is shown, so pivot mode copies the summary grid.
         If SecondDataGrid.Visible = True Then
@@ -419,6 +419,28 @@ Partial Public Class AnalysisForm
         Next
         Clipboard.SetText(clipText)
 
+    End Sub
+
+    ''' <summary>
+    ''' Backbone curves > Tri-linear curve: the backbone points of the module's parameters.
+    ''' </summary>
+    Private Sub ShowBackbone(ByVal sender As Object, ByVal e As System.EventArgs) Handles LegendMenuItem.Click
+        Dim data As String = If(GridCheckBox.Checked, "Pivot", ConnectionType) & ";" & ParameterTable.Rows.Count
+        For Each row As DataRow In ParameterTable.Rows
+            data &= ";" & row(1)
+        Next
+        My.Forms.BackboneForm._modelName = ConnectionType
+        My.Forms.BackboneForm.ModelData = data
+        My.Forms.BackboneForm.Show()
+    End Sub
+
+    ''' <summary>
+    ''' Backbone curves > EN / ISO envelope curves. The index is the number of single cycles that
+    ''' come before the first triplet in each protocol: 2 in EN 12512, 5 in ISO 16670.
+    ''' </summary>
+    Private Sub ShowEnvelopes(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScaleMenuItem.Click, GridMenuItem.Click
+        My.Forms.EnvelopeForm.EnvelopeIndex = If(sender Is ScaleMenuItem, 2, 5)
+        If Not My.Forms.EnvelopeForm.Visible Then My.Forms.EnvelopeForm.Show(My.Forms.MainWindow)
     End Sub
 
 End Class

@@ -114,7 +114,7 @@ Partial Public Class AnalysisForm
         AddCurveToPlot(GraphControl, reloadingL, "", "", "", ReloadingColor, 3, 0, "Reloading")
     End Sub
 
-    Private Sub UpdateGraph(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Closing, Me.DragEnter
+    Private Sub UpdateGraph(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenButton.Click
         Me.Cursor = Cursors.WaitCursor
         ' Clears old curves so repeated updates do not stack them.
         Pane.CurveList.Clear()
@@ -156,11 +156,11 @@ Partial Public Class AnalysisForm
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub ResetButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.DragDrop
+    Private Sub ResetButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
         SaveFile()
     End Sub
 
-    Private Sub OpenButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OpenButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportButton.Click
         Dim flname As String = ""
 
         'open file 
@@ -273,7 +273,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub SaveGraphButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub SaveGraphButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
         If SecondImportDialog.FileName <> "" Then
             'start from the directory on the same path where the image has been saved before
             ProjectSaveDialog.InitialDirectory = Path.GetDirectoryName(SecondImportDialog.FileName)

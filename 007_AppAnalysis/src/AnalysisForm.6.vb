@@ -250,7 +250,7 @@ Partial Public Class AnalysisForm
 
 #Region " Event Functions "
 
-    Private Sub OnCalculateClick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub OnCalculateClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToggleButton.Click
         RunAnalysis()
 
     End Sub

@@ -5,7 +5,7 @@ Partial Class AnalysisForm
     'Può essere modificata in Progettazione Windows Form.  
     'Non modificarla nell'editor del codice.
     <System.Diagnostics.DebuggerStepThrough()> _
-    Private Sub InitializeComponent() Handles Me.Closing, Me.DragEnter
+    Private Sub InitializeComponent()
         Me.Components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AnalysisForm))
         Me.StepCountBox = New System.Windows.Forms.NumericUpDown
