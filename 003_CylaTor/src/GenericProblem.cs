@@ -172,7 +172,7 @@ namespace CylaTor
                 // Assegno nome alla cartella delle variabili di progetto visto l'arrivo di una nuova
                 // soluzione
                 string currpath = IndividualCounter.ToString("0000");
-                string cPath = namedir + System.IO.Path.AltDirectorySeparatorChar + currpath;
+                string cPath = System.IO.Path.Combine(namedir, currpath);
                 Directory.CreateDirectory(cPath);
                 File.Copy(GA_Algorithm.script, cPath + System.IO.Path.AltDirectorySeparatorChar + GA_Algorithm.script);
                 Directory.SetCurrentDirectory(cPath);
@@ -233,9 +233,9 @@ namespace CylaTor
                         // Assegnamento di un valore occorrente per evitare che questa anomalia possa
                         // dominare la soluzione Pareto
                         if (oggettivo.TypeOfObj == EvolutionObjective.Minimization)
-                            oggettivo.Value = double.MinValue;
-                        else
                             oggettivo.Value = double.MaxValue;
+                        else
+                            oggettivo.Value = double.MinValue;
                         //Aggiungo l'obiettivo alla collection del cromosoma che dovr essere aggiunto alla popolazione.
                         population[i].Objectives.Add(oggettivo);
                     }

@@ -239,6 +239,17 @@ namespace CylaTor
             return 0;
         }
 
+        /// <summary>Create the evolutionary algorithm from the controller and run it on the problem.
+        /// </summary>
+        /// <param name="prob">Problem to optimize</param>
+        static void RunAnalysis(GenericProblem prob)
+        {
+            GAController GA = prob.GA_Algorithm;
+            GA.algorithm = new EvolutionaryAlgorithm<int>(GA.ProjectParam, GA.InputIntVariables, GA.selection, GA.scaling,
+                GA.crossover, GA.mutation, GA.replacement, GA.penalty, GA.numberGenerations, GA.offspringPopSize);
+            GA.algorithm.Run(prob);
+        }
+
         /// <summary>Plot the history of the analysis with the external plotting tool.
         /// </summary>
         /// <param name="GA">Controller of the finished analysis</param>
@@ -248,7 +259,7 @@ namespace CylaTor
             Process plot = new Process();
             plot.StartInfo.FileName = "History_Plot.exe";
             plot.StartInfo.Arguments = "\"" + directory + Path.AltDirectorySeparatorChar + GA.ProjectParam.OutputFilePath + ".txt\" "
-                + GA.limitFeasableRatio.ToString() + " " + GA.OutputObjectives[0].TypeOfObj;
+                + GA.limitFeasableRatio.ToString() + " " + (GA.OutputObjectives[0].TypeOfObj == EvolutionObjective.Maximize ? "Maximize" : "Minimize");
             plot.StartInfo.UseShellExecute = false;
             plot.StartInfo.CreateNoWindow = true;
             plot.Start();

@@ -1,14 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using ABiDEvo;
-using ABiDEvo.Controller;
-using ABiDEvo.Utilities;
-using ABiDEvo.Problem;
-using ABiDEvo.Interface;
-using ABiDEvo.Representation;
 using System.IO;
-using ABiDEvo.Algorithm;
 using ABiDFEM.ABiDSt7API;
 
 namespace CylaTor
