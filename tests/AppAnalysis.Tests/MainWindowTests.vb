@@ -163,4 +163,43 @@ Public Class MainWindowTests
         End Try
         Assert.Equal({"Connection error - please try again", "New version available. Do you want to get it?", "You have the last version available! No update needed."}, Said)
     End Sub
+
+    <Fact>
+    Public Sub CommandLineOpensASphFileOrRunsAListAndExitCloses()
+        Dim dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "sophi-commandline")
+        IO.Directory.CreateDirectory(dir)
+        Dim sph As String = IO.Path.Combine(dir, "saved.sph")
+        IO.File.WriteAllLines(sph, {"Hold-down", "test.csv", "no", "31", "63.6", "3.3", "125.25", "-1", "4", "0.54", "0.74", "34.55", "0.8", "-110", "4", "0.15", "0.25", "1", "0", "0.000257", "0.8", "0", "0.0001", "40", "-10", "150", "-150"})
+        Dim list As String = IO.Path.Combine(dir, "list.txt")
+        IO.File.Copy(IO.Path.Combine(Root, "tests", "AppAnalysis.Tests", "data", "bracket-cycles.csv"), IO.Path.Combine(dir, "bracket-cycles.csv"), True)
+        IO.File.WriteAllLines(list, {"hd,missing.csv", "ang,bracket-cycles.csv"})
+        Dim restart = Sub(args As String())
+                          Gui(Sub()
+                                  Dim old As MainWindow = Sophi.Forms.MainWindow
+                                  Reply(DialogResult.No)
+                                  old.ExitMenuItem.PerformClick()
+                                  Assert.True(old.IsDisposed)
+                                  Said.Clear()
+                                  Reply()
+                              End Sub)
+                          ShowMain(args)
+                      End Sub
+        restart({sph})
+        Gui(Sub()
+                Dim module1 As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
+                Assert.Equal("Hold-down module - test.csv", module1.Text)
+                Assert.Equal(31.0, module1.ParameterTable.Rows(0)(1))
+                Assert.Equal(-150D, module1.StepCountBox.Value)
+            End Sub)
+        restart({list})
+        Assert.Equal({"Cannot find file " & dir & "\missing.csv"}, Said)
+        Gui(Sub()
+                Dim module1 As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
+                Assert.Equal("Angle bracket module - bracket-cycles.csv", module1.Text)
+                Assert.NotEqual(18.0, module1.ParameterTable.Rows(0)(1))
+                Assert.Null(Sophi.Forms.MainWindow.HoldDownWindow)
+            End Sub)
+        restart({})
+        IO.Directory.Delete(dir, True)
+    End Sub
 End Class
