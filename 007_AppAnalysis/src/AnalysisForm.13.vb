@@ -78,7 +78,7 @@ Partial Public Class AnalysisForm
         End If
 
         'copia file sost e pivot
-        WriteInputFile(My.Application.Info.DirectoryPath & "\" & inpex, 1)
+        Impostamolle(My.Application.Info.DirectoryPath & "\" & inpex, 1)
 
         'verifica delle linee
         Dim linenumb As Long
@@ -242,7 +242,7 @@ Partial Public Class AnalysisForm
         _isRunning = False
 
         Dim ProcessA As New Process()
-        ProcessA.StartInfo.FileName = My.Application.Info.DirectoryPath & "\binopt\CylaTor.exe"
+        ProcessA.StartInfo.FileName = IO.Path.Combine(My.Application.Info.DirectoryPath, "binopt", "CylaTor.exe")
         ' Quoted so a folder path with spaces reaches the optimizer as one argument.
         ProcessA.StartInfo.Arguments = """" & My.Application.Info.DirectoryPath & """"
         ProcessA.StartInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -43,12 +43,14 @@ Public Class GuiTest
     End Function
 
     ''' <summary>
-    ''' Shows the main window as the program starts it, with these command-line arguments, unless
-    ''' it is open already.
+    ''' Shows the main window as the program starts it (from the install folder, with the install
+    ''' folder and binopt on PATH) with these command-line arguments, unless it is open already.
     ''' </summary>
     Public Shared Sub ShowMain(ByVal ParamArray args As String())
         Gui(Sub()
                 If Sophi.Forms.MainWindow.Visible Then Exit Sub
+                Environment.CurrentDirectory = AppDir
+                Environment.SetEnvironmentVariable("PATH", AppDir & IO.Path.PathSeparator & IO.Path.Combine(AppDir, "binopt") & IO.Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
                 Dim app As Object = Sophi.Application
                 app.GetType().GetProperty("InternalCommandLine", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(app, New ObjectModel.ReadOnlyCollection(Of String)(args))
                 Sophi.Forms.MainWindow.Show()
