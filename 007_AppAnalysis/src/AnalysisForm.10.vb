@@ -265,7 +265,9 @@ Partial Public Class AnalysisForm
             outputName = "pivotOUT.txt"
             dispName = "spostpiv.txt"
         End If
-        WriteInputFile(My.Application.Info.DirectoryPath & "\" & inputName, 1)
+        ' WriteInputFile has no masonry or pivot layout: Impostamolle writes those (pivot.inp from the
+        ' pivot table), in the layout of the routines' TEM templates.
+        If GridCheckBox.Checked Or ConnectionType.StartsWith("Masonry") Then Impostamolle(My.Application.Info.DirectoryPath & "\" & inputName, 1) Else WriteInputFile(My.Application.Info.DirectoryPath & "\" & inputName, 1)
         Dim experimentalPoints As List(Of PointF) = New List(Of PointF)
         Dim experimentalEnergy As List(Of Double) = New List(Of Double)
         ' The leading 0 keeps experimentalEnergy index-aligned with experimentalPoints, one entry
@@ -308,7 +310,7 @@ Partial Public Class AnalysisForm
                 CalculateMasonryFlexural()
             End If
         End If
-        RunExternalProgram(My.Application.Info.DirectoryPath & "\" & exeName, My.Application.Info.DirectoryPath)
+        RunExternalProgram(IO.Path.Combine(My.Application.Info.DirectoryPath, exeName), My.Application.Info.DirectoryPath)
         Dim numericCurve As PointPairList = New PointPairList
         numericCurve.Add(0, 0)
         Dim numericPoints As List(Of PointF) = New List(Of PointF)

@@ -70,7 +70,7 @@ Partial Public Class AnalysisForm
             ' The argument is quoted so an install path with spaces stays one argument.
             myProcess.StartInfo.Arguments = """" & My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization.txt" & """"
             myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
-            myProcess.StartInfo.FileName = My.Application.Info.DirectoryPath & "\binopt" & "\History_Plot.exe"
+            myProcess.StartInfo.FileName = IO.Path.Combine(My.Application.Info.DirectoryPath, "binopt", "History_Plot.exe")
             Try
                 myProcess.Start()
                 ' The wait is needed because the image is only complete after History_Plot.exe

@@ -255,7 +255,7 @@ Partial Public Class AnalysisForm
         RefreshTimer.Enabled = True
         RefreshTimer.Start()
         ' DoEvents keeps the report form and timer responsive during the wait; the loop ends when
-        ' ReportForm.lw is True or the optimizer exits.
+        ' OptimizationForm.Terminated is True or the optimizer exits.
         While (True)
             Application.DoEvents()
 

@@ -55,7 +55,7 @@ Partial Public Class AnalysisForm
                 exeOutput = "angular8.txt"
                 displacementFile = "spostang.txt"
                 suffix = "ang"
-                paramCount = 20
+                paramCount = If(ConnectionType = "Diagonal", 22, 20)
 
             ElseIf ConnectionType = "Hold-down" Then
                 inputName = "hdin"
@@ -87,7 +87,7 @@ Partial Public Class AnalysisForm
                 exeOutput = "masFOUT.txt"
                 suffix = "ssh"
                 displacementFile = "spostmasf.txt"
-                paramCount = 11
+                paramCount = 10
 
             End If
 
@@ -140,7 +140,7 @@ Partial Public Class AnalysisForm
             End If
 
             Dim scanProcess As New System.Diagnostics.Process
-            scanProcess.StartInfo.FileName = My.Application.Info.DirectoryPath & "\ScanOpt.exe"
+            scanProcess.StartInfo.FileName = IO.Path.Combine(My.Application.Info.DirectoryPath, "ScanOpt.exe")
             ' The arguments are the parameter file, the settings file and the 0/1 scan flag. For a
             ' Screw run without pivot they read " sparam-scr.txt scanopt.txt 0". The suffix must
             ' match the file name written at the top of this method.

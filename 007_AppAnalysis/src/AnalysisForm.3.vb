@@ -73,6 +73,7 @@ Partial Public Class AnalysisForm
             ' loose files are deleted only after Save returns, so a failed save leaves them on
             ' disk.
             If ExportDialog.FilterIndex = 2 Then
+                Impostamolle(sphPath, 0)
                 Using zip As New Ionic.Zip.ZipFile
                     zip.AddFile(sphPath, "")
                     zip.AddFile(sphPath + ".inp", "")

@@ -2,7 +2,8 @@ Imports System.IO
 ''' <summary>
 ''' Reads back the values of a saved .inp file ("Import parameters"). The numbers are read in
 ''' the order the file holds them, skipping the "**" lines and empty fields, so the caller puts
-''' each one back in its grid row.
+''' each one back in its grid row. Fields end at commas, spaces, tabs or the "\" line ends, so
+''' both layouts (Abaqus code and OpenSees code) are read.
 ''' </summary>
 Public Class LoadParametersForm
     Inherits System.Windows.Forms.Form
@@ -48,7 +49,7 @@ Public Class LoadParametersForm
         End If
         For Each line As String In File.ReadAllLines(FileNameBox.Text)
             If Not line.Trim().StartsWith("**") Then
-                For Each field As String In line.Split(","c)
+                For Each field As String In line.Split(New Char() {","c, " "c, ControlChars.Tab, "\"c})
                     If field.Trim() <> "" Then Values.Add(CDbl(field))
                 Next
             End If

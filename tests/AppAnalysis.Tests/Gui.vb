@@ -13,7 +13,16 @@ Public Class GuiTest
     Private Shared invoker As Control
 
     Public Sub New()
-        If invoker IsNot Nothing Then Exit Sub
+        If invoker IsNot Nothing Then
+            ' Answers a test left waiting are dropped, so that they answer nothing in the next one.
+            Gui(Sub()
+                    For Each waiting As Windows.Forms.Timer In pending
+                        waiting.Stop()
+                    Next
+                    pending.Clear()
+                End Sub)
+            Exit Sub
+        End If
         AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf Resolve
         Dim ready As New ManualResetEvent(False)
         Dim t As New Thread(Sub()
@@ -76,6 +85,7 @@ Public Class GuiTest
     ''' records its text in Said.
     ''' </summary>
     Public Shared Said As New List(Of String)
+    Private Shared pending As New List(Of Windows.Forms.Timer)
     Public Shared Sub OnModal(ByVal answer As Action(Of Form))
         Dim known As New List(Of Form)
         For Each f As Form In Application.OpenForms
@@ -86,6 +96,7 @@ Public Class GuiTest
                                For Each f As Form In Application.OpenForms
                                    If f.Modal AndAlso f.Visible AndAlso Not known.Contains(f) Then
                                        t.Stop()
+                                       pending.Remove(t)
                                        Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                        Said.Add(If(text Is Nothing, f.Text, CStr(text.GetValue(f))))
                                        answer(f)
@@ -93,6 +104,7 @@ Public Class GuiTest
                                    End If
                                Next
                            End Sub
+        pending.Add(t)
         t.Start()
     End Sub
 
