@@ -51,6 +51,9 @@ Public Class MainWindowTests
                 Assert.False(main.ComboPanel.Visible)
                 main.ScrewsComboMenuItem.PerformClick()
                 Assert.Equal({"Screw - Horizontal behaviour", "Screw - Vertical behaviour"}, main.MdiChildren.Select(Function(f) f.Text).OrderBy(Function(t) t))
+                main.ScrewHorizontalWindow.Left = main.ScrewVerticalWindow.Left
+                main.TileVerticalMenuItem.PerformClick()
+                Assert.NotEqual(main.ScrewHorizontalWindow.Left, main.ScrewVerticalWindow.Left)
                 main.CloseButton.PerformClick()
                 Application.DoEvents()
                 Assert.Empty(main.MdiChildren)
