@@ -28,19 +28,9 @@ Public Class ExecutionTests
     Shared Function Open(ByVal item As ToolStripMenuItem, Optional ByVal csv As String = Nothing) As Object
         item.PerformClick()
         Dim w As AnalysisForm = Sophi.Forms.MainWindow.ActiveMdiChild
-        If csv IsNot Nothing Then Load(w, csv)
+        If csv IsNot Nothing Then ImportCsv(w, csv)
         Return w
     End Function
-
-    ''' <summary>Loads the curve file as Import > Import CSV does.</summary>
-    Shared Sub Load(ByVal module1 As Object, ByVal csv As String)
-        Dim w As AnalysisForm = module1
-        OnModal(Sub(d)
-                    w.SecondImportDialog.FileName = csv
-                    d.DialogResult = DialogResult.Cancel
-                End Sub)
-        w.CopyMenuItem.PerformClick()
-    End Sub
 
     ''' <summary>Closes a module that shows a plot, answering No to "save?".</summary>
     Shared Sub CloseModule(ByVal w As Form)
@@ -102,7 +92,7 @@ Public Class ExecutionTests
                 Reply()
                 w.HelpMenuItem.PerformClick()
                 Assert.Equal({"This functionality works only with data series"}, Said)
-                Load(w, Curve)
+                ImportCsv(w, Curve)
                 w.HelpMenuItem.PerformClick()
                 Assert.Equal(File.ReadAllLines(Curve).Select(Function(l) l.Split(";"c)(0)), File.ReadAllLines(App("spostang.txt")))
                 Dim exp As Double = Energy(Points(Curve)), num As Double = Energy(Points(App("angular8.txt")), True)
@@ -141,10 +131,7 @@ Public Class ExecutionTests
         Try
             Gui(Sub()
                     Dim w As AnalysisForm = Open(Sophi.Forms.MainWindow.AngleBracketMenuItem, Curve)
-                    OnModal(Sub(d)
-                                w.ExportAsDialog.FileName = report
-                                d.DialogResult = DialogResult.Cancel
-                            End Sub)
+                    Choose(w.ExportAsDialog, report)
                     w.ViewMenuItem.PerformClick()
                     CloseModule(w)
                 End Sub)
@@ -187,19 +174,13 @@ Public Class ExecutionTests
                                     Assert.Equal(20, rows.Count)
                                     Assert.Equal({"Kel", CStr(table(0)), "exclude", "", "", ""}, rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
                                     If byEnergy Then
-                                        OnModal(Sub(d)
-                                                    editor.OpenSCO.FileName = saved
-                                                    d.DialogResult = DialogResult.Cancel
-                                                End Sub)
+                                        Choose(editor.OpenSCO, saved)
                                         editor.Button1.PerformClick()
                                     Else
                                         rows(0).SetValues("Kel", "18", "independent", "16", "20", "2")
                                         rows(1).SetValues("Fy", "18.6", "dependent", "18.6", "20.6", "1")
                                         rows(3).SetValues("Fmax", "40.25", "dependent", "40.25", "42.25", "2")
-                                        OnModal(Sub(d)
-                                                    editor.SaveSCO.FileName = saved
-                                                    d.DialogResult = DialogResult.Cancel
-                                                End Sub)
+                                        Choose(editor.SaveSCO, saved)
                                         editor.Button2.PerformClick()
                                     End If
                                     Assert.Equal("independent", rows(0).Cells(2).Value)

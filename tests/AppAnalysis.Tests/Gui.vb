@@ -112,4 +112,24 @@ Public Class GuiTest
     Public Shared Sub Reply(Optional ByVal result As DialogResult = DialogResult.OK)
         OnModal(Sub(f) f.DialogResult = result)
     End Sub
+
+    ''' <summary>
+    ''' Answers the next file dialog with this file, as a user picks it: Mono's file dialogs are
+    ''' windows, and the program reads the dialog's FileName once it closes.
+    ''' </summary>
+    Public Shared Sub Choose(ByVal dialog As FileDialog, ByVal file As String, Optional ByVal filter As Integer = 1, Optional ByVal andThen As Action = Nothing)
+        OnModal(Sub(d)
+                    dialog.FileName = file
+                    dialog.FilterIndex = filter
+                    d.DialogResult = DialogResult.Cancel
+                    If andThen IsNot Nothing Then andThen()
+                End Sub)
+    End Sub
+
+    ''' <summary>Import > Import CSV of a curve file into a module window.</summary>
+    Public Shared Sub ImportCsv(ByVal window As Form, ByVal csv As String)
+        Dim m As AnalysisForm = window
+        Choose(m.SecondImportDialog, csv)
+        m.CopyMenuItem.PerformClick()
+    End Sub
 End Class

@@ -74,10 +74,7 @@ Public Class MainWindowTests
                                 shown.Add(export.ContentBox.Text)
                                 export.CopyButton.PerformClick()
                                 Assert.Equal(export.ContentBox.Text, Clipboard.GetText())
-                                OnModal(Sub(d)
-                                            export.SaveDialog.FileName = saved
-                                            d.DialogResult = DialogResult.Cancel
-                                        End Sub)
+                                Choose(export.SaveDialog, saved)
                                 export.SaveButton.PerformClick()
                                 export.OkButton.PerformClick()
                             End Sub)

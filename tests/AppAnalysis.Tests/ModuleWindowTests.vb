@@ -12,23 +12,6 @@ Public Class ModuleWindowTests
 
     Private Shared ReadOnly Csv As String = IO.Path.Combine(Root, "tests", "AppAnalysis.Tests", "data", "bracket-cycles.csv")
 
-    ''' <summary>Answers the next file dialog with this file, then runs andThen.</summary>
-    Private Shared Sub Choose(ByVal dialog As FileDialog, ByVal file As String, Optional ByVal filter As Integer = 1, Optional ByVal andThen As Action = Nothing)
-        OnModal(Sub(d)
-                    dialog.FileName = file
-                    dialog.FilterIndex = filter
-                    d.DialogResult = DialogResult.Cancel
-                    If andThen IsNot Nothing Then andThen()
-                End Sub)
-    End Sub
-
-    ''' <summary>Import > Import CSV of the test curve into the module window.</summary>
-    Private Shared Sub ImportCsv(ByVal window As Form)
-        Dim m As AnalysisForm = window
-        Choose(m.SecondImportDialog, Csv)
-        m.CopyMenuItem.PerformClick()
-    End Sub
-
     Private Shared Function Points(ByVal grid As DataGridView) As Double()()
         Return grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) New Double() {CDbl(r.Cells(0).Value), CDbl(r.Cells(1).Value)}).ToArray()
     End Function
@@ -45,7 +28,7 @@ Public Class ModuleWindowTests
         Gui(Sub()
                 Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
-                ImportCsv(m)
+                ImportCsv(m, Csv)
                 Assert.Equal(140, m.CurveTable.Rows.Count)
                 Assert.Equal({0.154, 2.78, 0.405, 7.28, 0.5, 9.0}, m.CurveTable.Rows.Cast(Of DataRow)().Take(3).SelectMany(Function(r) {CDbl(r(0)), CDbl(r(1))}))
                 Assert.Equal(140, m.Pane.CurveList.Single().Points.Count)
@@ -234,7 +217,7 @@ Public Class ModuleWindowTests
         Gui(Sub()
                 Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
-                ImportCsv(m)
+                ImportCsv(m, Csv)
                 m.ToggleButton.PerformClick()
                 Dim t = m.ParameterTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r(1))).ToArray()
                 Assert.InRange(t(0), 17.5, 18.5)
@@ -278,7 +261,7 @@ Public Class ModuleWindowTests
         Gui(Sub()
                 Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
-                ImportCsv(m)
+                ImportCsv(m, Csv)
                 m.ScaleMenuItem.PerformClick()
                 Dim env As EnvelopeForm = Sophi.Forms.EnvelopeForm
                 Assert.True(env.Visible)

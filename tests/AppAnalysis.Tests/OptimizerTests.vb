@@ -16,11 +16,7 @@ Public Class OptimizerTests
                 Reply()
                 w.SettingsMenuItem.PerformClick()
                 Assert.Equal({"This functionality works only with data series"}, Said)
-                OnModal(Sub(d)
-                            w.SecondImportDialog.FileName = csv
-                            d.DialogResult = DialogResult.Cancel
-                        End Sub)
-                w.CopyMenuItem.PerformClick()
+                ImportCsv(w, csv)
                 progress = Sophi.Forms.OptimizationForm
                 Said.Clear()
                 Reply()
