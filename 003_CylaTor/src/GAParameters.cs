@@ -18,12 +18,12 @@ namespace CylaTor
     {
         /// <summary>
         /// Metodo che legge da file i parametri dell'algoritmo (righe "campo : valore // commento",
-        /// con il nome di un campo del controller; "DOE : file.doe" per una DOE utente) e ne costruisce le parti
+        /// con il nome di un campo del controller) e ne costruisce le parti
         /// </summary>
         /// <param name="path"></param>
         void GAParametersFromFile(string path)
         {
-            string variable = ""; string[] data = new string[0]; string doeFile = null;
+            string variable = ""; string[] data = new string[0];
 
             StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
 
@@ -31,8 +31,7 @@ namespace CylaTor
             {
                 FieldInfo field = GetType().GetField(variable);
                 if (data.Length == 0) continue;
-                if (variable == "DOE") doeFile = data[0];
-                else if (field != null && field.FieldType.IsEnum) field.SetValue(this, Enum.Parse(field.FieldType, data[0], true));
+                if (field != null && field.FieldType.IsEnum) field.SetValue(this, Enum.Parse(field.FieldType, data[0], true));
                 else if (field != null) field.SetValue(this, Convert.ChangeType(data[0], field.FieldType));
             }
             file.Close();
@@ -41,7 +40,6 @@ namespace CylaTor
             ProjectParam.RandomSeed = randomSeed;
             random = new Random(randomSeed);
             DOE = new RandomIntDOE(numOfExperiments, random, typeOfObjective);
-            if (doeFile != null) DOE = new UserIntDOE(DOE, doeFile);
             penalty = new StaticalPenalty(penaltyPressure, typeOfObjective);
             crossover = new MultiPointCrossover<int>(crossoverProb, random, crossoverPoints);
             mutation = new AleatoryMutation(mutationProb, random, InputIntVariables);

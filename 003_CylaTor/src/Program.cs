@@ -54,6 +54,7 @@ namespace CylaTor
 
             Console.Write("\nInizializzazione del problema...");
             GAController GA1 = new GAController("GA_Parameters.txt", "InputVariables.txt", "OutputVariables.txt");
+            if (isrestart) GA1.DOE = new UserIntDOE(GA1.DOE, restartFile);
 
             if (new FileInfo(GA1.script).Extension == ".st7")
             {

@@ -221,6 +221,14 @@ Partial Public Class AnalysisForm
         End If
     End Sub
 
+    ' Mono opens a split button's list from its arrow only in the tool strip's first row, so a click on
+    ' the arrow opens it here; Import, Optimization and Backbone curves, whose button halves have no
+    ' action, open it on a click anywhere.
+    Private Sub ShowSplitButtonList(ByVal sender As Object, ByVal e As MouseEventArgs) Handles UndoSplitButton.MouseUp, ColorSplitButton.MouseUp, ExportSplitButton.MouseUp, ToolSplitButton.MouseUp, ColorPickerSplitButton.MouseUp
+        Dim button As ToolStripSplitButton = sender
+        If Not button.DropDown.Visible And (Not button.ButtonBounds.Contains(e.Location) Or (sender IsNot ColorSplitButton And sender IsNot ToolSplitButton)) Then button.ShowDropDown()
+    End Sub
+
     Private Sub RunAnalysis(ByVal send As Object, ByVal e As System.EventArgs) Handles ColorSplitButton.ButtonClick
         Dim dispName As String
         Dim labelFont As System.Drawing.Font

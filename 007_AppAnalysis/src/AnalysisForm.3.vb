@@ -25,8 +25,7 @@ Partial Public Class AnalysisForm
             ExportDialog.InitialDirectory = Path.GetDirectoryName(SecondImportDialog.FileName)
             ExportDialog.FileName = Path.GetFileNameWithoutExtension(SecondImportDialog.FileName)
         End If
-        ExportDialog.ShowDialog()
-        If ExportDialog.FileName <> "" Then
+        If ExportDialog.ShowDialog() = DialogResult.OK Then
             Dim fileName As String = Me.StripExtension(ExportDialog.FileName)
             Dim sphPath As String = Path.GetDirectoryName(ExportDialog.FileName) & "\" + fileName & ".sph"
             Dim basePath As String = Path.GetDirectoryName(ExportDialog.FileName) & "\" & fileName

@@ -279,8 +279,7 @@ Partial Public Class AnalysisForm
             ProjectSaveDialog.InitialDirectory = Path.GetDirectoryName(SecondImportDialog.FileName)
             ProjectSaveDialog.FileName = Path.GetFileNameWithoutExtension(SecondImportDialog.FileName)
         End If
-        ProjectSaveDialog.ShowDialog()
-        If ProjectSaveDialog.FileName <> "" Then
+        If ProjectSaveDialog.ShowDialog() = DialogResult.OK Then
             ' Filter 1 saves JPEG and 2 saves BMP. Any other index saves nothing.
             If ProjectSaveDialog.FilterIndex = 1 Then
                 Pane.GetImage().Save(ProjectSaveDialog.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)

@@ -110,6 +110,7 @@ Public Class MainWindow
                 Me.HoldDownWindow.LoadFile(My.Application.CommandLineArgs(0))
             ElseIf g = "Screw" Then
                 Me.OpenScrewWindow()
+                Me.ScrewHorizontalWindow.LoadFile(My.Application.CommandLineArgs(0))
             ElseIf g = "Masonry - shear" Then
                 Me.MasonryShearMenuItem_Click(Me, EventArgs.Empty)
                 Me.MasonryShearWindow.LoadFile(My.Application.CommandLineArgs(0))
@@ -205,7 +206,7 @@ Public Class MainWindow
     End Sub
     Private Sub HelpMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
         ' help.pdf is opened through its shell file association from the executable's directory.
-        System.Diagnostics.Process.Start(My.Application.Info.DirectoryPath & "\help.pdf")
+        System.Diagnostics.Process.Start(IO.Path.Combine(My.Application.Info.DirectoryPath, "help.pdf"))
     End Sub
 
     Private Sub AboutMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
@@ -291,10 +292,9 @@ Public Class MainWindow
     Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CloseButton.Click
         Me.ComboPanel.Visible = False
         Try
-            ' ScrewVerticalWindow is assigned only by OpenVerticalScrewWindow, so it tells the
-            ' screws combo apart from the Ang-Hd combo. It is reset here so the next close picks
-            ' the right pair. Exceptions from a window the user already closed are ignored.
-            If ScrewVerticalWindow Is Nothing Then
+            ' CurrentModel, set by the last combo opened, tells the screws combo apart from the
+            ' Ang-Hd combo. Exceptions from a window the user already closed are ignored.
+            If Me.CurrentModel <> "Screws" Then
                 Me.HoldDownWindow.Close()
                 Me.HoldDownWindow = Nothing
                 Me.AngleBracketWindow.Close()
@@ -311,7 +311,7 @@ Public Class MainWindow
     End Sub
     Private Sub TileVerticalButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TileVerticalButton.Click
         Me.LayoutMdi(MdiLayout.TileVertical)
-        If Me.HoldDownWindow IsNot Nothing Then
+        If Me.CurrentModel <> "Screws" Then
             Me.HoldDownWindow.Height = Me.HoldDownWindow.Height - Me.ComboPanel.Height
             Me.AngleBracketWindow.Height = Me.AngleBracketWindow.Height - Me.ComboPanel.Height
         Else

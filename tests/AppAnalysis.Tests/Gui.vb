@@ -115,13 +115,14 @@ Public Class GuiTest
 
     ''' <summary>
     ''' Answers the next file dialog with this file, as a user picks it: Mono's file dialogs are
-    ''' windows, and the program reads the dialog's FileName once it closes.
+    ''' windows, and the dialog is closed with OK as its Open or Save button closes it.
     ''' </summary>
     Public Shared Sub Choose(ByVal dialog As FileDialog, ByVal file As String, Optional ByVal filter As Integer = 1, Optional ByVal andThen As Action = Nothing)
         OnModal(Sub(d)
                     dialog.FileName = file
                     dialog.FilterIndex = filter
-                    d.DialogResult = DialogResult.Cancel
+                    GetType(FileDialog).GetField("disable_form_closed_event", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(dialog, True)
+                    d.DialogResult = DialogResult.OK
                     If andThen IsNot Nothing Then andThen()
                 End Sub)
     End Sub

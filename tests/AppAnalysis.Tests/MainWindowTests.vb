@@ -45,18 +45,21 @@ Public Class MainWindowTests
                 Assert.True(main.ComboPanel.Visible)
                 main.TileVerticalButton.PerformClick()
                 Assert.NotEqual(main.HoldDownWindow.Left, main.AngleBracketWindow.Left)
+                ' Combos switched without Close: the panel acts on the pair opened last.
+                main.ScrewsComboMenuItem.PerformClick()
+                Application.DoEvents()
+                Assert.Equal({"Screw - Horizontal behaviour", "Screw - Vertical behaviour"}, main.MdiChildren.Select(Function(f) f.Text).OrderBy(Function(t) t))
+                main.ScrewHorizontalWindow.Left = main.ScrewVerticalWindow.Left
+                main.TileVerticalButton.PerformClick()
+                Assert.NotEqual(main.ScrewHorizontalWindow.Left, main.ScrewVerticalWindow.Left)
+                main.ScrewHorizontalWindow.Left = main.ScrewVerticalWindow.Left
+                main.TileVerticalMenuItem.PerformClick()
+                Assert.NotEqual(main.ScrewHorizontalWindow.Left, main.ScrewVerticalWindow.Left)
+                main.AngHdComboMenuItem.PerformClick()
                 main.CloseButton.PerformClick()
                 Application.DoEvents()
                 Assert.Empty(main.MdiChildren)
                 Assert.False(main.ComboPanel.Visible)
-                main.ScrewsComboMenuItem.PerformClick()
-                Assert.Equal({"Screw - Horizontal behaviour", "Screw - Vertical behaviour"}, main.MdiChildren.Select(Function(f) f.Text).OrderBy(Function(t) t))
-                main.ScrewHorizontalWindow.Left = main.ScrewVerticalWindow.Left
-                main.TileVerticalMenuItem.PerformClick()
-                Assert.NotEqual(main.ScrewHorizontalWindow.Left, main.ScrewVerticalWindow.Left)
-                main.CloseButton.PerformClick()
-                Application.DoEvents()
-                Assert.Empty(main.MdiChildren)
             End Sub)
     End Sub
 
@@ -170,6 +173,8 @@ Public Class MainWindowTests
         IO.Directory.CreateDirectory(dir)
         Dim sph As String = IO.Path.Combine(dir, "saved.sph")
         IO.File.WriteAllLines(sph, {"Hold-down", "test.csv", "no", "31", "63.6", "3.3", "125.25", "-1", "4", "0.54", "0.74", "34.55", "0.8", "-110", "4", "0.15", "0.25", "1", "0", "0.000257", "0.8", "0", "0.0001", "40", "-10", "150", "-150"})
+        Dim screwSph As String = IO.Path.Combine(dir, "screw.sph")
+        IO.File.WriteAllLines(screwSph, {"Screw", "screw.csv", "no", "2.5", "18.6", "0.3", "25", "-1.2", "4", "0.54", "0.79", "34", "0.3", "0.6", "1", "0", "0.000505", "0", "0.0001", "0.0001", "0.8", "40", "-40", "30", "-30"})
         Dim list As String = IO.Path.Combine(dir, "list.txt")
         IO.File.Copy(IO.Path.Combine(Root, "tests", "AppAnalysis.Tests", "data", "bracket-cycles.csv"), IO.Path.Combine(dir, "bracket-cycles.csv"), True)
         IO.File.WriteAllLines(list, {"hd,missing.csv", "ang,bracket-cycles.csv"})
@@ -190,6 +195,12 @@ Public Class MainWindowTests
                 Assert.Equal("Hold-down module - test.csv", module1.Text)
                 Assert.Equal(31.0, module1.ParameterTable.Rows(0)(1))
                 Assert.Equal(-150D, module1.StepCountBox.Value)
+            End Sub)
+        restart({screwSph})
+        Gui(Sub()
+                Dim module1 As AnalysisForm = Sophi.Forms.MainWindow.ScrewHorizontalWindow
+                Assert.Equal("Screw module - screw.csv", module1.Text)
+                Assert.Equal(2.5, module1.ParameterTable.Rows(0)(1))
             End Sub)
         restart({list})
         Assert.Equal({"Cannot find file " & dir & "\missing.csv"}, Said)

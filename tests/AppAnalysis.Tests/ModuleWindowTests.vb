@@ -177,13 +177,19 @@ Public Class ModuleWindowTests
                     Assert.Equal(40.25, branch(branch.Count - 1).Y)
                 Next
 
-                Reply(DialogResult.No)
+                ' After an import the save dialog starts with the curve's name: Yes, then Cancel, saves nothing.
+                ImportCsv(m, Csv)
+                OnModal(Sub(f)
+                            Reply(DialogResult.Cancel)
+                            f.DialogResult = DialogResult.Yes
+                        End Sub)
                 m.Close()
                 Assert.True(m.IsDisposed)
             End Sub)
+        Assert.False(IO.File.Exists(IO.Path.Combine(IO.Path.GetPathRoot(Csv), "bracket-cycles.sph")))
         Assert.Equal({"Attention: yield force greater than maximum force. Please correct to continue",
                       "Attention: ultimate displacement less than displacement at maximum force. Please correct to continue",
-                      "Angle bracket module: save?"}, Said)
+                      "Open", "Angle bracket module: save?", "Save Sophi file"}, Said)
     End Sub
 
     <Fact>
@@ -299,6 +305,40 @@ Public Class ModuleWindowTests
                 Reply(DialogResult.No)
                 m.Close()
             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The tool strip's own mouse events, as a real click raises them under Mono: the arrow of a
+    ''' split button opens its list, and so does its button half but for Execute and Abaqus code,
+    ''' whose button halves run the routine and show the code.
+    ''' </summary>
+    <Fact>
+    Public Sub SplitButtonsOpenTheirListsFromTheArrowAndExecuteRunsFromItsButtonHalf()
+        ShowMain()
+        Said.Clear()
+        Gui(Sub()
+                Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
+                Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
+                Dim click = Sub(b As ToolStripSplitButton, x As Integer)
+                                Dim at As New MouseEventArgs(MouseButtons.Left, 1, b.Bounds.X + x, b.Bounds.Y + b.Height \ 2, 0)
+                                For Each name In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+                                    GetType(ToolStrip).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.MainToolStrip, {at})
+                                Next
+                            End Sub
+                For Each b In {m.UndoSplitButton, m.ColorSplitButton, m.ExportSplitButton, m.ToolSplitButton, m.ColorPickerSplitButton}
+                    click(b, b.Width - 3)
+                    Assert.True(b.DropDown.Visible, b.Text)
+                    b.HideDropDown()
+                    If b Is m.ToolSplitButton Then Reply()
+                    click(b, 3)
+                    Assert.Equal(b IsNot m.ColorSplitButton And b IsNot m.ToolSplitButton, b.DropDown.Visible)
+                    b.HideDropDown()
+                Next
+                Assert.Equal(161, m.Pane.CurveList.Last().Points.Count)
+                Reply(DialogResult.No)
+                m.Close()
+            End Sub)
+        Assert.Equal({"Props code - Angle bracket module", "Angle bracket module: save?"}, Said)
     End Sub
 
     <Fact>

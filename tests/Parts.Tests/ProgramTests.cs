@@ -80,7 +80,8 @@ public class ProgramTests
         Assert.True(sw.Elapsed.TotalSeconds < 3);
         System.Threading.Thread.Sleep(3000);
         Assert.False(File.Exists(marker));                                 // the child was really killed
-        Assert.Contains("Execution successfully terminated in 0s", Run("lae.exe", d, "10", "true"));
+        // the README's way: a bare program name, from the install folder
+        Assert.Contains("Execution successfully terminated in ", Run("lae.exe", App, "10", "CurveSQM.exe"));
         Directory.Delete(d, true);
     }
 
