@@ -1,5 +1,6 @@
 using System;
 using System.Diagnostics;
+using System.Text.RegularExpressions;
 using Microsoft.VisualBasic;
 using Microsoft.VisualBasic.CompilerServices;
 
@@ -37,7 +38,8 @@ namespace lae
             myProcessInfo.FileName = My.MyProject.Application.CommandLineArgs[1];
 
             for (int i = 2, loopTo = My.MyProject.Application.CommandLineArgs.Count - 1; i <= loopTo; i++)
-                myProcessInfo.Arguments += " " + My.MyProject.Application.CommandLineArgs[i];
+                // Each argument quoted (quotes escaped, backslashes before them or the end doubled): one with spaces stays whole.
+                myProcessInfo.Arguments += " \"" + Regex.Replace(Regex.Replace(My.MyProject.Application.CommandLineArgs[i], @"(\\*)""", @"$1$1\"""), @"(\\+)$", "$1$1") + "\"";
 
             myProcess.StartInfo = myProcessInfo;
 

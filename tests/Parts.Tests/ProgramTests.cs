@@ -82,6 +82,11 @@ public class ProgramTests
         Assert.False(File.Exists(marker));                                 // the child was really killed
         // the README's way: a bare program name, from the install folder
         Assert.Contains("Execution successfully terminated in ", Run("lae.exe", App, "10", "CurveSQM.exe"));
+        // an argument with a space reaches the child whole: "my curve.csv" gives "my curve.sqm"
+        File.WriteAllText(Path.Combine(d, "ref curve.csv"), "0;1\n1;2\n");
+        File.WriteAllText(Path.Combine(d, "my curve.csv"), "0;1\n1;1\n");
+        Run("lae.exe", d, "10", Path.Combine(App, "CurveSQM.exe"), "\"ref curve.csv\"", "\"my curve.csv\"");
+        Assert.Equal("NSQM: 0.5", File.ReadAllLines(Path.Combine(d, "my curve.sqm"))[0]);
         Directory.Delete(d, true);
     }
 
