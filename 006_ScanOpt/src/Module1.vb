@@ -144,9 +144,10 @@ Module Module1
             Dim minval As Double = Deps(ne).min
             Dim maxval As Double = Deps(ne).max
             Dim vstep As Double = Deps(ne).stp
-            ' Count includes both ends and CInt rounds. For example, min 0, max 1, step 0.25 gives
-            ' 5. A zero step makes the quotient infinite and CInt throws, outside any Try.
-            Dim numcases As Integer = CInt(Math.Abs(maxval - minval) / vstep + 1)
+            ' Count includes both ends and, as the independent scan below, stops at max. For example,
+            ' min 0, max 1, step 0.25 gives 5, step 0.4 gives 3. A zero step makes the quotient
+            ' infinite and CDec throws, outside any Try.
+            Dim numcases As Integer = CInt(Math.Truncate(CDec(Math.Abs(maxval - minval) / vstep))) + 1
             Console.WriteLine(Deps(ne).name & " " & CStr(numcases))
             Deps(ne).casi = numcases
             If Deps(ne).type = "dependent" Then
@@ -346,6 +347,7 @@ Module Module1
         ' Blocks with no timeout until the solver exits, so the output file is read only after it
         ' is complete.
         myProcess.WaitForExit()
+        myProcess.Close()
 
         Dim sr As StreamReader = New StreamReader(outfile, True)
         Dim misure As New List(Of punto)

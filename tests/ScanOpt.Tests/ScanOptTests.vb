@@ -54,9 +54,10 @@ Public Class ScanOptTests
         Return dir
     End Function
 
-    ' Kel alone, then Fy, K1pl and Fmax together
+    ' Kel alone, then Fy, K1pl and Fmax together (three dependent ones, listed after an independent one;
+    ' Fy's step stops at 64 below its max 65)
     Const Scan As String = "Kel" & Tb & "30" & Tb & "independent" & Tb & "20" & Tb & "30" & Tb & "10" & vbLf &
-        "Fy" & Tb & "62" & Tb & "dependent" & Tb & "60" & Tb & "64" & Tb & "2" & vbLf &
+        "Fy" & Tb & "62" & Tb & "dependent" & Tb & "60" & Tb & "65" & Tb & "2" & vbLf &
         "K1pl" & Tb & "3.3" & Tb & "dependent" & Tb & "3.3" & Tb & "4.3" & Tb & "1" & vbLf &
         "Fmax" & Tb & "125.25" & Tb & "dependent" & Tb & "125.25" & Tb & "135.25" & Tb & "10" & vbLf &
         "K2pl" & Tb & "-1" & Tb & "exclude" & Tb & Tb & Tb & vbLf
@@ -75,13 +76,12 @@ Public Class ScanOptTests
         ' the independent one first, the others at their original values
         Assert.Equal({20, 30}, r.Take(2).Select(Function(x) x(0)))
         Assert.All(r.Take(2), Sub(x) Assert.Equal({62, 3.3, 125.25, -1, 0}, x.Skip(1).Take(5)))
-        ' then every combination of the dependent ones, each within its range
+        ' then each combination of the dependent ones exactly once: Fy over its 3 cases for each of the
+        ' 2 x 2 of K1pl and Fmax, K1pl over its 2 for each of the 3 x 2 of the others, and so on
         Dim dep = r.Skip(2).ToArray()
         Assert.All(dep, Sub(x) Assert.Equal({30, -1, 1}, {x(0), x(4), x(5)}))
-        Assert.All(dep, Sub(x) Assert.Contains(x(1), {60, 62, 64}))
-        Assert.All(dep, Sub(x) Assert.Contains(x(2), {3.3, 4.3}))
-        Assert.All(dep, Sub(x) Assert.Contains(x(3), {125.25, 135.25}))
-        Assert.Equal(12, dep.Select(Function(x) x(1) & "/" & x(2) & "/" & x(3)).Distinct().Count())
+        Dim all = From f In {60, 62, 64} From k In {3.3, 4.3} From m In {125.25, 135.25} Select f & "/" & k & "/" & m
+        Assert.Equal(all.OrderBy(Function(s) s), dep.Select(Function(x) x(1) & "/" & x(2) & "/" & x(3)).OrderBy(Function(s) s))
         ' zero error where the values give the reference curve (Fmax is not reached there)
         For Each x In r
             Dim orig As Boolean = x(0) = 30 AndAlso x(1) = 62 AndAlso x(2) = 3.3
