@@ -18,7 +18,7 @@ namespace CalcolaEN
             try
             {
                 // SI HAY ARGUMENTOS Y EXISTEN
-                if (My.MyProject.Application.CommandLineArgs.Count > 0)
+                if (My.MyProject.Application.CommandLineArgs.Count > 1)
                 {
                     StreamReader buffer;
                     double energiaTotal = 0;
@@ -31,17 +31,19 @@ namespace CalcolaEN
                     archGuardado = My.MyProject.Application.CommandLineArgs[1];
                     // SOLO ME QUEDA LEER EL ARCHIVO, EL CUAL SUPONGO SE ENCUENTRA EN EL MISMO DIRECTORIO.
                     // LEEMOS EL ARCHIVO EN EL AUXILIO DEL BUFFER Y LO VAMOS PONIENDO EN DOS VECTORES
-                    buffer = new StreamReader(My.MyProject.Application.Info.DirectoryPath + "\\" + archLectura, true);
-                    while (buffer.Peek() != -1)
+                    using (buffer = new StreamReader(My.MyProject.Application.Info.DirectoryPath + "\\" + archLectura, true))
                     {
-                        string[] dummy = buffer.ReadLine().Split(";".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);   // Leo la linea entera, separada por ";"
-                        if (dummy.Length > 1)
+                        while (buffer.Peek() != -1)
                         {
-                            dimensAlmacen.Add(Conversions.ToDouble(dummy[0]));
-                            energAlmacen.Add(Conversions.ToDouble(dummy[1]));
+                            string[] dummy = buffer.ReadLine().Split(";".ToCharArray(), StringSplitOptions.RemoveEmptyEntries);   // Leo la linea entera, separada por ";"
+                            if (dummy.Length > 1)
+                            {
+                                dimensAlmacen.Add(Conversions.ToDouble(dummy[0]));
+                                energAlmacen.Add(Conversions.ToDouble(dummy[1]));
+                            }
                         }
+                        buffer.Close();
                     }
-                    buffer.Close();
                     // PASAMOS AL CALCULO DE LA ENERGIA
                     long counter = 1;
                     while (counter <= dimensAlmacen.Count - 1)
