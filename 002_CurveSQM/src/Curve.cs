@@ -52,6 +52,8 @@ namespace CurveSQM
                         y = double.NaN;
                     }
 
+                    // a header or other non-numeric line is left out, not kept as NaN
+                    if (!double.IsNaN(x) && !double.IsNaN(y))
                         Data.Add(new double[2] { x, y });
                 }
                 line = curve.ReadLine();
