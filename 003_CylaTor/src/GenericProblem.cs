@@ -289,7 +289,7 @@ namespace CylaTor
                 while (!writen)
                 {
                     writen = Serializer<double>.WriteFile(ProjPars, ind_tmp);
-                    ind_tmp.Clear();
+                    if (writen) ind_tmp.Clear(); else Thread.Sleep(2000);
                 }
 
                 if (Generazione == GA_Algorithm.numberGenerations && i == GA_Algorithm.offspringPopSize)
@@ -451,7 +451,7 @@ namespace CylaTor
                 // Trovo il valore supposto essere tra le tag nell'output
                 try
                 {
-                    double findvalue = Convert.ToDouble(OutRefs[i].FindValue(lineout));
+                    double findvalue = double.Parse(OutRefs[i].FindValue(lineout));
                     OutValues[OutRefs[i].Label] = findvalue;
                 }
                 catch (Exception err)

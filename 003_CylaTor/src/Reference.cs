@@ -56,7 +56,7 @@ namespace CylaTor
                 offset[0]++;
             } while ((input != null) && (!input.Contains(referenceString)));
 
-            offset[1] = input.IndexOf(referenceString);
+            offset[1] = input == null ? -1 : input.IndexOf(referenceString);
             try
             {
                 followingChar = input[offset[1] + referenceString.Length];

@@ -17,7 +17,12 @@ namespace CylaTor
 				int uID, i;
 				Console.Write("Lettura del modello in corso...");
 				uID = 1;
-				St7APICall.St7OpenFile (uID, fileToProcess, "C:\\TEMP");  
+				err = St7APICall.St7OpenFile (uID, fileToProcess, "C:\\TEMP");  
+				if (err != 0)
+				{
+					Console.WriteLine("impossibile aprire il modello. Codice di errore " + err);
+					return;
+				}
 				int [] ENTITY_COUNT = new int[4];
 				int[] ENTITY_CAPACITY = new int[4];
 				St7APICall.St7GetTotalProperties(uID, ref ENTITY_COUNT[0], ref ENTITY_CAPACITY[0]);

@@ -34,10 +34,14 @@ namespace CylaTor
                     foreach (string cmd in Dict.Keys)
                     {
                         double val=Dict[cmd];
-                        error = GetSetCommand(FileID, cmd, false, ref val);
+                        if (error == 0)
+                            error = GetSetCommand(FileID, cmd, false, ref val);
                     }
-                    error = St7APICall.St7SaveFile(FileID);
-                    error = St7APICall.St7CloseFile(FileID);
+                    if (error == 0)
+                        error = St7APICall.St7SaveFile(FileID);
+                    int closeError = St7APICall.St7CloseFile(FileID);
+                    if (error == 0)
+                        error = closeError;
 
                     if (error == 0)
                     {
@@ -85,6 +89,7 @@ namespace CylaTor
                     string LocalFilePath = @"C:\TEMP\";
                     error = St7APICall.St7OpenFile(FileID, St7ModelFile, LocalFilePath);
                     error = St7APICall.St7RunSolver(FileID, 1, 3, 1);
+                    int solverError = error;
                     if (error != 0)
                     {
                         Console.WriteLine("Impossibile lanciare il solutore. Codice di errore " + error);
@@ -100,7 +105,7 @@ namespace CylaTor
                         ++iter;
                     }
                     else
-                        WriteFlag = false;
+                        WriteFlag = solverError != 0;
                     if (iter >= MaxWriteIter)
                     {
                         Exception e = new Exception("Impossibile lanciare il solutore.");
@@ -140,6 +145,7 @@ namespace CylaTor
                     resComp = 0;
                     string outfile = LocalFilePath + Path.GetFileNameWithoutExtension(GA_Algorithm.script) + ".lsa";
                     error = St7APICall.St7OpenResultFile(FileID, outfile, null, 0, ref resRes, ref resComp);
+                    int readError = error;
                     for (int iOutputVar = 0; iOutputVar < OutRefs.Count; ++iOutputVar)
                     {
                         double val = 0;
@@ -151,11 +157,12 @@ namespace CylaTor
                         else
                         {
                             Console.WriteLine("Impossibile ottenere variabile " + OutRefs[iOutputVar].Label + ". Codice di errore " + error);
+                            readError = error;
                         }
                     }
                     error = St7APICall.St7CloseResultFile(FileID);
                     error = St7APICall.St7CloseFile(FileID);
-                    if (error != 0)
+                    if (error != 0 || readError != 0)
                     {
                         WriteFlag = true;
                         error = St7APICall.St7Init();
