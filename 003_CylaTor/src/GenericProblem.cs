@@ -292,7 +292,7 @@ namespace CylaTor
                     if (writen) ind_tmp.Clear(); else Thread.Sleep(2000);
                 }
 
-                if (Generazione == GA_Algorithm.numberGenerations && i == GA_Algorithm.offspringPopSize)
+                if (Generazione == GA_Algorithm.numberGenerations && i == GA_Algorithm.offspringPopSize - 1)
                     Console.WriteLine("Tempo effettivo di analisi: " + Catalog[Catalog.Count - 1].ProcessingTime.ToString());
             }//Fine del ciclo su individui
 
@@ -402,6 +402,7 @@ namespace CylaTor
                 p.StartInfo.CreateNoWindow = true;
                 p.Start();
                 p.WaitForExit();
+                p.Dispose();
             }
             catch (Exception err)
             {
@@ -478,11 +479,15 @@ namespace CylaTor
             /* Open file for write */
             stream = new FileStream(fileName, FileMode.Create, FileAccess.Write, FileShare.None);
 
-            formatter.Serialize(stream, val);
-
-
-            /* Close the file */
-            if (null != stream) stream.Close();
+            try
+            {
+                formatter.Serialize(stream, val);
+            }
+            finally
+            {
+                /* Close the file */
+                if (null != stream) stream.Close();
+            }
         }
 
         public static GenericProblem Load(string fileName)
@@ -495,11 +500,15 @@ namespace CylaTor
             stream = new FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.None);
             stream.Position = 0;
 
-            returnValue = (GenericProblem)formatter.Deserialize(stream);
-
-
-            /* Close the file */
-            if (null != stream) stream.Close();
+            try
+            {
+                returnValue = (GenericProblem)formatter.Deserialize(stream);
+            }
+            finally
+            {
+                /* Close the file */
+                if (null != stream) stream.Close();
+            }
 
             return returnValue;
         }

@@ -265,6 +265,7 @@ namespace CylaTor
             plot.StartInfo.CreateNoWindow = true;
             plot.Start();
             plot.WaitForExit();
+            plot.Dispose();
         }
     }
 }

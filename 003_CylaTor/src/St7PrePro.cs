@@ -69,6 +69,8 @@ namespace CylaTor
 				Console.WriteLine("completata!");
 				
 			}
+			else
+				Console.WriteLine("Impossibile inizializzare le librerie Straus7.");
 		}
 		private static string WriteBeamProps(int fileindex, int Index, int BeamType, int SectionType, int MirrorType, double [] SectionData, double [] Material)
 		{
