@@ -49,7 +49,7 @@ namespace Utilities
                 {
                     for (int i = 0; i < vals.Length; i++)
                     {
-                        value[i] = Convert.ToDouble(vals[i]);
+                        value[i] = Convert.ToDouble(vals[i], System.Globalization.CultureInfo.InvariantCulture);
                     }
                 }
                 catch (Exception)

@@ -55,16 +55,26 @@ public class UtilitiesTests
     [InlineData("If(x>2;1;2)+If(y-2*x+1;10;20)", 21)]
     [InlineData("Max(x^2;y)+If(1;y^2;0)", 34)]               // a power before ';'
     [InlineData("2*PI", 6.28319)]
+    [InlineData("2^-1+x^-(1-2)", 3.5)]                      // signed exponents
     public void Evaluate_FunctionsPowersAndIf(string formula, double expected)
     {
         var vars = new Dictionary<string, double> { ["x"] = 3, ["y"] = 5 };
         Assert.Equal(expected, new Parser().Evaluate(vars, formula), 5);
     }
 
+    [Fact]
+    public void Evaluate_CommaDecimalCulture_SameResult()
+    {
+        var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+        System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("it-IT");
+        try { Assert.Equal(2.5, new Parser().Evaluate(new Dictionary<string, double>(), "2^0.5*2^0.5+Abs(0-0.5)"), 5); }
+        finally { System.Threading.Thread.CurrentThread.CurrentCulture = culture; }
+    }
+
     class Ind { public int Id; public double Fit; }
 
     [Fact]
-    public void KeyedCollection_AddRemoveSortFilter()
+    public void KeyedCollection_AddRemoveReplaceSortFilter()
     {
         var c = new SolnoLorCollections<int, Ind>(i => i.Id);
         foreach (var p in new[] { 3.0, 1.0, 2.0, 5.0 }) c.Add(new Ind { Id = (int)p * 10, Fit = p });
@@ -80,5 +90,11 @@ public class UtilitiesTests
         Assert.Equal(1, c.RemoveIf(i => i.Fit > 4));
         Assert.Equal(new[] { 10, 20 }, c.Select(i => i.Id).OrderBy(i => i));
         Assert.Equal(2, c[20].Fit);
+        c.Replace(0, new Ind { Id = 70, Fit = 7 });                  // the key index follows the new item
+        Assert.Equal(7, c[70].Fit);
+        Assert.False(c.ContainsKey(10));
+        var l = new SolnoLorList<int>(0);
+        l.Add(4);
+        Assert.Equal(4, l[0]);
     }
 }

@@ -58,12 +58,13 @@ namespace Utilities.MathParser
                 string exponent = m.Groups["exp"].Value;
 
                 baseExp = MatchBrackets(baseExp, true);
-                exponent = MatchBrackets(exponent, false);
+                string sign = exponent.StartsWith("-") ? "-" : ""; //a signed exponent keeps its sign
+                exponent = sign + MatchBrackets(exponent.Substring(sign.Length), false);
 
                 double baseExpV = Calc.Evaluate(Variables, baseExp);
                 double exponentV = Calc.Evaluate(Variables, exponent);
                 string repBy = baseExp + BaseSignToMatch + exponent;
-                Expression = Expression.Replace(repBy, Math.Pow(baseExpV, exponentV).ToString());
+                Expression = Expression.Replace(repBy, Math.Pow(baseExpV, exponentV).ToString(System.Globalization.CultureInfo.InvariantCulture));
             }
 
             //Bracket Match (equation with more than one bracket will have problems):
@@ -109,6 +110,7 @@ namespace Utilities.MathParser
                             catch (Exception) //contain an error with the
                             {                 //math operation because
                                 // it contain a semicolon
+                                if (i + 1 == str_args.Length) throw; //no semicolon left: a real error
                                 i++; //jump at the next element
                                 str += ';' + str_args[i]; //join that to the last string
                                 continue;
@@ -159,7 +161,7 @@ namespace Utilities.MathParser
                             argV = Args[2];
                         break;
                 }
-                Expression = Expression.Replace(m.Groups["func"].Value + arg, argV.ToString());
+                Expression = Expression.Replace(m.Groups["func"].Value + arg, argV.ToString(System.Globalization.CultureInfo.InvariantCulture));
             }
 
             DataColumn _column = new DataColumn();

@@ -159,6 +159,7 @@ namespace Utilities.SolnoLorCollections
         public void Replace(int index, myObject newItem)
         {
             _collection.Replace(index,newItem);            
+            RebuildKeyIndex();
         }
 
         //RemoveIf(method(x, y, ...)

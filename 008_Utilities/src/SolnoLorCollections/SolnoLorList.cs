@@ -28,7 +28,7 @@ namespace Utilities.SolnoLorCollections
         }
         public int Add(T item)
         {
-            if (_nxtPos == _t.Length) Array.Resize(ref _t, _t.Length * 2);
+            if (_nxtPos == _t.Length) Array.Resize(ref _t, Math.Max(_t.Length * 2, 1));
             _t[_nxtPos++] = item;
             return _nxtPos - 1;
         }
@@ -67,7 +67,7 @@ namespace Utilities.SolnoLorCollections
             }
             if(_nxtPos > _t.Length)
                 Array.Resize(ref _t, _nxtPos + 1);
-            if (_nxtPos == _t.Length) Array.Resize(ref _t, _t.Length * 2);
+            if (_nxtPos == _t.Length) Array.Resize(ref _t, Math.Max(_t.Length * 2, 1));
             int ndx = _nxtPos;
             do
             {
