@@ -86,10 +86,12 @@ namespace History_Plot
 				thechart2.ftYdivs   = 5;
 				thechart2.FileName = Path.Combine(Directory.GetParent(inputFile).FullName, Path.GetFileNameWithoutExtension(inputFile)+"_feasable.jpg");
 				ReadFromFile(TempFile, thechart2, false, feasable_ratio);
+				File.Delete(TempFile);
 				thechart2.Draw(typeOfObjective);			
 			}   //#####
 			catch(Exception err)
 			{
+				Console.WriteLine(err.Message);
 			}
 		}
 		
@@ -137,7 +139,7 @@ namespace History_Plot
 						float y=(float)k;
 						float z=(float)l;
 						
-						if(take_all || Math.Max(Math.Abs(l), Math.Abs(k))<=feasable_ratio*Math.Min(Math.Abs(l), Math.Abs(k)))
+						if(!float.IsInfinity(y) && (take_all || Math.Max(Math.Abs(l), Math.Abs(k))<=feasable_ratio*Math.Min(Math.Abs(l), Math.Abs(k))))	// a failed individual (objective double.MaxValue) has no point
 						{
 							max_x=(float)Math.Max(x,max_x);
 							max_y=(float)Math.Max(y,max_y);
@@ -148,7 +150,7 @@ namespace History_Plot
 					}
 					catch (Exception err)
 					{
-						if(first)
+						if(first && columns.Length>=4)
 						{
 							string title_x=columns[0];
 							string title_y=columns[columns.Length-4];
@@ -162,6 +164,8 @@ namespace History_Plot
 				}
 				
 				FileReader.Close();
+				if(chart.ArrayListchartValues.Count==0) return; // nothing to plot: the default scale stays
+				if(max_y==min_y) min_y-=Math.Max(Math.Abs(min_y),1); // all values equal: a span down from them
 				
 				chart.ftScaleX=max_x;
 				chart.ftScaleY=max_y-min_y;
@@ -175,13 +179,14 @@ namespace History_Plot
 				chart.ftYorigin-=(float)modle;
 				chart.ftScaleY=max_y-chart.ftYorigin;
 				
-				int steps=Convert.ToInt32(Math.Ceiling(Math.Abs(max_y)/Math.Pow(10,exp-1)));
+				int steps=Convert.ToInt32(Math.Ceiling(Math.Abs(chart.ftScaleY)/Math.Pow(10,exp-1)));
 				
 				double rr=-Math.Abs(chart.ftScaleY)%(Math.Pow(10,exp)) + Math.Pow(10,exp-1)*steps;
 				chart.ftScaleY+=(float)rr;
 			}
 			catch(Exception err)
 			{
+				throw;
 			}
 		}
 	}//HistoryPlot
@@ -247,14 +252,14 @@ namespace History_Plot
 			Brush BrushBlack=new SolidBrush(Color.Black);
 			Font myFont = new Font("arial", intTextOffset2);
 
-			Graphicsg.FillRectangle(new SolidBrush(Color.WhiteSmoke),0,0,intWidth,intHeight);  
+			using(Brush BrushBack=new SolidBrush(Color.WhiteSmoke)) Graphicsg.FillRectangle(BrushBack,0,0,intWidth,intHeight);  
 
 			int intNewWidth=intWidth-2*intdeltay;
 			int intNewHeight=intHeight-(intdeltay+BORDERBS);
 
 			Graphicsg.DrawRectangle(PenBlack,intdeltay,intdeltay,intNewWidth,intNewHeight);
 
-			Graphicsg.DrawString(strTitle, new Font("arial", intTextOffset), BrushBlack, (intWidth-strTitle.Length*intTextOffset)/2, (int)(intTextOffset*1.5)); 	
+			using(Font TitleFont=new Font("arial", intTextOffset)) Graphicsg.DrawString(strTitle, TitleFont, BrushBlack, (intWidth-strTitle.Length*intTextOffset)/2, (int)(intTextOffset*1.5)); 	
 
 			int i;
 
@@ -331,11 +336,12 @@ namespace History_Plot
 			}
 			
 			Bitmapb.Save(FileName, ImageFormat.Jpeg);
+			PenBlue.Dispose(); PenBlack.Dispose(); BrushBlack.Dispose(); myFont.Dispose();
 		}//Draw
 
 		//***							PRIVATE				***
 
-		LineChart()
+		~LineChart()
 		{
 			Graphicsg.Dispose();
 			Bitmapb.Dispose();

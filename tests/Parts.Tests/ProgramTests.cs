@@ -97,4 +97,32 @@ public class ProgramTests
         Assert.NotEqual(jpg[0], jpg[1]);                                  // row 3 (4 vs 8) is not feasable at 1.5
         Directory.Delete(d, true);
     }
+
+    // --- History_Plot: the Y scale fits the values ---
+    static int[] BlueRows(string jpg)   // first and last row of the chart holding the curve's blue
+    {
+        int top = -1, bottom = -1;
+        using (var b = new System.Drawing.Bitmap(jpg))
+            for (int y = 0; y < b.Height; y++)
+                for (int x = 0; x < b.Width; x += 2)
+                {
+                    var c = b.GetPixel(x, y);
+                    if (c.B > 150 && c.R < 110 && c.G < 110) { if (top < 0) top = y; bottom = y; }
+                }
+        return new[] { top, bottom };
+    }
+
+    [Fact]
+    public void HistoryPlot_YScaleFitsValues_AlsoAllEqual()
+    {
+        string d = TempDir(), h = Path.Combine(d, "Optimization.txt");
+        File.WriteAllText(h, "ID,label,alpha,beta,objective,fitness,x,y\n" +
+            "1,ind,0.1,0.2,120,120,0,0\n2,ind,0.3,0.4,150,300,0,0\n3,ind,0.5,0.6,120,120,0,0\n");
+        Run(Path.Combine("binopt", "History_Plot.exe"), d, h, "1.5", "Minimize");
+        // the plot spans rows 150 (top) to 1240 (bottom); 120..150 reaches above 40% of it
+        Assert.True(BlueRows(Path.Combine(d, "Optimization_complete.jpg"))[0] < 1240 - 0.4 * 1090);
+        var feasable = BlueRows(Path.Combine(d, "Optimization_feasable.jpg"));   // rows 1 and 3: both 120
+        Assert.True(feasable[0] > 150 && feasable[1] < 1240);
+        Directory.Delete(d, true);
+    }
 }
