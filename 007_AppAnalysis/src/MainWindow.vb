@@ -57,7 +57,7 @@ Public Class MainWindow
             ' the clicked file quoted as "%l", which arrives as CommandLineArgs(0) in Form1_Open.
             ' The keys are rewritten on every start made with administrator rights.
             My.Computer.Registry.ClassesRoot.CreateSubKey("." & Ext).SetValue("", Ext, Microsoft.Win32.RegistryValueKind.String)
-            My.Computer.Registry.ClassesRoot.CreateSubKey(Ext & "\shell\open\command").SetValue("", Application.ExecutablePath & " ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
+            My.Computer.Registry.ClassesRoot.CreateSubKey(Ext & "\shell\open\command").SetValue("", """" & Application.ExecutablePath & """ ""%l"" ", Microsoft.Win32.RegistryValueKind.String)
         End If
     End Sub
 
@@ -124,10 +124,11 @@ Public Class MainWindow
             ' "type,filename" entry per line. With no argument, inputLines is empty and nothing
             ' runs.
             For lineNo As Integer = 0 To inputLines.Count - 1
-                ' A line with no comma has no s(1) and raises an exception. The file name is used
+                ' A line with no comma, such as a blank one, is skipped. The file name is used
                 ' exactly as written after the first comma, spaces included, and anything after a
                 ' second comma is dropped.
                 Dim s As String() = inputLines.Item(lineNo).Split(",".ToCharArray)
+                If s.Length < 2 Then Continue For
                 ' A missing file shows a message and the loop moves on to the next entry. Entries
                 ' whose type is not ang, hd or screw are skipped without a message.
                 If System.IO.File.Exists(d + "\" + s(1)) = False Then
@@ -156,9 +157,10 @@ Public Class MainWindow
     End Sub
     ''' <summary>
     ''' CurveName and the plot limits are set before ShowChildWindow, which uses CurveName for its
-    ''' duplicate check. The window reference is replaced on every call.
+    ''' duplicate check. The window reference is replaced unless that window is still open.
     ''' </summary>
     Private Sub AngleBracketMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AngleBracketMenuItem.Click
+        If AngleBracketWindow IsNot Nothing AndAlso AngleBracketWindow.Visible Then Exit Sub
         Me.CurveName = "Angle bracket"
 
         AngleBracketWindow = New AnalysisForm
@@ -194,6 +196,7 @@ Public Class MainWindow
         Me.OpenScrewWindow()
     End Sub
     Private Sub HoldDownMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HoldDownMenuItem.Click
+        If HoldDownWindow IsNot Nothing AndAlso HoldDownWindow.Visible Then Exit Sub
         Me.CurveName = "Hold-down"
 
         HoldDownWindow = New AnalysisForm
@@ -213,6 +216,7 @@ Public Class MainWindow
         My.Forms.AboutForm.ShowDialog()
     End Sub
     Private Sub DiagonalSpringMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DiagonalSpringMenuItem.Click
+        If DiagonalSpringWindow IsNot Nothing AndAlso DiagonalSpringWindow.Visible Then Exit Sub
         Me.CurveName = "Diagonal"
 
         DiagonalSpringWindow = New AnalysisForm
@@ -339,7 +343,8 @@ Public Class MainWindow
             Me.OpenVerticalScrewWindow()
 
         Catch ex As Exception
-            MsgBox(ex.InnerException)
+            MsgBox(ex.Message)
+            Exit Sub
         End Try
         ' Titles are set after both windows exist, because both were opened with CurveName
         ' "Screw".
@@ -368,6 +373,7 @@ Public Class MainWindow
         ShowChildWindow(ScrewVerticalWindow, True)
     End Sub
     Public Sub OpenScrewWindow()
+        If Me.ScrewHorizontalWindow IsNot Nothing AndAlso Me.ScrewHorizontalWindow.Visible Then Exit Sub
         Me.CurveName = "Screw"
         Me.ScrewHorizontalWindow = New AnalysisForm
         Me.ScrewHorizontalWindow.MdiParent = Me
@@ -475,6 +481,7 @@ Public Class MainWindow
         My.Forms.OptimizerSettingsForm.ShowDialog()
     End Sub
     Private Sub MasonryShearMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MasonryShearMenuItem.Click
+        If Me.MasonryShearWindow IsNot Nothing AndAlso Me.MasonryShearWindow.Visible Then Exit Sub
         Me.CurveName = "Masonry - shear"
 
         Me.MasonryShearWindow = New AnalysisForm
@@ -486,6 +493,7 @@ Public Class MainWindow
         ShowChildWindow(Me.MasonryShearWindow, False)
     End Sub
     Private Sub MasonryFlexuralMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MasonryFlexuralMenuItem.Click
+        If Me.MasonryFlexuralWindow IsNot Nothing AndAlso Me.MasonryFlexuralWindow.Visible Then Exit Sub
         Me.CurveName = "Masonry - flexural"
 
         Me.MasonryFlexuralWindow = New AnalysisForm

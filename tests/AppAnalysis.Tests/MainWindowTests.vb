@@ -56,6 +56,8 @@ Public Class MainWindowTests
                 main.TileVerticalMenuItem.PerformClick()
                 Assert.NotEqual(main.ScrewHorizontalWindow.Left, main.ScrewVerticalWindow.Left)
                 main.AngHdComboMenuItem.PerformClick()
+                ' Choosing an open window's curve again keeps that window the one Close closes.
+                main.HoldDownMenuItem.PerformClick()
                 main.CloseButton.PerformClick()
                 Application.DoEvents()
                 Assert.Empty(main.MdiChildren)
@@ -177,7 +179,7 @@ Public Class MainWindowTests
         IO.File.WriteAllLines(screwSph, {"Screw", "screw.csv", "no", "2.5", "18.6", "0.3", "25", "-1.2", "4", "0.54", "0.79", "34", "0.3", "0.6", "1", "0", "0.000505", "0", "0.0001", "0.0001", "0.8", "40", "-40", "30", "-30"})
         Dim list As String = IO.Path.Combine(dir, "list.txt")
         IO.File.Copy(IO.Path.Combine(Root, "tests", "AppAnalysis.Tests", "data", "bracket-cycles.csv"), IO.Path.Combine(dir, "bracket-cycles.csv"), True)
-        IO.File.WriteAllLines(list, {"hd,missing.csv", "ang,bracket-cycles.csv"})
+        IO.File.WriteAllLines(list, {"hd,missing.csv", "", "ang,bracket-cycles.csv"})
         Dim restart = Sub(args As String())
                           Gui(Sub()
                                   Dim old As MainWindow = Sophi.Forms.MainWindow
