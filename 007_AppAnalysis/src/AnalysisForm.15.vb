@@ -170,7 +170,7 @@ Partial Public Class AnalysisForm
                     End If
 
                     I006 = Me.FindCrossingIndex(0, d5, I006, 1, -1)
-                    If CurveTable.Rows(I006)(0) < d25 Then
+                    If CurveTable.Rows(I006)(0) < d5 Then
                         fd5 = CurveTable.Rows(I006)(1) + (d5 - CurveTable.Rows(I006)(0)) * (CurveTable.Rows(I006 - 1)(1) - CurveTable.Rows(I006)(1)) / (CurveTable.Rows(I006 - 1)(0) - CurveTable.Rows(I006)(0))
                     Else
                         fd5 = CurveTable.Rows(I006)(1)
@@ -314,7 +314,7 @@ Partial Public Class AnalysisForm
                         End If
                         I006 = Me.FindCrossingIndex(0, fd, I002, 1, 1)
 
-                        If CurveTable.Rows(I006)(0) > -fd Then
+                        If CurveTable.Rows(I006)(0) > fd Then
                             fd05 = CurveTable.Rows(I006)(1) - (CurveTable.Rows(I006)(0) - fd) * (CurveTable.Rows(I006)(1) - CurveTable.Rows(I006 - 1)(1)) / (CurveTable.Rows(I006)(0) - CurveTable.Rows(I006 - 1)(0))
                         Else
                             fd05 = CurveTable.Rows(I006)(1)

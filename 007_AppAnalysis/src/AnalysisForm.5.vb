@@ -218,7 +218,7 @@ Partial Public Class AnalysisForm
         Dim pointB As PointF = New PointF(pointE.X, IntersectLines(PointUni, ParameterTable.Rows(5)(1) * ParameterTable.Rows(0)(1), PointUnifarf2, 0).Y)
         Dim Pointc As PointF = New PointF(IntersectLines(PointUni, ParameterTable.Rows(0)(1) * ParameterTable.Rows(17)(1), Pointfakeload, 0).X, IntersectLines(PointUni, ParameterTable.Rows(0)(1), Pointfakeload, 0).Y)
 
-        Dim PointDC As PointF = New Point(0, CInt(CSng(ParameterTable.Rows(13)(1) * ParameterTable.Rows(1)(1))))
+        Dim PointDC As PointF = New PointF(0, ParameterTable.Rows(13)(1) * ParameterTable.Rows(1)(1))
         Dim PointDMneg As New PointF(0, -ParameterTable.Rows(12)(1) * ParameterTable.Rows(1)(1))
 
         ' The backbone runs from the row 10/11 point through the origin, yield and Fmax to the
