@@ -48,9 +48,8 @@ Partial Public Class AnalysisForm
 
     'Data importing method
     Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewMenuItem.Click
-        Me.ExportAsDialog.ShowDialog()
-        ' An empty file name means no file was chosen.
-        If Me.ExportAsDialog.FileName <> "" Then
+        ' Cancel exports nothing, though the name of an earlier export is still in the dialog.
+        If Me.ExportAsDialog.ShowDialog() = DialogResult.OK Then
             ' IsImporting marks the OnExecuteEClick run as an import and is cleared after it
             ' returns.
             IsImporting = True
@@ -103,7 +102,7 @@ Partial Public Class AnalysisForm
         My.Forms.LoadParametersForm.ShowDialog()
         Try
             ' Only emptiness is checked. If there are fewer values than the indices read, the
-            ' error is swallowed below, and rows already assigned keep their new values.
+            ' error is shown below, and rows already assigned keep their new values.
             If My.Forms.LoadParametersForm.Values.Count > 0 Then
                 If (ConnectionType = "Angle bracket") Or (ConnectionType = "Diagonal") Then
 
@@ -176,6 +175,7 @@ Partial Public Class AnalysisForm
                 End If
             End If
         Catch ex As Exception
+            MsgBox("Attention: the file holds fewer values than the " & ConnectionType & " parameters; only the first ones were loaded")
         End Try
     End Sub
 
@@ -318,7 +318,7 @@ Partial Public Class AnalysisForm
         If ConnectionType = "Diagonal" Then
             MsgBox("Remember to define W.panel and H.panel in parameters list!")
         End If
-        If Me.GridCheckBox.Checked Then
+        If Me.GridCheckBox.Checked And ExportPath = "abaqus" Then
             My.Forms.InpExportForm.InpBaseName = "pivot"
         Else
             My.Forms.InpExportForm.InpBaseName = "abtemp"

@@ -262,9 +262,8 @@ Partial Public Class AnalysisForm
 
             If (My.Forms.OptimizationForm.Terminated = True) Or ProcessA.HasExited = True Then
                 Try
-                    ' Kill throws on a process that has already exited; the empty Catch absorbs it
-                    ' so the timer and report are still shut down.
-                    ProcessA.Kill()
+                    ' Only a process still running is killed; the handle is released either way.
+                    If Not ProcessA.HasExited Then ProcessA.Kill()
                     ProcessA.Close()
                 Catch ex As Exception
 
@@ -280,9 +279,9 @@ Partial Public Class AnalysisForm
 
         End While
 
-        ' The loop's only exit sets Enabled to False, so this block always runs once the loop
-        ' ends.
-        If RefreshTimer.Enabled = False Then
+        ' The loop's only exit sets Enabled to False, so this block runs once the loop ends,
+        ' unless the run was stopped or ended before the optimizer wrote any result.
+        If RefreshTimer.Enabled = False And File.Exists(My.Application.Info.DirectoryPath & "\Optimization\Optimization.txt") Then
             'leggo i risultati
             Dim res() = File.ReadAllLines(My.Application.Info.DirectoryPath & "\Optimization\Optimization.txt")
             Dim dtout As New DataTable

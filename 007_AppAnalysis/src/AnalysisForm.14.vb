@@ -166,17 +166,18 @@ Partial Public Class AnalysisForm
                 resultTable.Columns.Add("Scarto", GetType(Double))
 
                 Try
-                    Dim reader As New System.IO.StreamReader(resultFile, True)
-                    Do While reader.Peek <> -1
-                        ' Each line must split on ";" into paramCount + 2 fields, which the table
-                        ' converts to Double or Integer. A line that fails conversion throws and
-                        ' is caught below.
-                        resultTable.Rows.Add(reader.ReadLine.Split(";".ToCharArray))
-                    Loop
-                    reader.Close()
+                    Using reader As New System.IO.StreamReader(resultFile, True)
+                        Do While reader.Peek <> -1
+                            ' Each line must split on ";" into paramCount + 2 fields, which the table
+                            ' converts to Double or Integer. A line that fails conversion throws and
+                            ' is caught below.
+                            resultTable.Rows.Add(reader.ReadLine.Split(";".ToCharArray))
+                        Loop
+                    End Using
                 Catch ex As Exception
                     ' On a read or conversion failure nothing is applied and RunAnalysis is not
                     ' called.
+                    MsgBox("Cannot read the scan results in " & resultFile & ": " & ex.Message)
                     Exit Sub
                 End Try
 
@@ -233,6 +234,10 @@ Partial Public Class AnalysisForm
                             ParameterTable.Rows(17)(1) = sortedView(0)(17)
                             ParameterTable.Rows(18)(1) = sortedView(0)(18)
                             ParameterTable.Rows(19)(1) = sortedView(0)(19)
+                            If ConnectionType = "Diagonal" Then
+                                ParameterTable.Rows(20)(1) = sortedView(0)(20)
+                                ParameterTable.Rows(21)(1) = sortedView(0)(21)
+                            End If
                         ElseIf ConnectionType = "Hold-down" Then
                             ParameterTable.Rows(9)(1) = sortedView(0)(9)
                             ParameterTable.Rows(10)(1) = sortedView(0)(10)
@@ -254,6 +259,9 @@ Partial Public Class AnalysisForm
                             ' Screw's 16th value goes to row 17, so rows 15 and 16 keep their
                             ' earlier values.
                             ParameterTable.Rows(17)(1) = sortedView(0)(15)
+                        ElseIf ConnectionType = "Masonry - flexural" Then
+                            ' "free" (row 9) is left out of the scan, so the 10th value is K2pl's.
+                            ParameterTable.Rows(10)(1) = sortedView(0)(9)
                         End If
                     End If
                 End If

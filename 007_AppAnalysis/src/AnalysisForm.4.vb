@@ -189,7 +189,8 @@ Partial Public Class AnalysisForm
         Next
 
         'unzip and extract preprocessing file (if zipped) in the system temp folder
-        If Path.GetFileName(nameAddress).Length > 8 AndAlso nameAddress.Substring(nameAddress.Length - 8, 8) = ".sph.zip" Then
+        Dim zipped As Boolean = Path.GetFileName(nameAddress).Length > 8 AndAlso nameAddress.Substring(nameAddress.Length - 8, 8) = ".sph.zip"
+        If zipped Then
             Using zip As ZipFile = ZipFile.Read(ImportDialog.FileName)
                 Dim basePath As String = Path.GetFullPath(tmpPath)
                 ' The trailing separator keeps the prefix test from also matching a sibling folder
@@ -248,7 +249,8 @@ Partial Public Class AnalysisForm
         Me.StepCountBox.Value = myStream.ReadLine
         myStream.Close()
 
-        If Path.GetFileName(nameAddress).Length > 8 AndAlso nameAddress.Substring(nameAddress.Length - 8, 8) = ".sph.zip" Then
+        ' nameAddress is now the extracted .sph: it and its .inp are removed from the temp folder.
+        If zipped Then
             Try
                 File.Delete(nameAddress)
                 File.Delete(nameAddress & ".inp")
@@ -280,12 +282,14 @@ Partial Public Class AnalysisForm
             ProjectSaveDialog.FileName = Path.GetFileNameWithoutExtension(SecondImportDialog.FileName)
         End If
         If ProjectSaveDialog.ShowDialog() = DialogResult.OK Then
+            Dim graphImage As System.Drawing.Image = Pane.GetImage()
             ' Filter 1 saves JPEG and 2 saves BMP. Any other index saves nothing.
             If ProjectSaveDialog.FilterIndex = 1 Then
-                Pane.GetImage().Save(ProjectSaveDialog.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
+                graphImage.Save(ProjectSaveDialog.FileName, System.Drawing.Imaging.ImageFormat.Jpeg)
             ElseIf ProjectSaveDialog.FilterIndex = 2 Then
-                Pane.GetImage().Save(ProjectSaveDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+                graphImage.Save(ProjectSaveDialog.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
             End If
+            graphImage.Dispose()
         End If
     End Sub
 

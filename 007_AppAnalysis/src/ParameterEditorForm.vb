@@ -86,19 +86,20 @@ Public Class ParameterEditorForm
     End Sub
 
     Public Sub ReadSettings(ByVal filename As String)
-        Dim sr2 As New StreamReader(filename)
-        Dim s As String()
-        controldata.Rows.Clear()
-        Do While sr2.Peek <> -1
-            s = sr2.ReadLine.Split(vbTab.ToCharArray)
-            ' Lines with fewer than six tab-separated fields get 0 for Min, Max and Step.
-            If s.Length > 5 Then
-                controldata.Rows.Add(s(0), s(1), s(2), s(3), s(4), s(5))
-            Else
-                controldata.Rows.Add(s(0), s(1), s(2), 0, 0, 0)
-            End If
-        Loop
-        sr2.Close()
+        Using sr2 As New StreamReader(filename)
+            Dim s As String()
+            controldata.Rows.Clear()
+            Do While sr2.Peek <> -1
+                s = sr2.ReadLine.Split(vbTab.ToCharArray)
+                ' Lines with three to five tab-separated fields get 0 for Min, Max and Step; shorter
+                ' ones, such as a blank line, hold no parameter and are skipped.
+                If s.Length > 5 Then
+                    controldata.Rows.Add(s(0), s(1), s(2), s(3), s(4), s(5))
+                ElseIf s.Length > 2 Then
+                    controldata.Rows.Add(s(0), s(1), s(2), 0, 0, 0)
+                End If
+            Loop
+        End Using
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

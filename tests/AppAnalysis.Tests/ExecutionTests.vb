@@ -174,6 +174,7 @@ Public Class ExecutionTests
                                     Assert.Equal(20, rows.Count)
                                     Assert.Equal({"Kel", CStr(table(0)), "exclude", "", "", ""}, rows(0).Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)))
                                     If byEnergy Then
+                                        File.AppendAllText(saved, vbNewLine) ' a blank last line, as an editor leaves it
                                         Choose(editor.OpenSCO, saved)
                                         editor.Button1.PerformClick()
                                     Else
@@ -210,15 +211,17 @@ Public Class ExecutionTests
                     Next
                     editor.OpenSCO.FileName = ""
                     CloseModule(w)
-                    ' Diagonal (22 values a case) and Masonry - flexural (10: "free" is left out)
-                    For Each m In {Tuple.Create(Sophi.Forms.MainWindow.DiagonalSpringMenuItem, "16", "18", "2", 24),
-                                   Tuple.Create(Sophi.Forms.MainWindow.MasonryFlexuralMenuItem, "1.6", "2", "0.4", 12)}
+                    ' Diagonal (22 values a case) and Masonry - flexural (10: "free" is left out); the
+                    ' last value (H.panel, K2pl) is scanned too
+                    For Each m In {Tuple.Create(Sophi.Forms.MainWindow.DiagonalSpringMenuItem, "16", "18", "2", 24, "4"),
+                                   Tuple.Create(Sophi.Forms.MainWindow.MasonryFlexuralMenuItem, "1.6", "2", "0.4", 12, "-0.5")}
                         Dim d As AnalysisForm = Open(m.Item1, Curve)
                         Said.Clear()
                         OnModal(Sub(f)
                                     Dim rows = CType(f, ParameterEditorForm).controldata.Rows
                                     rows(0).SetValues("Kel", m.Item2, "dependent", m.Item2, m.Item3, m.Item4)
                                     rows(1).SetValues("Fy", "18.6", "dependent", "18.6", "20.6", "2")
+                                    rows(rows.Count - 1).SetValues(rows(rows.Count - 1).Cells(0).Value, "0", "dependent", m.Item6, m.Item6, "1")
                                     Reply(DialogResult.Yes)
                                     CType(f, ParameterEditorForm).okbutt.PerformClick()
                                 End Sub)
@@ -228,7 +231,7 @@ Public Class ExecutionTests
                         Assert.All(cases, Sub(c) Assert.Equal(m.Item5, c.Length))
                         Dim best = cases.OrderBy(Function(c) Double.Parse(c.Last(), CultureInfo.InvariantCulture)).First()
                         Assert.Equal("Best case: " & best.Last() & vbNewLine & "Accept parameters?", Said.Last())
-                        Assert.Equal({CDbl(best(0)), CDbl(best(1))}, {CDbl(d.ParameterTable.Rows(0)(1)), CDbl(d.ParameterTable.Rows(1)(1))})
+                        Assert.Equal({CDbl(best(0)), CDbl(best(1)), CDbl(m.Item6)}, {CDbl(d.ParameterTable.Rows(0)(1)), CDbl(d.ParameterTable.Rows(1)(1)), CDbl(d.ParameterTable.Rows(d.ParameterTable.Rows.Count - 1)(1))})
                         CloseModule(d)
                     Next
                 End Sub)

@@ -79,6 +79,12 @@ Public Class ModuleWindowTests
                     m.RunButton.PerformClick()
                     Choose(m.ProjectSaveDialog, IO.Path.Combine(dir, "plot.bmp"), 2)
                     m.RunButton.PerformClick()
+                    ' After an import the dialog starts with the curve's name: Cancel saves nothing.
+                    ImportCsv(m, Csv)
+                    Reply(DialogResult.Cancel)
+                    m.RunButton.PerformClick()
+                    Assert.False(IO.File.Exists("bracket-cycles") Or IO.File.Exists(IO.Path.ChangeExtension(Csv, Nothing)))
+                    Reply(DialogResult.No)
                     m.Close()
                 End Sub)
             Assert.Equal({&HFF, &HD8}, IO.File.ReadAllBytes(IO.Path.Combine(dir, "plot.jpg")).Take(2).Select(Function(x) CInt(x)))
@@ -402,7 +408,7 @@ Public Class ModuleWindowTests
     <Fact>
     Public Sub PivotModelShowsItsTableCopyTableAndItsAbaqusCode()
         ShowMain()
-        Dim shown As String = Nothing
+        Dim shown As String = Nothing, openSees As String = Nothing
         Gui(Sub()
                 Sophi.Forms.MainWindow.HoldDownMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
@@ -425,6 +431,12 @@ Public Class ModuleWindowTests
                             f.Close()
                         End Sub)
                 m.ZoomMenuItem.PerformClick()
+                ' OpenSees code has no pivot layout: it shows the abtemp.inp that it writes.
+                OnModal(Sub(f)
+                            openSees = CType(f, InpExportForm).ContentBox.Text
+                            f.Close()
+                        End Sub)
+                m.PanMenuItem.PerformClick()
 
                 m.GridCheckBox.Checked = False
                 Assert.True(m.DataGrid.Visible And m.SaveButton.Enabled And m.ExportButton.Enabled)
@@ -434,6 +446,7 @@ Public Class ModuleWindowTests
             End Sub)
         shown = shown.Replace(vbCr, "").Trim()
         Assert.Equal(IO.File.ReadAllText(IO.Path.Combine(AppDir, "pivot.inp")).Replace(vbCr, "").Trim(), shown)
+        Assert.Equal(IO.File.ReadAllText(IO.Path.Combine(AppDir, "abtemp.inp")).Replace(vbCr, "").Trim(), openSees.Replace(vbCr, "").Trim())
         Assert.StartsWith("** pivot spring" & vbLf & "** " & vbLf & "** KelP , FyP , Kp1P , FmaxP , Kp2P , KelN , FyN , Kp1N , " & vbLf & "30 , 63.6 , 3.3 , 125.25 , -1 , 120 , ", shown)
     End Sub
 End Class

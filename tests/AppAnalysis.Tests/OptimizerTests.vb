@@ -26,6 +26,12 @@ Public Class OptimizerTests
                 AddHandler progress.FormClosing, Sub() chart = progress.box.ImageLocation
                 w.SettingsMenuItem.PerformClick()
                 table = w.ParameterTable.Copy()
+                ' Terminate pressed as the optimizer's window opens: no result yet, and nothing changes.
+                Dim stopped As OptimizationForm = Sophi.Forms.OptimizationForm
+                AddHandler stopped.Load, Sub() stopped.terButt.PerformClick()
+                w.SettingsMenuItem.PerformClick()
+                Assert.True(stopped.IsDisposed)
+                Assert.Equal(table.Rows.Cast(Of DataRow).Select(Function(r) r(1)), w.ParameterTable.Rows.Cast(Of DataRow).Select(Function(r) r(1)))
                 Reply(DialogResult.No)
                 w.Close()
             End Sub)
