@@ -64,10 +64,12 @@ Public Class MainWindow
     Private Sub Form1_Open(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The culture is pinned to "." decimals and no group separator. CDbl on the downloaded
         ' version and every number written to abtemp.inp then read and write the same way on any
-        ' Windows locale. This must run before any of that parsing or writing.
+        ' locale: the thread's culture is set too, which Mono's Application.CurrentCulture leaves.
+        ' This must run before any of that parsing or writing.
         Application.CurrentCulture = New System.Globalization.CultureInfo("EN-US")
         Application.CurrentCulture.NumberFormat.NumberDecimalSeparator = "."
         Application.CurrentCulture.NumberFormat.NumberGroupSeparator = ""
+        Threading.Thread.CurrentThread.CurrentCulture = Application.CurrentCulture
         ' AppVersion is compared as a number with the first line of the downloaded version file.
         AppVersion = 4.63
         ' VersionCode is written into each block header of abtemp.inp.

@@ -191,6 +191,19 @@ Public Class MainWindowTests
                               End Sub)
                           ShowMain(args)
                       End Sub
+        ' Started on a comma-decimal locale, the program still writes "." decimals. The locale is set
+        ' in the same step as the start, as a culture set on the test thread flows into every step.
+        Gui(Sub()
+                Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+                Reply(DialogResult.No)
+                Sophi.Forms.MainWindow.ExitMenuItem.PerformClick()
+                ShowMain(sph)
+                Reply()
+                Sophi.Forms.MainWindow.HoldDownWindow.ZoomMenuItem.PerformClick()
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Sub)
+        Assert.Contains("31 , 63.6 , 3.3 , 125.25 , ", IO.File.ReadAllText(IO.Path.Combine(AppDir, "abtemp.inp")))
         restart({sph})
         Gui(Sub()
                 Dim module1 As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
