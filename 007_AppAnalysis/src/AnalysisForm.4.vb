@@ -218,36 +218,40 @@ Partial Public Class AnalysisForm
         ' Expected layout: connector type, title, "no" or an integer interval, one value per
         ' parameter row in table order, then four loading protocol values.
         Dim myStream As New StreamReader(nameAddress)
-        Dim mod1 As String = myStream.ReadLine
-        If mod1 <> ConnectionType Then
-            MsgBox("Attention: choose the proper module to load this data")
+        Dim filenames As String
+        Try
+            Dim mod1 As String = myStream.ReadLine
+            If mod1 <> ConnectionType Then
+                MsgBox("Attention: choose the proper module to load this data")
+                myStream.Close()
+                Exit Sub
+            End If
+
+            'filename
+            filenames = myStream.ReadLine
+            Dim pfilename As String = myStream.ReadLine
+            ' Any value other than "no" must parse as an integer or CInt throws.
+            If pfilename <> "no" Then
+                AutoScaleCheckBox.Checked = True
+                IntervalBox.Enabled = True
+                IntervalBox.Value = CInt(pfilename)
+                SyncRowCount()
+            End If
+
+            ' The file must hold one line per table row. A shorter file leaves the later values to be
+            ' read from the wrong lines.
+            For counter = 0 To ParameterTable.Rows.Count - 1
+                ParameterTable.Rows(counter)(1) = myStream.ReadLine
+            Next
+
+            'read loading protocol parameters
+            Me.PrecisionBox.Value = myStream.ReadLine
+            MaxValueBox.Value = myStream.ReadLine
+            Me.MinValueBox.Value = myStream.ReadLine
+            Me.StepCountBox.Value = myStream.ReadLine
+        Finally
             myStream.Close()
-            Exit Sub
-        End If
-
-        'filename
-        Dim filenames As String = myStream.ReadLine
-        Dim pfilename As String = myStream.ReadLine
-        ' Any value other than "no" must parse as an integer or CInt throws.
-        If pfilename <> "no" Then
-            AutoScaleCheckBox.Checked = True
-            IntervalBox.Enabled = True
-            IntervalBox.Value = CInt(pfilename)
-            SyncRowCount()
-        End If
-
-        ' The file must hold one line per table row. A shorter file leaves the later values to be
-        ' read from the wrong lines.
-        For counter = 0 To ParameterTable.Rows.Count - 1
-            ParameterTable.Rows(counter)(1) = myStream.ReadLine
-        Next
-
-        'read loading protocol parameters
-        Me.PrecisionBox.Value = myStream.ReadLine
-        MaxValueBox.Value = myStream.ReadLine
-        Me.MinValueBox.Value = myStream.ReadLine
-        Me.StepCountBox.Value = myStream.ReadLine
-        myStream.Close()
+        End Try
 
         ' nameAddress is now the extracted .sph: it and its .inp are removed from the temp folder.
         If zipped Then
