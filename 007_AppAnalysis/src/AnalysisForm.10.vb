@@ -283,26 +283,29 @@ Partial Public Class AnalysisForm
         experimentalEnergy.Add(0.0)
         _expectedPoints.Clear()
         Dim writer As StreamWriter = New StreamWriter(My.Application.Info.DirectoryPath & "\" & dispName)
-        Dim p As Integer
-        If ExecuteMode = 0 Then
-            ' Without a measured series only 999 is written, and EdTarget remains 0.
-            writer.WriteLine("999")
-        Else
-            writer.WriteLine(CurveTable.Rows(0)(0))
-            experimentalPoints.Add(New PointF(CSng(CurveTable.Rows(0)(0)), CSng(CurveTable.Rows(0)(1))))
-            For p = 1 To CurveTable.Rows.Count - 1
-                writer.WriteLine(CurveTable.Rows(p)(0))
-                ' Trapezoidal rule over the measured curve. For example, (0,0), (1,10), (2,10)
-                ' give 5, then 15. Segments where displacement decreases subtract, so the total is
-                ' signed.
-                EdTarget = EdTarget + 0.5 * (CurveTable.Rows(p)(0) - CurveTable.Rows(p - 1)(0)) * (CurveTable.Rows(p)(1) + CurveTable.Rows(p - 1)(1))
-                experimentalPoints.Add(New PointF(CSng(CurveTable.Rows(p)(0)), CSng(CurveTable.Rows(p)(1))))
-                experimentalEnergy.Add(EdTarget)
-                Me._expectedPoints.Add(p - 1, EdTarget)
-            Next
-        End If
-        ' Closed before the solver starts, so every buffered displacement is written to disk.
-        writer.Close()
+        Try
+            Dim p As Integer
+            If ExecuteMode = 0 Then
+                ' Without a measured series only 999 is written, and EdTarget remains 0.
+                writer.WriteLine("999")
+            Else
+                writer.WriteLine(CurveTable.Rows(0)(0))
+                experimentalPoints.Add(New PointF(CSng(CurveTable.Rows(0)(0)), CSng(CurveTable.Rows(0)(1))))
+                For p = 1 To CurveTable.Rows.Count - 1
+                    writer.WriteLine(CurveTable.Rows(p)(0))
+                    ' Trapezoidal rule over the measured curve. For example, (0,0), (1,10), (2,10)
+                    ' give 5, then 15. Segments where displacement decreases subtract, so the total is
+                    ' signed.
+                    EdTarget = EdTarget + 0.5 * (CurveTable.Rows(p)(0) - CurveTable.Rows(p - 1)(0)) * (CurveTable.Rows(p)(1) + CurveTable.Rows(p - 1)(1))
+                    experimentalPoints.Add(New PointF(CSng(CurveTable.Rows(p)(0)), CSng(CurveTable.Rows(p)(1))))
+                    experimentalEnergy.Add(EdTarget)
+                    Me._expectedPoints.Add(p - 1, EdTarget)
+                Next
+            End If
+        Finally
+            ' Closed before the solver starts, so every buffered displacement is written to disk.
+            writer.Close()
+        End Try
         GraphControl.GraphPane.CurveList.Clear()
         If CurrentRow = 1 Then ReloadData(False)
         If ExecuteMode = 0 Then
