@@ -235,29 +235,35 @@ namespace CylaTor
 
             StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
 
-            temp = file.ReadLine(); for (; file1.recu_command(temp, ref variable, ref data) != -1; temp = file.ReadLine())
-                switch (data.Length)
-                {
-                    case 0:
-                        if (variable != "") { OutputProjectVariables.Add(variable); }     //VAR
-                        break;
+            try
+            {
+                temp = file.ReadLine(); for (; file1.recu_command(temp, ref variable, ref data) != -1; temp = file.ReadLine())
+                    switch (data.Length)
+                    {
+                        case 0:
+                            if (variable != "") { OutputProjectVariables.Add(variable); }     //VAR
+                            break;
 
-                    case 1:
-                        OutputTransfertVariables.Add(new EvalParameter(variable, data[0])); // SAVE
-                        break;
+                        case 1:
+                            OutputTransfertVariables.Add(new EvalParameter(variable, data[0])); // SAVE
+                            break;
 
-                    case 2:
-                        switch (data[1])
-                        { case "maximize": typeOfObjective = EvolutionObjective.Maximize; break; default: typeOfObjective = EvolutionObjective.Minimize; break; }
-                        OutputObjectives.Add(new EvalObj(variable, data[0], typeOfObjective));
-                        break; //OBJ
-                    case 4:
-                        string opt = data[0]; double limit = Convert.ToDouble(data[1]);
-                        double lbound = Math.Min(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
-                        double ubound = Math.Max(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
-                        OutputConstraints.Add(new EvalConstr(variable, opt, limit, lbound, ubound)); break; 
-                }
-            file.Close();
+                        case 2:
+                            switch (data[1])
+                            { case "maximize": typeOfObjective = EvolutionObjective.Maximize; break; default: typeOfObjective = EvolutionObjective.Minimize; break; }
+                            OutputObjectives.Add(new EvalObj(variable, data[0], typeOfObjective));
+                            break; //OBJ
+                        case 4:
+                            string opt = data[0]; double limit = Convert.ToDouble(data[1]);
+                            double lbound = Math.Min(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
+                            double ubound = Math.Max(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
+                            OutputConstraints.Add(new EvalConstr(variable, opt, limit, lbound, ubound)); break; 
+                    }
+            }
+            finally
+            {
+                file.Close();
+            }
         }
 
         /// <summary>
@@ -280,55 +286,60 @@ namespace CylaTor
 
             StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
 
-            temp1 = file.ReadLine(); for (; file1.recu_command(temp1, ref variable, ref arrayD) != -1; temp1 = file.ReadLine())
+            try
             {
-                if (file1.recu_command(temp1, ref variable, ref arrayD) != -2)
+                temp1 = file.ReadLine(); for (; file1.recu_command(temp1, ref variable, ref arrayD) != -1; temp1 = file.ReadLine())
                 {
-                    if (arrayD.Length == 1 || arrayD.Length == 3)
+                    if (file1.recu_command(temp1, ref variable, ref arrayD) != -2)
                     {
-                        double lowBnd = 0; double uppBnd = 0; double step = 0; int loops = 0;
-                        if (arrayD.Length == 1) { lowBnd = Convert.ToDouble(arrayD[0]); uppBnd = lowBnd; step = 1; loops = 1; }
-                        else if (arrayD.Length == 3)
+                        if (arrayD.Length == 1 || arrayD.Length == 3)
                         {
-                            lowBnd = Math.Min(Convert.ToDouble(arrayD[0]), Convert.ToDouble(arrayD[1]));
-                            uppBnd = Math.Max(Convert.ToDouble(arrayD[0]), Convert.ToDouble(arrayD[1]));
-                            step = Convert.ToDouble(arrayD[2]);
-                            loops = Convert.ToInt32((uppBnd - lowBnd) / step) + 1;
-                        }
+                            double lowBnd = 0; double uppBnd = 0; double step = 0; int loops = 0;
+                            if (arrayD.Length == 1) { lowBnd = Convert.ToDouble(arrayD[0]); uppBnd = lowBnd; step = 1; loops = 1; }
+                            else if (arrayD.Length == 3)
+                            {
+                                lowBnd = Math.Min(Convert.ToDouble(arrayD[0]), Convert.ToDouble(arrayD[1]));
+                                uppBnd = Math.Max(Convert.ToDouble(arrayD[0]), Convert.ToDouble(arrayD[1]));
+                                step = Convert.ToDouble(arrayD[2]);
+                                loops = Convert.ToInt32((uppBnd - lowBnd) / step) + 1;
+                            }
 
 
-                        InputIntVariables.Add(new Parameter<int>(variable, 0, 1, loops));
-                        Parameter<double> v = new Parameter<double>(variable, lowBnd, step, loops); //stupido creare un'oggetto per portarmi dietro due dati ma nell'evolutionaryalgorithm devo fare mutazioni e crossover e questi vanno fatti su oggetti di tipo parameter
-
-                        // Calcolo l'upper bound cosi da avere un elenco di valori standard
-                        double temp = v.LowerBound; v.UpperBound = v.LowerBound + v.Step * (v.NumberOfElements - 1);
-
-                        v.Values.Add(v.LowerBound); for (int pp = 1; pp < v.NumberOfElements - 1; pp++)
-                        { temp = temp + v.Step; v.Values.Add(temp); }
-                        if (arrayD.Length == 3) v.Values.Add(v.UpperBound);
-
-                        InputDblVariables[variable] = new List<IParameter<double>>(); InputDblVariables[variable].Add(v);
-                    }
-                }
-                else
-                {
-                    file1.recu_command(temp1, ref variable, ref arrayS);
-
-                    if (arrayS.Length > 0)
-                    {
-                        if (File.Exists(arrayS[0]))
-                        {
-                            InputDblVariables[variable] = this.VarsFromDB(arrayS[0]); //Creo una lista di parametri a partire da un database..
-                            int loops = InputDblVariables[variable][0].Values.Count; 
                             InputIntVariables.Add(new Parameter<int>(variable, 0, 1, loops));
+                            Parameter<double> v = new Parameter<double>(variable, lowBnd, step, loops); //stupido creare un'oggetto per portarmi dietro due dati ma nell'evolutionaryalgorithm devo fare mutazioni e crossover e questi vanno fatti su oggetti di tipo parameter
+
+                            // Calcolo l'upper bound cosi da avere un elenco di valori standard
+                            double temp = v.LowerBound; v.UpperBound = v.LowerBound + v.Step * (v.NumberOfElements - 1);
+
+                            v.Values.Add(v.LowerBound); for (int pp = 1; pp < v.NumberOfElements - 1; pp++)
+                            { temp = temp + v.Step; v.Values.Add(temp); }
+                            if (arrayD.Length == 3) v.Values.Add(v.UpperBound);
+
+                            InputDblVariables[variable] = new List<IParameter<double>>(); InputDblVariables[variable].Add(v);
                         }
-                        else
-                        { InputTransfertVariables.Add(new EvalParameter(variable, arrayS[0])); } //transfert input variable
+                    }
+                    else
+                    {
+                        file1.recu_command(temp1, ref variable, ref arrayS);
+
+                        if (arrayS.Length > 0)
+                        {
+                            if (File.Exists(arrayS[0]))
+                            {
+                                InputDblVariables[variable] = this.VarsFromDB(arrayS[0]); //Creo una lista di parametri a partire da un database..
+                                int loops = InputDblVariables[variable][0].Values.Count; 
+                                InputIntVariables.Add(new Parameter<int>(variable, 0, 1, loops));
+                            }
+                            else
+                            { InputTransfertVariables.Add(new EvalParameter(variable, arrayS[0])); } //transfert input variable
+                        }
                     }
                 }
             }
-
-            file.Close();
+            finally
+            {
+                file.Close();
+            }
         }
 
         /// <summary>
