@@ -181,15 +181,17 @@ Partial Public Class AnalysisForm
         Dim tmpPath As String = System.IO.Path.GetTempPath
         Dim tmpDir As New DirectoryInfo(tmpPath)
 
-        'delete all sph files in the tmp folder, if any
+        Dim zipped As Boolean = Path.GetFileName(nameAddress).Length > 8 AndAlso nameAddress.Substring(nameAddress.Length - 8, 8) = ".sph.zip"
+        'delete all sph files in the tmp folder, if any, before a zipped file is extracted there
         Dim pFiles() As FileInfo = tmpDir.GetFiles("*.sph")
-        For Each fitem As FileInfo In pFiles
-            If File.Exists(fitem.FullName) Then File.Delete(fitem.FullName)
-            If File.Exists(fitem.FullName & ".inp") Then File.Delete(fitem.FullName & ".inp")
-        Next
+        If zipped Then
+            For Each fitem As FileInfo In pFiles
+                If File.Exists(fitem.FullName) Then File.Delete(fitem.FullName)
+                If File.Exists(fitem.FullName & ".inp") Then File.Delete(fitem.FullName & ".inp")
+            Next
+        End If
 
         'unzip and extract preprocessing file (if zipped) in the system temp folder
-        Dim zipped As Boolean = Path.GetFileName(nameAddress).Length > 8 AndAlso nameAddress.Substring(nameAddress.Length - 8, 8) = ".sph.zip"
         If zipped Then
             Using zip As ZipFile = ZipFile.Read(ImportDialog.FileName)
                 Dim basePath As String = Path.GetFullPath(tmpPath)

@@ -104,7 +104,8 @@ Public Class ModuleWindowTests
                     Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                     Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
                     Dim limits = {m.PrecisionBox, m.MaxValueBox, m.MinValueBox, m.StepCountBox}
-                    For Each name In {"plain.sph", "packed.sph.zip"}
+                    ' A .sph in the temp folder itself is opened as any other, not deleted first.
+                    For Each name In {"plain.sph", "packed.sph.zip", IO.Path.Combine(IO.Path.GetTempPath(), "sophi-loose.sph")}
                         Dim file As String = IO.Path.Combine(dir, name)
                         m.ParameterTable.Rows(0)(1) = 21.5
                         m.ParameterTable.Rows(19)(1) = 0.65
@@ -123,7 +124,7 @@ Public Class ModuleWindowTests
                         Assert.Equal({21.5, 0.65}, {CDbl(m.ParameterTable.Rows(0)(1)), CDbl(m.ParameterTable.Rows(19)(1))})
                         Assert.Equal({33D, -31D, 44D, -42D}, limits.Select(Function(b) b.Value))
                         Assert.Equal({33.0, -31.0}, {m.Pane.XAxis.Scale.Max, m.Pane.XAxis.Scale.Min})
-                        Assert.Equal("Angle bracket module - " & name.Split("."c)(0), m.Text)
+                        Assert.Equal("Angle bracket module - " & IO.Path.GetFileName(name).Split("."c)(0), m.Text)
                     Next
                     Assert.Equal({"Angle bracket", "plain", "no", "21.5"}, IO.File.ReadAllLines(IO.Path.Combine(dir, "plain.sph")).Take(4))
 
@@ -142,7 +143,7 @@ Public Class ModuleWindowTests
             Assert.Contains("packed.sph.inp", zipped)
         Finally
             IO.Directory.Delete(dir, True)
-            For Each extracted In {"packed.sph", "packed.sph.inp"}
+            For Each extracted In {"packed.sph", "packed.sph.inp", "sophi-loose.sph"}
                 IO.File.Delete(IO.Path.Combine(IO.Path.GetTempPath(), extracted))
             Next
         End Try
