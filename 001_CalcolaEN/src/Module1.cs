@@ -42,7 +42,6 @@ namespace CalcolaEN
                                 energAlmacen.Add(Conversions.ToDouble(dummy[1]));
                             }
                         }
-                        buffer.Close();
                     }
                     // PASAMOS AL CALCULO DE LA ENERGIA
                     long counter = 1;

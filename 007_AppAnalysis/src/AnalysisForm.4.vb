@@ -225,7 +225,6 @@ Partial Public Class AnalysisForm
             Dim mod1 As String = myStream.ReadLine
             If mod1 <> ConnectionType Then
                 MsgBox("Attention: choose the proper module to load this data")
-                myStream.Close()
                 Exit Sub
             End If
 

@@ -96,7 +96,6 @@ Partial Public Class AnalysisForm
                     ' closed and left with only the first element.
                     If ParameterTable.Rows(18).Item(1) = 0 And ConnectionType <> "Diagonal" Then
                         MsgBox("Please specify the parameter Ffric too.")
-                        outfile.Close()
                         Exit Sub
                     End If
                 End If
