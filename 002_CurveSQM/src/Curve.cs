@@ -31,13 +31,13 @@ namespace CurveSQM
             string line = curve.ReadLine();
             while (line != null)
             {
-                string[] st = line.Split(separator);
-                if (st.Length >= 2)
+                string[] fields = line.Split(separator);
+                if (fields.Length >= 2)
                 {
                     double x, y;
                     try
                     {
-                        x = Convert.ToDouble((st[0] as string).Trim());    
+                        x = Convert.ToDouble(fields[0].Trim());    
                     }
                     catch (Exception)
                     {
@@ -45,7 +45,7 @@ namespace CurveSQM
                     }
                     try
                     {
-                        y = Convert.ToDouble((st[1] as string).Trim());
+                        y = Convert.ToDouble(fields[1].Trim());
                     }
                     catch (Exception)
                     {
@@ -84,20 +84,20 @@ namespace CurveSQM
             {
                 result += Math.Pow(i[1], 2);
             }
-            return result / (double)Data.Count;
+            return result / Data.Count;
         }
-        public void scriviCVS(string path)
+        public void scriviCSV(string path)
         {
-            StreamWriter cvs = new StreamWriter(path, true);
+            StreamWriter csv = new StreamWriter(path, true);
             foreach (double[] i in Data)
             {
                 foreach (double k in i)
                 {
-                    cvs.Write(k.ToString() + "; ");
+                    csv.Write(k.ToString() + "; ");
                 }
-                cvs.Write(Environment.NewLine);
+                csv.Write(Environment.NewLine);
             }
-            cvs.Close();
+            csv.Close();
         }
     }
 }

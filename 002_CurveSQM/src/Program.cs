@@ -17,16 +17,16 @@ namespace CurveSQM
             {
                 List<Curve> Curves = new List<Curve>();
                 List<string> filenames = new List<string>();
-                foreach (string i in args)
+                foreach (string arg in args)
                 {
-                    if (File.Exists(i))
+                    if (File.Exists(arg))
                     {
-                        filenames.Add(i);
-                        Curves.Add(new Curve(i, sepchar));
+                        filenames.Add(arg);
+                        Curves.Add(new Curve(arg, sepchar));
                     }
                     else
                     {
-                        if (i == "normalize") normalize = true;
+                        if (arg == "normalize") normalize = true;
                     }
 
                 }
@@ -42,7 +42,7 @@ namespace CurveSQM
                     StreamWriter sw = new StreamWriter(outPath);
                     sw.WriteLine("NSQM: " + Errors[i].SQM().ToString());
                     sw.Close();
-                    Errors[i].scriviCVS(outPath);
+                    Errors[i].scriviCSV(outPath);
                 }
             }
         }
