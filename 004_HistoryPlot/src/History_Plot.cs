@@ -32,7 +32,7 @@ namespace History_Plot
 					{
 						feasable_ratio=Convert.ToDouble(s);
 					}
-					catch (Exception err)
+					catch (Exception)
 					{
 						if(File.Exists(s))
 						{
@@ -63,8 +63,6 @@ namespace History_Plot
 				string TempFile=Path.GetTempFileName();
 				File.Copy(inputFile, TempFile, true);
 				
-				// Leggo il nome del file
-				FileInfo fi=new FileInfo(inputFile);
 				// Legge tutti i valori del file creando le mappe richieste
 				// Plot di tutti:
 				LineChart thechart1=new LineChart(1920,1440);
@@ -104,7 +102,7 @@ namespace History_Plot
 				newCulture.NumberFormat.CurrencyGroupSeparator="";
 				Thread.CurrentThread.CurrentCulture=newCulture;
 			}
-			catch(Exception err)
+			catch(Exception)
 			{
 			}
 		}
@@ -120,12 +118,11 @@ namespace History_Plot
 				float max_y=float.MinValue;
 				float min_x=float.MaxValue;
 				float min_y=float.MaxValue;
-				string line = FileReader.ReadLine();;
+				string line = FileReader.ReadLine();
 				while (line!= null)
 				{
 					// Ottiene le colonne della tabella
-					string[] columns=new string[0];
-					columns=line.Split(",".ToCharArray());
+					string[] columns=line.Split(",".ToCharArray());
 					// Rimuove gli spazi iniziali e finali
 					for(int i=0; i<columns.Length; i++)
 						columns[i]=columns[i].Trim();
@@ -134,21 +131,20 @@ namespace History_Plot
 					try
 					{
 						float x=(float)Convert.ToDouble(columns[0]);
-						double k=Convert.ToDouble(columns[columns.Length-4]);
-						double l=Convert.ToDouble(columns[columns.Length-3]);
-						float y=(float)k;
-						float z=(float)l;
+						double objective=Convert.ToDouble(columns[columns.Length-4]);
+						double fitness=Convert.ToDouble(columns[columns.Length-3]);
+						float y=(float)objective;
 						
-						if(!float.IsInfinity(y) && (take_all || Math.Max(Math.Abs(l), Math.Abs(k))<=feasable_ratio*Math.Min(Math.Abs(l), Math.Abs(k))))	// a failed individual (objective double.MaxValue) has no point
+						if(!float.IsInfinity(y) && (take_all || Math.Max(Math.Abs(fitness), Math.Abs(objective))<=feasable_ratio*Math.Min(Math.Abs(fitness), Math.Abs(objective))))	// a failed individual (objective double.MaxValue) has no point
 						{
-							max_x=(float)Math.Max(x,max_x);
-							max_y=(float)Math.Max(y,max_y);
-							min_x=(float)Math.Min(x,min_x);
-							min_y=(float)Math.Min(y,min_y);
+							max_x=Math.Max(x,max_x);
+							max_y=Math.Max(y,max_y);
+							min_x=Math.Min(x,min_x);
+							min_y=Math.Min(y,min_y);
 							chart.AddValue(x, y);
 						}
 					}
-					catch (Exception err)
+					catch (Exception)
 					{
 						if(first && columns.Length>=4)
 						{
@@ -164,7 +160,7 @@ namespace History_Plot
 				}
 				
 				FileReader.Close();
-				if(chart.ArrayListchartValues.Count==0) return; // nothing to plot: the default scale stays
+				if(chart.chartValues.Count==0) return; // nothing to plot: the default scale stays
 				if(max_y==min_y) min_y-=Math.Max(Math.Abs(min_y),1); // all values equal: a span down from them
 				
 				chart.ftScaleX=max_x;
@@ -184,7 +180,7 @@ namespace History_Plot
 				double rr=-Math.Abs(chart.ftScaleY)%(Math.Pow(10,exp)) + Math.Pow(10,exp-1)*steps;
 				chart.ftScaleY+=(float)rr;
 			}
-			catch(Exception err)
+			catch(Exception)
 			{
 				throw;
 			}
@@ -203,12 +199,12 @@ namespace History_Plot
 		}
 
 		//***							PUBLIC				***
-		public Bitmap Bitmapb ;
+		public Bitmap bitmap ;
 
 		public string strTitle="Default Title";
 		public string strXTitle = "Default XTitle";
 		public string strYTitle = "Default YTitle";
-		public ArrayList ArrayListchartValues= new ArrayList();
+		public ArrayList chartValues= new ArrayList();
 		public float ftScaleX;
 		public float ftScaleY;
 		public float ftXorigin=0;
@@ -223,18 +219,18 @@ namespace History_Plot
 			intHeight=intmyHeight;
 			ftScaleX=intmyWidth;
 			ftScaleY=intmyHeight;
-			Bitmapb=new Bitmap(intmyWidth, intmyHeight);
-			Graphicsg=Graphics.FromImage(Bitmapb);
+			bitmap=new Bitmap(intmyWidth, intmyHeight);
+			graphics=Graphics.FromImage(bitmap);
 		}
 		
-		public void AddValue(float intx, float inty)
+		public void AddValue(float x, float y)
 		{
 			datapoint tempdatapoint;
-			tempdatapoint.ftx=intx;
-			tempdatapoint.fty=inty;
+			tempdatapoint.ftx=x;
+			tempdatapoint.fty=y;
 			tempdatapoint.bolvalid=true;
 
-			ArrayListchartValues.Add(tempdatapoint);
+			chartValues.Add(tempdatapoint);
 		}
 
 		public void Draw(string typeOfObjective)
@@ -252,14 +248,14 @@ namespace History_Plot
 			Brush BrushBlack=new SolidBrush(Color.Black);
 			Font myFont = new Font("arial", intTextOffset2);
 
-			using(Brush BrushBack=new SolidBrush(Color.WhiteSmoke)) Graphicsg.FillRectangle(BrushBack,0,0,intWidth,intHeight);  
+			using(Brush BrushBack=new SolidBrush(Color.WhiteSmoke)) graphics.FillRectangle(BrushBack,0,0,intWidth,intHeight);  
 
 			int intNewWidth=intWidth-2*intdeltay;
 			int intNewHeight=intHeight-(intdeltay+BORDERBS);
 
-			Graphicsg.DrawRectangle(PenBlack,intdeltay,intdeltay,intNewWidth,intNewHeight);
+			graphics.DrawRectangle(PenBlack,intdeltay,intdeltay,intNewWidth,intNewHeight);
 
-			using(Font TitleFont=new Font("arial", intTextOffset)) Graphicsg.DrawString(strTitle, TitleFont, BrushBlack, (intWidth-strTitle.Length*intTextOffset)/2, (int)(intTextOffset*1.5)); 	
+			using(Font TitleFont=new Font("arial", intTextOffset)) graphics.DrawString(strTitle, TitleFont, BrushBlack, (intWidth-strTitle.Length*intTextOffset)/2, (int)(intTextOffset*1.5)); 	
 
 			int i;
 
@@ -269,11 +265,11 @@ namespace History_Plot
 				float xpos=intdeltay+i*intNewWidth/ftXdivs;
 				float ypos=intNewHeight+intdeltay;
 				string strXtemp=((int)(ftXorigin+ftScaleX*i/ftXdivs)).ToString();
-				Graphicsg.DrawString(strXtemp, myFont, BrushBlack, xpos-(int)(strXtemp.Length*0.5*intTextOffset2), ypos+intTextOffset2/2);
-				Graphicsg.DrawLine(PenBlack, xpos, ypos+intdeltax, xpos, ypos-intdeltax);
+				graphics.DrawString(strXtemp, myFont, BrushBlack, xpos-(int)(strXtemp.Length*0.5*intTextOffset2), ypos+intTextOffset2/2);
+				graphics.DrawLine(PenBlack, xpos, ypos+intdeltax, xpos, ypos-intdeltax);
 			}
 
-			Graphicsg.DrawString(strXTitle, myFont, BrushBlack, intNewWidth/2+intdeltay , intNewHeight+intdeltay+intTextOffset2*2);
+			graphics.DrawString(strXTitle, myFont, BrushBlack, intNewWidth/2+intdeltay , intNewHeight+intdeltay+intTextOffset2*2);
 
 			// Draw Y Division marks and text here
 			for(i=0;i<=ftYdivs;i++)
@@ -281,45 +277,45 @@ namespace History_Plot
 				float xpos=intdeltay;
 				float ypos=intNewHeight+intdeltay-i*intNewHeight/ftYdivs;
 				string strYtemp=(ftYorigin+ftScaleY*i/ftYdivs).ToString("G5");
-				Graphicsg.DrawString(strYtemp, myFont, BrushBlack, xpos-(strYtemp.Length)*intTextOffset2, ypos-intTextOffset2/2);
-				Graphicsg.DrawLine(PenBlack, xpos+intdeltax, ypos, xpos-intdeltax, ypos);
+				graphics.DrawString(strYtemp, myFont, BrushBlack, xpos-(strYtemp.Length)*intTextOffset2, ypos-intTextOffset2/2);
+				graphics.DrawLine(PenBlack, xpos+intdeltax, ypos, xpos-intdeltax, ypos);
 			}
 
-			Graphicsg.DrawString(strYTitle, myFont, BrushBlack, intdeltay/2-(strYTitle.Length/2*intTextOffset2/2), intNewHeight/2+intdeltay-intTextOffset2);
+			graphics.DrawString(strYTitle, myFont, BrushBlack, intdeltay/2-(strYTitle.Length/2*intTextOffset2/2), intNewHeight/2+intdeltay-intTextOffset2);
 
 			// Find best solution
-			double min_value=double.NaN;
-			double min_id=0;
-			foreach(datapoint d in ArrayListchartValues)
+			double best_value=double.NaN;
+			double best_id=0;
+			foreach(datapoint d in chartValues)
 			{
-				if(double.IsNaN(min_value) || (d.fty<min_value && typeOfObjective=="Minimize") || (d.fty>min_value && typeOfObjective=="Maximize"))
+				if(double.IsNaN(best_value) || (d.fty<best_value && typeOfObjective=="Minimize") || (d.fty>best_value && typeOfObjective=="Maximize"))
 				{
-					min_id=d.ftx;
-					min_value=d.fty;
+					best_id=d.ftx;
+					best_value=d.fty;
 				}
 			}
 			
-			Graphicsg.DrawString("Best individual: \n\tID: "+min_id+"\n\tValue: "+(min_value).ToString("G5"),
+			graphics.DrawString("Best individual: \n\tID: "+best_id+"\n\tValue: "+best_value.ToString("G5"),
 				myFont, 
 				BrushBlack, 
 				new RectangleF(intNewWidth/2, (int)(intNewHeight+BORDERBS*1.1), (int)(intNewWidth/3.5), (int)(BORDERBS*0.4)));
 			
-			Graphicsg.DrawRectangle(
+			graphics.DrawRectangle(
 				PenBlack, 
 				intNewWidth/2, 
 				(int)(intNewHeight+BORDERBS*1.1), 
 				(int)(intNewWidth/3.5), 
 				(int)(BORDERBS*0.4));
 
-			Graphicsg.RotateTransform(180);
-			Graphicsg.TranslateTransform(0,-intHeight);
-			Graphicsg.TranslateTransform(-intdeltay,BORDERBS);
-			Graphicsg.ScaleTransform(-1,1);
+			graphics.RotateTransform(180);
+			graphics.TranslateTransform(0,-intHeight);
+			graphics.TranslateTransform(-intdeltay,BORDERBS);
+			graphics.ScaleTransform(-1,1);
 			
 			// Plot datapoints on screen here
 			datapoint lastdatapoint=new datapoint();
 			lastdatapoint.bolvalid=false;
-			foreach(datapoint tempdatapoint in ArrayListchartValues)
+			foreach(datapoint tempdatapoint in chartValues)
 			{
 				if(lastdatapoint.bolvalid)
 				{
@@ -328,14 +324,14 @@ namespace History_Plot
 
 					float xpos=(intNewWidth*(tempdatapoint.ftx-ftXorigin)/ftScaleX);
 					float ypos=(intNewHeight*(tempdatapoint.fty-ftYorigin)/ftScaleY);
-					Graphicsg.DrawLine(PenBlue, previous_xpos, previous_ypos, xpos, ypos);
-					Graphicsg.FillEllipse(BrushBlack, previous_xpos-intDotOffset/2, previous_ypos-intDotOffset/2, intDotOffset, intDotOffset);
-					Graphicsg.FillEllipse(BrushBlack, xpos-intDotOffset/2, ypos-intDotOffset/2, intDotOffset, intDotOffset);
+					graphics.DrawLine(PenBlue, previous_xpos, previous_ypos, xpos, ypos);
+					graphics.FillEllipse(BrushBlack, previous_xpos-intDotOffset/2, previous_ypos-intDotOffset/2, intDotOffset, intDotOffset);
+					graphics.FillEllipse(BrushBlack, xpos-intDotOffset/2, ypos-intDotOffset/2, intDotOffset, intDotOffset);
 				}
 				lastdatapoint=tempdatapoint;
 			}
 			
-			Bitmapb.Save(FileName, ImageFormat.Jpeg);
+			bitmap.Save(FileName, ImageFormat.Jpeg);
 			PenBlue.Dispose(); PenBlack.Dispose(); BrushBlack.Dispose(); myFont.Dispose();
 		}//Draw
 
@@ -343,13 +339,13 @@ namespace History_Plot
 
 		~LineChart()
 		{
-			Graphicsg.Dispose();
-			Bitmapb.Dispose();
+			graphics.Dispose();
+			bitmap.Dispose();
 		}
 
 		private int intWidth;
 		private int intHeight;
 	 
-		private Graphics Graphicsg;
+		private Graphics graphics;
 	}//LineChart
-}//namespace HistoryPlot
+}//namespace History_Plot
