@@ -15,7 +15,7 @@ namespace lae
 
             bool timeout = false;
 
-            object DiffTime;
+            long DiffTime;
 
             Process myProcess = new Process();
 
@@ -37,7 +37,7 @@ namespace lae
             var endof = Conversions.ToLong(My.MyProject.Application.CommandLineArgs[0]);
             myProcessInfo.FileName = My.MyProject.Application.CommandLineArgs[1];
 
-            for (int i = 2, loopTo = My.MyProject.Application.CommandLineArgs.Count - 1; i <= loopTo; i++)
+            for (int i = 2; i < My.MyProject.Application.CommandLineArgs.Count; i++)
                 // Each argument quoted (quotes escaped, backslashes before them or the end doubled): one with spaces stays whole.
                 myProcessInfo.Arguments += " \"" + Regex.Replace(Regex.Replace(My.MyProject.Application.CommandLineArgs[i], @"(\\*)""", @"$1$1\"""), @"(\\+)$", "$1$1") + "\"";
 
@@ -59,7 +59,7 @@ namespace lae
                     break;
                 else
                 {
-                    if ((long)DiffTime >= endof)
+                    if (DiffTime >= endof)
                     {
                         timeout = true;
                         break;
