@@ -8,28 +8,28 @@ namespace Utilities.SolnoLorCollections
     public class SolnoLorList<T> : IABiDList<T>, IEnumerable<T>
     {
         int _nxtPos;
-        T[] _t;
+        T[] _items;
         public SolnoLorList() : this(10) { }
         public SolnoLorList(int capacity)
         {
-            _t = new T[capacity];
+            _items = new T[capacity];
             _nxtPos = 0;
         }
         public SolnoLorList(SolnoLorList<T> OldObj)
         {
-            _t = new T[OldObj.Capacity];
+            _items = new T[OldObj.Capacity];
             int i = 0;
             foreach (T item in OldObj)
             {
-                _t[i] = item;
+                _items[i] = item;
                 i++;
             }
             _nxtPos = OldObj._nxtPos;
         }
         public int Add(T item)
         {
-            if (_nxtPos == _t.Length) Array.Resize(ref _t, Math.Max(_t.Length * 2, 1));
-            _t[_nxtPos++] = item;
+            if (_nxtPos == _items.Length) Array.Resize(ref _items, Math.Max(_items.Length * 2, 1));
+            _items[_nxtPos++] = item;
             return _nxtPos - 1;
         }
         /// <summary>
@@ -39,22 +39,22 @@ namespace Utilities.SolnoLorCollections
         /// <returns>last index in the out list</returns>
         public int Append(SolnoLorList<T> list)
         {
-            if (!(_nxtPos + list.Count < _t.Length))
-                Array.Resize(ref _t, _t.Length + list.Count + 1);
+            if (!(_nxtPos + list.Count < _items.Length))
+                Array.Resize(ref _items, _items.Length + list.Count + 1);
             for(int lNdx = _nxtPos; lNdx < _nxtPos + list.Count; lNdx++)
             {
-                _t[lNdx] = list[lNdx - _nxtPos];
+                _items[lNdx] = list[lNdx - _nxtPos];
             }
             _nxtPos = _nxtPos + list.Count;
             return _nxtPos - 1;
         }
         public int AddAt(T item, int index)
         {
-            bool flag = false;
+            bool done = false;
             /* The _nxtPos is different then the list element count
              * intend: allow array element to shift by adding or
              * remove a movement without shift problems.
-             * So to add to the end past _nxtPos but less then _t.Length 
+             * So to add to the end past _nxtPos but less then _items.Length 
              * is wise.
              * If you add at the end with obove indexing problems the list 
              * will grow (double capacity by); if not near boundary then
@@ -65,23 +65,23 @@ namespace Utilities.SolnoLorCollections
             {
                 _nxtPos = index;
             }
-            if(_nxtPos > _t.Length)
-                Array.Resize(ref _t, _nxtPos + 1);
-            if (_nxtPos == _t.Length) Array.Resize(ref _t, Math.Max(_t.Length * 2, 1));
+            if(_nxtPos > _items.Length)
+                Array.Resize(ref _items, _nxtPos + 1);
+            if (_nxtPos == _items.Length) Array.Resize(ref _items, Math.Max(_items.Length * 2, 1));
             int ndx = _nxtPos;
             do
             {
                 if (ndx >= index && ndx != 0)
                 {
-                    _t[ndx] = _t[ndx - 1];
+                    _items[ndx] = _items[ndx - 1];
                     ndx--;
                 }
                 else
                 {
-                    flag = true;
+                    done = true;
                 }
-            } while (!flag);
-            _t[index] = item;
+            } while (!done);
+            _items[index] = item;
             _nxtPos++;
             return _nxtPos - 1;
         }
@@ -96,12 +96,12 @@ namespace Utilities.SolnoLorCollections
         {
             get
             {
-                return _t.Length;
+                return _items.Length;
             }
         }
         public void Clear()
         {
-            Array.Clear(_t, 0, _t.Length);
+            Array.Clear(_items, 0, _items.Length);
             _nxtPos = 0;
         }
         public void RemoveAt(int index)
@@ -110,13 +110,13 @@ namespace Utilities.SolnoLorCollections
             {
                 _nxtPos = index + 1;
             }
-            if (_nxtPos >= _t.Length)
-                Array.Resize(ref _t, _nxtPos + 1);
+            if (_nxtPos >= _items.Length)
+                Array.Resize(ref _items, _nxtPos + 1);
             if (chkNdx(index))
             {
                 for (int i = index; i < _nxtPos; i++)
-                    _t[i] = _t[i + 1];
-                Array.Clear(_t, _nxtPos--, 1);
+                    _items[i] = _items[i + 1];
+                Array.Clear(_items, _nxtPos--, 1);
             }
             else throw new ArgumentOutOfRangeException();
         }
@@ -129,12 +129,12 @@ namespace Utilities.SolnoLorCollections
         {
             get
             {
-                if (chkNdx(index)) return _t[index];
+                if (chkNdx(index)) return _items[index];
                 else throw new ArgumentOutOfRangeException();
             }
             set
             {
-                if (chkNdx(index)) _t[index] = value;
+                if (chkNdx(index)) _items[index] = value;
                 else throw new ArgumentOutOfRangeException();
             }
         }
@@ -145,7 +145,7 @@ namespace Utilities.SolnoLorCollections
         public T[] ToNewArray()
         {
             T[] ary = new T[_nxtPos];
-            for (int i = 0; i < _nxtPos; i++) ary[i] = _t[i];
+            for (int i = 0; i < _nxtPos; i++) ary[i] = _items[i];
             return ary;
         }
         private bool chkNdx(int index)
@@ -156,7 +156,7 @@ namespace Utilities.SolnoLorCollections
 
         public IEnumerator<T> GetEnumerator()
         {
-            for (int i = 0; i < _nxtPos; i++) yield return _t[i];
+            for (int i = 0; i < _nxtPos; i++) yield return _items[i];
         }
         System.Collections.IEnumerator System.Collections.IEnumerable.GetEnumerator()
         {
@@ -167,21 +167,21 @@ namespace Utilities.SolnoLorCollections
         {
             #region eliminate elements
             int cnt = 0;
-            int deL = 0;
+            int kept = 0;
             for (int i = 0; i < _nxtPos; i++)
             {
                 if (cnt < removeCnt && i == ndxs[cnt])
                     cnt++;
                 else
                 {
-                    _t[deL] = _t[i];
-                    deL++;
+                    _items[kept] = _items[i];
+                    kept++;
                 }
 
             }
             #endregion
             _nxtPos = _nxtPos - removeCnt;
-            Array.Clear(_t, _nxtPos, removeCnt);
+            Array.Clear(_items, _nxtPos, removeCnt);
         }
     }
 }
