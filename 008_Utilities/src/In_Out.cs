@@ -163,12 +163,12 @@ namespace Utilities
                 string[] values = line.Split(new char[] { ',' });
                 if (values.Length == cols.Length)
                 {
-                    Dictionary<string, string> temp = new Dictionary<string, string>();
+                    Dictionary<string, string> row = new Dictionary<string, string>();
                     for (int i = 0; i < values.Length; i++)
                     {
-                        temp[cols[i]] = values[i].Trim();
+                        row[cols[i]] = values[i].Trim();
                     }
-                    table.Add(temp);
+                    table.Add(row);
                 }
                 line = reader.ReadLine();
             }

@@ -364,10 +364,10 @@ namespace Utilities.SolnoLorCollections
         private int[] MakeSortIndex(Comparison<myObject> comp)
         {
             int len = _collection.Count;
-            int[] ars = new int[len];
-            for (int i = 0; i < ars.Length; i++) ars[i] = i;
-            Array.Sort(ars, (x, y) => comp(_collection[x], _collection[y]));
-            return ars;
+            int[] order = new int[len];
+            for (int i = 0; i < order.Length; i++) order[i] = i;
+            Array.Sort(order, (x, y) => comp(_collection[x], _collection[y]));
+            return order;
         }
 
         /// <summary>
