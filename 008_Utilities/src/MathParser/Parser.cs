@@ -19,7 +19,6 @@ namespace Utilities.MathParser
         public double Evaluate(Dictionary<string, double> Variables, string Expression)
         {
             Expression = System.Text.RegularExpressions.Regex.Replace(Expression, @"\s", "");
-            Parser Calc = new Parser();
             Variables["PI"] = Math.PI;
             Variables["E"] = Math.E;
 
@@ -61,8 +60,8 @@ namespace Utilities.MathParser
                 string sign = exponent.StartsWith("-") ? "-" : ""; //a signed exponent keeps its sign
                 exponent = sign + MatchBrackets(exponent.Substring(sign.Length), false);
 
-                double baseExpV = Calc.Evaluate(Variables, baseExp);
-                double exponentV = Calc.Evaluate(Variables, exponent);
+                double baseExpV = Evaluate(Variables, baseExp);
+                double exponentV = Evaluate(Variables, exponent);
                 string repBy = baseExp + BaseSignToMatch + exponent;
                 Expression = Expression.Replace(repBy, Math.Pow(baseExpV, exponentV).ToString(System.Globalization.CultureInfo.InvariantCulture));
             }
@@ -85,7 +84,7 @@ namespace Utilities.MathParser
 
                 if (NoMultipleEval.Contains(m.Groups["func"].Value))
                 {
-                    argV = Calc.Evaluate(Variables, arg);
+                    argV = Evaluate(Variables, arg);
                 }
                 else
                 {
@@ -103,7 +102,7 @@ namespace Utilities.MathParser
                         {
                             try
                             {
-                                double val = Calc.Evaluate(Variables, str);
+                                double val = Evaluate(Variables, str);
                                 Array.Resize(ref Args, Args.Length + 1);
                                 Args[Args.Length - 1] = val;
                             }
@@ -170,9 +169,7 @@ namespace Utilities.MathParser
             _column.DataType = System.Type.GetType("System.Double");
             dt.Columns.Add(_column);
 
-            object total = dt.Compute("Sum(result)", "");
-            double res = Convert.ToDouble(total);
-            return res;
+            return Convert.ToDouble(dt.Compute("Sum(result)", ""));
         }
 
         /// <summary>
@@ -184,7 +181,7 @@ namespace Utilities.MathParser
         private string MatchBrackets(string expression, bool FromRight)
         {
             string matchStr = "";
-            int pos = 0;
+            int depth = 0;
 
             for (int i = 0; i < expression.Length; i++)
             {
@@ -194,11 +191,11 @@ namespace Utilities.MathParser
 
                 if ((ch == ')' && FromRight) || (ch == '(' && !FromRight))
                 {
-                    pos++;
+                    depth++;
                 }
                 else if ((ch == '(' && FromRight) || (ch == ')' && !FromRight))
                 {
-                    pos--;
+                    depth--;
                 }
 
                 if (FromRight)// inserta al principio del string
@@ -206,7 +203,7 @@ namespace Utilities.MathParser
                 else //inserta al final del string
                     matchStr += ch;
 
-                if (pos == 0)
+                if (depth == 0)
                 {
                     break;
                 }
@@ -214,7 +211,7 @@ namespace Utilities.MathParser
             if (matchStr[0] != '(' && matchStr[0] != ')')
             {
                 matchStr = "";
-                List<char> words = new List<char>(new char[] { '+', '-', '*', '/', '^', '%', '(', ')', ';' });
+                List<char> delimiters = new List<char>(new char[] { '+', '-', '*', '/', '^', '%', '(', ')', ';' });
 
                 for (int i = 0; i < expression.Length; i++)
                 {
@@ -222,7 +219,7 @@ namespace Utilities.MathParser
                     if (FromRight)
                         ch = expression[expression.Length - 1 - i];
 
-                    if (words.Contains(ch))
+                    if (delimiters.Contains(ch))
                     {
                         break;
                     }
