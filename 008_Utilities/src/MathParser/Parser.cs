@@ -44,10 +44,10 @@ namespace Utilities.MathParser
             //Match (All Brackets): (((((9.3-4.6)))))*9.3-.3^.2*5*(5*(1/(3-4)))
 
             string BaseSignToMatch = "^";
-            string regMatchBrackets = @"(?<base>.*?)\^(?<exp>.*)";
+            string pattern = @"(?<base>.*?)\^(?<exp>.*)";
 
             //Match any sign until the signToMatch character
-            Regex regex = new Regex(regMatchBrackets);
+            Regex regex = new Regex(pattern);
 
             while (regex.IsMatch(Expression))
             {
@@ -69,9 +69,9 @@ namespace Utilities.MathParser
             //Bracket Match (equation with more than one bracket will have problems):
             //Math trig: Sin|Cos|Tan|Asin|Agos|Atan|Max|Min|Abs|Log
             //three parts: All, func, arg
-            regMatchBrackets = @"(?<func>Sin|Cos|Tan|Asin|Acos|Atan|Max|Min|Abs|Log|If)\((?<arg>.*)";
+            pattern = @"(?<func>Sin|Cos|Tan|Asin|Acos|Atan|Max|Min|Abs|Log|If)\((?<arg>.*)";
             List<string> NoMultipleEval = new List<string>(new string[] { "Sin", "Cos", "Tan", "Asin", "Acos", "Atan", "Abs", "Log" });
-            regex = new Regex(regMatchBrackets);
+            regex = new Regex(pattern);
             while (regex.IsMatch(Expression))
             {
                 //Match a sign to look in the string  - /*+-^()
