@@ -40,19 +40,19 @@ Module Module1
         Dim totalIcases As Long
         Dim ncols As Integer
         Dim ne As Integer
-        Dim x As String
-        Dim y As String
+        Dim templateFile As String
+        Dim checkFile As String
         Dim v As Double
         Dim totalcases As Long
         Dim misure As New List(Of punto)
-        Dim dmis As String
+        Dim displacementFile As String
         Dim setlist As New List(Of String)
         Dim alllist As New List(Of Dictionary(Of String, Double))
-        Dim actsty As String
-        Dim ciccio As String
+        Dim inputFile As String
+        Dim resultFile As String
         Dim outfile As String
         Dim line As String
-        Dim params As String
+        Dim executable As String
         Dim now As Integer
         Dim constraintsset As New List(Of String)
         Dim Dcase As Long
@@ -174,19 +174,19 @@ Module Module1
             Dim sr As StreamReader = New StreamReader(My.Application.CommandLineArgs.Item(1), True)
             ' The file alternates a header line and a value line.
             sr.ReadLine()  ' header line
-            y = sr.ReadLine()
+            checkFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            params = sr.ReadLine()
+            executable = sr.ReadLine()
             sr.ReadLine()  ' header line
-            x = sr.ReadLine()
+            templateFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            actsty = sr.ReadLine()
+            inputFile = sr.ReadLine()
             sr.ReadLine()  ' header line
             outfile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            dmis = sr.ReadLine()
+            displacementFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            ciccio = sr.ReadLine()
+            resultFile = sr.ReadLine()
             sr.Close()
         Catch E As Exception
             MsgBox("Error in settings file, the program quits")
@@ -196,9 +196,9 @@ Module Module1
         '----------------------------------------------------------------------
         '--- Open displacement file -------------------------------------------
         '----------------------------------------------------------------------
-        If y <> "" Then
+        If checkFile <> "" Then
             Try
-                Dim sr2 As StreamReader = New StreamReader(y, True)
+                Dim sr2 As StreamReader = New StreamReader(checkFile, True)
                 Do While sr2.Peek() <> -1
                     Dim mis As New punto
                     Dim temp As String() = sr2.ReadLine().Split(";".ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries)
@@ -213,7 +213,7 @@ Module Module1
             End Try
         End If
 
-        Dim out As New StreamWriter(dmis, False)
+        Dim out As New StreamWriter(displacementFile, False)
         For now = 0 To misure.Count - 1
             out.WriteLine(misure(now).X)
         Next
@@ -223,7 +223,7 @@ Module Module1
         '--- Read complete line sequence for input and output files
         '----------------------------------------------------------------------
         Try
-            Dim sr As StreamReader = New StreamReader(x, True)
+            Dim sr As StreamReader = New StreamReader(templateFile, True)
             Do While sr.Peek() <> -1
                 setlist.Add(sr.ReadLine())
             Loop
@@ -285,8 +285,8 @@ Module Module1
             For Each pp As KeyValuePair(Of String, Double) In alllist(cnt)
                 line = line & CStr(pp.Value) & ";"
             Next
-            If y <> "" Then
-                v = elabora(setlist, alllist(cnt), actsty, params, outfile, misure, totalEn)
+            If checkFile <> "" Then
+                v = elabora(setlist, alllist(cnt), inputFile, executable, outfile, misure, totalEn)
             End If
             ' One result line holds all parameter values, then CASE, then the error.
             constraintsset.Add(line & v)
@@ -300,11 +300,11 @@ Module Module1
         Console.WriteLine("End")
 
         '--- Spill to std file ------------------------------------------------
-        Dim suso As StreamWriter = New StreamWriter(ciccio, False)
+        Dim resultWriter As StreamWriter = New StreamWriter(resultFile, False)
         For j As Integer = 0 To constraintsset.Count - 1
-            suso.WriteLine(constraintsset(j))
+            resultWriter.WriteLine(constraintsset(j))
         Next
-        suso.Close()
+        resultWriter.Close()
 
     End Sub
 
@@ -313,7 +313,7 @@ Module Module1
     ''' solver input, runs the solver and scores its output against the measurements.
     ''' </summary>
     Function elabora(ByVal sti As List(Of String), ByVal props As Dictionary(Of String, Double), _
-                     ByVal inpcase As String, ByVal program As String, ByVal outfile As String, _
+                     ByVal inputFile As String, ByVal program As String, ByVal outfile As String, _
                      ByVal punti As List(Of punto), ByVal totalEn As Integer) As Double
         Dim tmp As New List(Of String)
         For i As Integer = 0 To sti.Count - 1
@@ -326,8 +326,8 @@ Module Module1
                 End If
             Next
         Next
-        '--- Scrivo sul file inpcase temporaneo
-        Dim out As New StreamWriter(inpcase, False)
+        '--- Scrivo sul file inputFile temporaneo
+        Dim out As New StreamWriter(inputFile, False)
         For k As Integer = 0 To tmp.Count - 1
             out.WriteLine(tmp(k))
         Next
