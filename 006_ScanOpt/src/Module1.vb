@@ -33,8 +33,8 @@ Module Module1
         '----------------------------------------------------------------------
         '--- Set dot as decimal number separator . 
         '----------------------------------------------------------------------
-        Dim Deps As New Dictionary(Of Integer, param)
-        Dim Dips As New Dictionary(Of Integer, param)
+        Dim includedParams As New Dictionary(Of Integer, param)
+        Dim dependentParams As New Dictionary(Of Integer, param)
         Dim origparams As New Dictionary(Of String, Double)
         Dim totalDcases As Long
         Dim totalIcases As Long
@@ -110,10 +110,10 @@ Module Module1
                         ' Keys run 1..n over included parameters only, which the loops from 1 to
                         ' ncols rely on.
                         idx += 1
-                        Deps.Add(idx, p)
+                        includedParams.Add(idx, p)
                         If (p.type = "dependent") Then
                             Dcount += 1
-                            Dips.Add(Dcount, p)
+                            dependentParams.Add(Dcount, p)
                         End If
                         If (p.type = "independent") Then
                             Icount += 1
@@ -137,26 +137,26 @@ Module Module1
         Console.WriteLine("--------------------------------------------")
 
         '--- Now check the total number of cases -------------------------------------------
-        ncols = Deps.Count
+        ncols = includedParams.Count
         totalDcases = 1
         totalIcases = 0
         For ne = 1 To ncols
-            Dim minval As Double = Deps(ne).min
-            Dim maxval As Double = Deps(ne).max
-            Dim vstep As Double = Deps(ne).stp
+            Dim minval As Double = includedParams(ne).min
+            Dim maxval As Double = includedParams(ne).max
+            Dim vstep As Double = includedParams(ne).stp
             ' Count includes both ends and, as the independent scan below, stops at max. For example,
             ' min 0, max 1, step 0.25 gives 5, step 0.4 gives 3. A zero step makes the quotient
             ' infinite and CDec throws, outside any Try.
             Dim numcases As Integer = CInt(Math.Truncate(CDec(Math.Abs(maxval - minval) / vstep))) + 1
-            Console.WriteLine(Deps(ne).name & " " & CStr(numcases))
-            Deps(ne).casi = numcases
-            If Deps(ne).type = "dependent" Then
+            Console.WriteLine(includedParams(ne).name & " " & CStr(numcases))
+            includedParams(ne).casi = numcases
+            If includedParams(ne).type = "dependent" Then
                 totalDcases = totalDcases * numcases
                 ' Running product of dependent case counts so far. Counts 3 then 4 give prod 3,
                 ' then 12, and totalDcases 12.
-                Deps(ne).prod = totalDcases
+                includedParams(ne).prod = totalDcases
             End If
-            If Deps(ne).type = "independent" Then
+            If includedParams(ne).type = "independent" Then
                 totalIcases = totalIcases + numcases
             End If
         Next
@@ -234,10 +234,10 @@ Module Module1
         End Try
 
         For i = 1 To ncols
-            If (Deps(i).type = "independent") Then
+            If (includedParams(i).type = "independent") Then
                 '--- First calcolo per le indipendenti
-                For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(Deps(i).max - Deps(i).min) / Deps(i).stp)))
-                    val = Deps(i).min + cpntr * Deps(i).stp
+                For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(includedParams(i).max - includedParams(i).min) / includedParams(i).stp)))
+                    val = includedParams(i).min + cpntr * includedParams(i).stp
                     Dim temp As New Dictionary(Of String, Double)
                     ' Each case starts from a copy of every original value, so only the scanned
                     ' parameter differs.
@@ -245,7 +245,7 @@ Module Module1
                     ' CASE 0 marks an independent case and 1 a dependent one. It is also written
                     ' as a column of the result line.
                     temp.Add("CASE", 0)
-                    temp(Deps(i).name) = val
+                    temp(includedParams(i).name) = val
                     alllist.Add(temp)
                 Next
             End If
@@ -253,8 +253,8 @@ Module Module1
 
 
         '--- Ora tutti i casi delle dipendenti ----------------------------------
-        Dim ProdDiv(Dips.Count) As Long
-        For k = 0 To Dips.Count - 1
+        Dim ProdDiv(dependentParams.Count) As Long
+        For k = 0 To dependentParams.Count - 1
             ProdDiv(k) = 0
         Next
         Dim Quoziente As Decimal
@@ -266,15 +266,15 @@ Module Module1
             temp = New Dictionary(Of String, Double)(origparams)
             temp.Add("CASE", 1)
             alllist.Add(temp)
-            For j = 1 To Dips.Count
+            For j = 1 To dependentParams.Count
                 Try
                     ' Any exception in this step is swallowed, so that parameter keeps its value
                     ' from origparams for this case.
-                    ProdDiv(j - 1) = CLng(Quoziente Mod Dips(j).casi)
-                    prevDiv = Dips(j).casi
+                    ProdDiv(j - 1) = CLng(Quoziente Mod dependentParams(j).casi)
+                    prevDiv = dependentParams(j).casi
                     Quoziente = Quoziente / prevDiv
                     Quoziente = Math.Truncate(Quoziente)
-                    temp(Dips(j).name) = Dips(j).min + Dips(j).stp * ProdDiv(j - 1)
+                    temp(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * ProdDiv(j - 1)
                 Catch E As Exception
                 End Try
             Next
