@@ -46,15 +46,15 @@ Module Module1
         Dim totalcases As Long
         Dim misure As New List(Of punto)
         Dim displacementFile As String
-        Dim setlist As New List(Of String)
-        Dim alllist As New List(Of Dictionary(Of String, Double))
+        Dim templateLines As New List(Of String)
+        Dim cases As New List(Of Dictionary(Of String, Double))
         Dim inputFile As String
         Dim resultFile As String
         Dim outfile As String
         Dim line As String
         Dim executable As String
         Dim now As Integer
-        Dim constraintsset As New List(Of String)
+        Dim resultLines As New List(Of String)
         Dim Dcase As Long
         Dim cpntr As Integer
         Dim comm As String
@@ -225,7 +225,7 @@ Module Module1
         Try
             Dim sr As StreamReader = New StreamReader(templateFile, True)
             Do While sr.Peek() <> -1
-                setlist.Add(sr.ReadLine())
+                templateLines.Add(sr.ReadLine())
             Loop
             sr.Close()
         Catch E As Exception
@@ -246,16 +246,16 @@ Module Module1
                     ' as a column of the result line.
                     temp.Add("CASE", 0)
                     temp(includedParams(i).name) = val
-                    alllist.Add(temp)
+                    cases.Add(temp)
                 Next
             End If
         Next
 
 
         '--- Ora tutti i casi delle dipendenti ----------------------------------
-        Dim ProdDiv(dependentParams.Count) As Long
+        Dim stepIndex(dependentParams.Count) As Long
         For k = 0 To dependentParams.Count - 1
-            ProdDiv(k) = 0
+            stepIndex(k) = 0
         Next
         Dim Quoziente As Decimal
         For Dcase = 1 To totalDcases
@@ -265,33 +265,33 @@ Module Module1
             Dim temp As New Dictionary(Of String, Double)
             temp = New Dictionary(Of String, Double)(origparams)
             temp.Add("CASE", 1)
-            alllist.Add(temp)
+            cases.Add(temp)
             For j = 1 To dependentParams.Count
                 Try
                     ' Any exception in this step is swallowed, so that parameter keeps its value
                     ' from origparams for this case.
-                    ProdDiv(j - 1) = CLng(Quoziente Mod dependentParams(j).casi)
+                    stepIndex(j - 1) = CLng(Quoziente Mod dependentParams(j).casi)
                     prevDiv = dependentParams(j).casi
                     Quoziente = Quoziente / prevDiv
                     Quoziente = Math.Truncate(Quoziente)
-                    temp(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * ProdDiv(j - 1)
+                    temp(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * stepIndex(j - 1)
                 Catch E As Exception
                 End Try
             Next
         Next
 
-        For cnt = 0 To alllist.Count - 1
+        For cnt = 0 To cases.Count - 1
             line = ""
-            For Each pp As KeyValuePair(Of String, Double) In alllist(cnt)
+            For Each pp As KeyValuePair(Of String, Double) In cases(cnt)
                 line = line & CStr(pp.Value) & ";"
             Next
             If checkFile <> "" Then
-                v = elabora(setlist, alllist(cnt), inputFile, executable, outfile, misure, totalEn)
+                v = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, totalEn)
             End If
             ' One result line holds all parameter values, then CASE, then the error.
-            constraintsset.Add(line & v)
+            resultLines.Add(line & v)
             comm = "IndepCase"
-            If (alllist(cnt)("CASE") = 1) Then
+            If (cases(cnt)("CASE") = 1) Then
                 comm = "DepCase"
             End If
             Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & v)
@@ -301,8 +301,8 @@ Module Module1
 
         '--- Spill to std file ------------------------------------------------
         Dim resultWriter As StreamWriter = New StreamWriter(resultFile, False)
-        For j As Integer = 0 To constraintsset.Count - 1
-            resultWriter.WriteLine(constraintsset(j))
+        For j As Integer = 0 To resultLines.Count - 1
+            resultWriter.WriteLine(resultLines(j))
         Next
         resultWriter.Close()
 
@@ -312,12 +312,12 @@ Module Module1
     ''' Replaces each &lt;name&gt; placeholder in the template with that case's value, writes the
     ''' solver input, runs the solver and scores its output against the measurements.
     ''' </summary>
-    Function elabora(ByVal sti As List(Of String), ByVal props As Dictionary(Of String, Double), _
+    Function elabora(ByVal templateLines As List(Of String), ByVal props As Dictionary(Of String, Double), _
                      ByVal inputFile As String, ByVal program As String, ByVal outfile As String, _
                      ByVal punti As List(Of punto), ByVal totalEn As Integer) As Double
         Dim tmp As New List(Of String)
-        For i As Integer = 0 To sti.Count - 1
-            tmp.Add(sti(i))
+        For i As Integer = 0 To templateLines.Count - 1
+            tmp.Add(templateLines(i))
         Next
         For Each pp As KeyValuePair(Of String, Double) In props
             For jj As Integer = 0 To tmp.Count - 1
