@@ -58,7 +58,7 @@ Module Module1
         Dim Dcase As Long
         Dim cpntr As Integer
         Dim comm As String
-        Dim totalEn As Integer
+        Dim energyFlag As Integer
         Dim val As Double
         Dim i As Integer
         Dim Dcount As Integer
@@ -83,7 +83,7 @@ Module Module1
         End If
 
         ' 0 selects RMS error. Any other value selects percent area difference.
-        totalEn = CInt(My.Application.CommandLineArgs.Item(2))
+        energyFlag = CInt(My.Application.CommandLineArgs.Item(2))
 
         '--- Read the input file with the physical quantities given by the user and process 
         '--- to see dependent and independent quantities ------------------------------------
@@ -286,7 +286,7 @@ Module Module1
                 line = line & CStr(pp.Value) & ";"
             Next
             If checkFile <> "" Then
-                v = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, totalEn)
+                v = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, energyFlag)
             End If
             ' One result line holds all parameter values, then CASE, then the error.
             resultLines.Add(line & v)
@@ -314,7 +314,7 @@ Module Module1
     ''' </summary>
     Function elabora(ByVal templateLines As List(Of String), ByVal props As Dictionary(Of String, Double), _
                      ByVal inputFile As String, ByVal program As String, ByVal outfile As String, _
-                     ByVal punti As List(Of punto), ByVal totalEn As Integer) As Double
+                     ByVal punti As List(Of punto), ByVal energyFlag As Integer) As Double
         Dim tmp As New List(Of String)
         For i As Integer = 0 To templateLines.Count - 1
             tmp.Add(templateLines(i))
@@ -350,7 +350,7 @@ Module Module1
         myProcess.Close()
 
         Dim sr As StreamReader = New StreamReader(outfile, True)
-        Dim misure As New List(Of punto)
+        Dim computed As New List(Of punto)
         Do While sr.Peek() <> -1
             Dim mis As New punto
             Dim temp As String() = sr.ReadLine().Split(";".ToCharArray())
@@ -364,37 +364,37 @@ Module Module1
             End If
             mis.X = CDbl(temp(0))
             mis.Y = CDbl(temp(1))
-            misure.Add(mis)
+            computed.Add(mis)
         Loop
         sr.Close()
 
         Dim val As Double = 0
-        Dim vabe As Double = 0
+        Dim measuredArea As Double = 0
         Dim j As Integer = 0
 
         '-- Integral of the original data
         For j = 1 To punti.Count - 1
             ' Trapezoid area under the measurements. Points (0,0) and (2,4) give 0.5*(0+4)*2 = 4.
-            vabe = vabe + 0.5 * (punti(j).Y + punti(j - 1).Y) * (punti(j).X - punti(j - 1).X)
+            measuredArea = measuredArea + 0.5 * (punti(j).Y + punti(j - 1).Y) * (punti(j).X - punti(j - 1).X)
         Next
 
-        If totalEn = 0 Then
+        If energyFlag = 0 Then
             Dim quantity As Double = 0
-            For j = 0 To misure.Count - 1
+            For j = 0 To computed.Count - 1
                 ' Points are paired by index and X is not compared. More solver points than
                 ' measurements throws.
-                quantity = quantity + (misure(j).Y - punti(j).Y) ^ 2
+                quantity = quantity + (computed(j).Y - punti(j).Y) ^ 2
             Next
             ' An empty solver output gives 0/0, which is NaN.
-            val = Math.Sqrt(quantity / misure.Count)
+            val = Math.Sqrt(quantity / computed.Count)
         Else
-            Dim val1 As Double = 0
-            For j = 1 To misure.Count - 1
-                val1 = val1 + 0.5 * (misure(j).Y + misure(j - 1).Y) * (misure(j).X - misure(j - 1).X)
+            Dim computedArea As Double = 0
+            For j = 1 To computed.Count - 1
+                computedArea = computedArea + 0.5 * (computed(j).Y + computed(j - 1).Y) * (computed(j).X - computed(j - 1).X)
             Next
             ' Percent relative area difference. Areas 4.4 against 4 give 10. A zero measured area
             ' divides by zero.
-            val = Math.Abs((val1 - vabe) / vabe) * 100
+            val = Math.Abs((computedArea - measuredArea) / measuredArea) * 100
         End If
 
         Return val
