@@ -53,7 +53,7 @@ Module Module1
         Dim outfile As String
         Dim line As String
         Dim executable As String
-        Dim now As Integer
+        Dim n As Integer
         Dim resultLines As New List(Of String)
         Dim Dcase As Long
         Dim cpntr As Integer
@@ -214,8 +214,8 @@ Module Module1
         End If
 
         Dim out As New StreamWriter(displacementFile, False)
-        For now = 0 To misure.Count - 1
-            out.WriteLine(misure(now).X)
+        For n = 0 To misure.Count - 1
+            out.WriteLine(misure(n).X)
         Next
         out.Close()
 
@@ -238,15 +238,14 @@ Module Module1
                 '--- First calcolo per le indipendenti
                 For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(includedParams(i).max - includedParams(i).min) / includedParams(i).stp)))
                     val = includedParams(i).min + cpntr * includedParams(i).stp
-                    Dim temp As New Dictionary(Of String, Double)
                     ' Each case starts from a copy of every original value, so only the scanned
                     ' parameter differs.
-                    temp = New Dictionary(Of String, Double)(origparams)
+                    Dim caseValues As New Dictionary(Of String, Double)(origparams)
                     ' CASE 0 marks an independent case and 1 a dependent one. It is also written
                     ' as a column of the result line.
-                    temp.Add("CASE", 0)
-                    temp(includedParams(i).name) = val
-                    cases.Add(temp)
+                    caseValues.Add("CASE", 0)
+                    caseValues(includedParams(i).name) = val
+                    cases.Add(caseValues)
                 Next
             End If
         Next
@@ -262,10 +261,9 @@ Module Module1
             ' Zero-based case index that is split into one step index per dependent parameter.
             Quoziente = Dcase - 1
             Dim prevDiv As Long = 1
-            Dim temp As New Dictionary(Of String, Double)
-            temp = New Dictionary(Of String, Double)(origparams)
-            temp.Add("CASE", 1)
-            cases.Add(temp)
+            Dim caseValues As New Dictionary(Of String, Double)(origparams)
+            caseValues.Add("CASE", 1)
+            cases.Add(caseValues)
             For j = 1 To dependentParams.Count
                 Try
                     ' Any exception in this step is swallowed, so that parameter keeps its value
@@ -274,7 +272,7 @@ Module Module1
                     prevDiv = dependentParams(j).casi
                     Quoziente = Quoziente / prevDiv
                     Quoziente = Math.Truncate(Quoziente)
-                    temp(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * stepIndex(j - 1)
+                    caseValues(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * stepIndex(j - 1)
                 Catch E As Exception
                 End Try
             Next
