@@ -333,13 +333,13 @@ Module Module1
 
         Dim myProcess As New Process
 
-        ' 2. Definisco il nome di quel processo.
+        ' Definisco il nome di quel processo.
         myProcess.StartInfo.FileName = program
 
         myProcess.StartInfo.UseShellExecute = True
         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
-        ' 6. Avvio il processo.
+        ' Avvio il processo.
         myProcess.Start()
 
         ' Blocks with no timeout until the solver exits, so the output file is read only after it
