@@ -42,7 +42,7 @@ Module Module1
         Dim ne As Integer
         Dim templateFile As String
         Dim checkFile As String
-        Dim v As Double
+        Dim caseError As Double
         Dim totalcases As Long
         Dim misure As New List(Of punto)
         Dim displacementFile As String
@@ -284,15 +284,15 @@ Module Module1
                 line = line & CStr(pp.Value) & ";"
             Next
             If checkFile <> "" Then
-                v = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, energyFlag)
+                caseError = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, energyFlag)
             End If
             ' One result line holds all parameter values, then CASE, then the error.
-            resultLines.Add(line & v)
+            resultLines.Add(line & caseError)
             comm = "IndepCase"
             If (cases(cnt)("CASE") = 1) Then
                 comm = "DepCase"
             End If
-            Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & v)
+            Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & caseError)
         Next
 
         Console.WriteLine("End")
@@ -313,21 +313,21 @@ Module Module1
     Function elabora(ByVal templateLines As List(Of String), ByVal props As Dictionary(Of String, Double), _
                      ByVal inputFile As String, ByVal program As String, ByVal outfile As String, _
                      ByVal punti As List(Of punto), ByVal energyFlag As Integer) As Double
-        Dim tmp As New List(Of String)
+        Dim inputLines As New List(Of String)
         For i As Integer = 0 To templateLines.Count - 1
-            tmp.Add(templateLines(i))
+            inputLines.Add(templateLines(i))
         Next
         For Each pp As KeyValuePair(Of String, Double) In props
-            For jj As Integer = 0 To tmp.Count - 1
-                If tmp(jj).Contains("<" & pp.Key & ">") Then
-                    tmp(jj) = tmp(jj).Replace("<" & pp.Key & ">", CStr(pp.Value))
+            For jj As Integer = 0 To inputLines.Count - 1
+                If inputLines(jj).Contains("<" & pp.Key & ">") Then
+                    inputLines(jj) = inputLines(jj).Replace("<" & pp.Key & ">", CStr(pp.Value))
                 End If
             Next
         Next
         '--- Scrivo sul file inputFile temporaneo
         Dim out As New StreamWriter(inputFile, False)
-        For k As Integer = 0 To tmp.Count - 1
-            out.WriteLine(tmp(k))
+        For k As Integer = 0 To inputLines.Count - 1
+            out.WriteLine(inputLines(k))
         Next
         out.Close()
 
