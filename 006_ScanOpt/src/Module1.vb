@@ -33,32 +33,32 @@ Module Module1
         '----------------------------------------------------------------------
         '--- Set dot as decimal number separator . 
         '----------------------------------------------------------------------
-        Dim Deps As New Dictionary(Of Integer, param)
-        Dim Dips As New Dictionary(Of Integer, param)
+        Dim includedParams As New Dictionary(Of Integer, param)
+        Dim dependentParams As New Dictionary(Of Integer, param)
         Dim origparams As New Dictionary(Of String, Double)
         Dim totalDcases As Long
         Dim totalIcases As Long
         Dim ncols As Integer
         Dim ne As Integer
-        Dim x As String
-        Dim y As String
-        Dim v As Double
+        Dim templateFile As String
+        Dim checkFile As String
+        Dim caseError As Double
         Dim totalcases As Long
         Dim misure As New List(Of punto)
-        Dim dmis As String
-        Dim setlist As New List(Of String)
-        Dim alllist As New List(Of Dictionary(Of String, Double))
-        Dim actsty As String
-        Dim ciccio As String
+        Dim displacementFile As String
+        Dim templateLines As New List(Of String)
+        Dim cases As New List(Of Dictionary(Of String, Double))
+        Dim inputFile As String
+        Dim resultFile As String
         Dim outfile As String
         Dim line As String
-        Dim params As String
-        Dim now As Integer
-        Dim constraintsset As New List(Of String)
+        Dim executable As String
+        Dim n As Integer
+        Dim resultLines As New List(Of String)
         Dim Dcase As Long
         Dim cpntr As Integer
         Dim comm As String
-        Dim totalEn As Integer
+        Dim energyFlag As Integer
         Dim val As Double
         Dim i As Integer
         Dim Dcount As Integer
@@ -83,7 +83,7 @@ Module Module1
         End If
 
         ' 0 selects RMS error. Any other value selects percent area difference.
-        totalEn = CInt(My.Application.CommandLineArgs.Item(2))
+        energyFlag = CInt(My.Application.CommandLineArgs.Item(2))
 
         '--- Read the input file with the physical quantities given by the user and process 
         '--- to see dependent and independent quantities ------------------------------------
@@ -110,10 +110,10 @@ Module Module1
                         ' Keys run 1..n over included parameters only, which the loops from 1 to
                         ' ncols rely on.
                         idx += 1
-                        Deps.Add(idx, p)
+                        includedParams.Add(idx, p)
                         If (p.type = "dependent") Then
                             Dcount += 1
-                            Dips.Add(Dcount, p)
+                            dependentParams.Add(Dcount, p)
                         End If
                         If (p.type = "independent") Then
                             Icount += 1
@@ -137,26 +137,26 @@ Module Module1
         Console.WriteLine("--------------------------------------------")
 
         '--- Now check the total number of cases -------------------------------------------
-        ncols = Deps.Count
+        ncols = includedParams.Count
         totalDcases = 1
         totalIcases = 0
         For ne = 1 To ncols
-            Dim minval As Double = Deps(ne).min
-            Dim maxval As Double = Deps(ne).max
-            Dim vstep As Double = Deps(ne).stp
+            Dim minval As Double = includedParams(ne).min
+            Dim maxval As Double = includedParams(ne).max
+            Dim vstep As Double = includedParams(ne).stp
             ' Count includes both ends and, as the independent scan below, stops at max. For example,
             ' min 0, max 1, step 0.25 gives 5, step 0.4 gives 3. A zero step makes the quotient
             ' infinite and CDec throws, outside any Try.
             Dim numcases As Integer = CInt(Math.Truncate(CDec(Math.Abs(maxval - minval) / vstep))) + 1
-            Console.WriteLine(Deps(ne).name & " " & CStr(numcases))
-            Deps(ne).casi = numcases
-            If Deps(ne).type = "dependent" Then
+            Console.WriteLine(includedParams(ne).name & " " & CStr(numcases))
+            includedParams(ne).casi = numcases
+            If includedParams(ne).type = "dependent" Then
                 totalDcases = totalDcases * numcases
                 ' Running product of dependent case counts so far. Counts 3 then 4 give prod 3,
                 ' then 12, and totalDcases 12.
-                Deps(ne).prod = totalDcases
+                includedParams(ne).prod = totalDcases
             End If
-            If Deps(ne).type = "independent" Then
+            If includedParams(ne).type = "independent" Then
                 totalIcases = totalIcases + numcases
             End If
         Next
@@ -174,19 +174,19 @@ Module Module1
             Dim sr As StreamReader = New StreamReader(My.Application.CommandLineArgs.Item(1), True)
             ' The file alternates a header line and a value line.
             sr.ReadLine()  ' header line
-            y = sr.ReadLine()
+            checkFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            params = sr.ReadLine()
+            executable = sr.ReadLine()
             sr.ReadLine()  ' header line
-            x = sr.ReadLine()
+            templateFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            actsty = sr.ReadLine()
+            inputFile = sr.ReadLine()
             sr.ReadLine()  ' header line
             outfile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            dmis = sr.ReadLine()
+            displacementFile = sr.ReadLine()
             sr.ReadLine()  ' header line
-            ciccio = sr.ReadLine()
+            resultFile = sr.ReadLine()
             sr.Close()
         Catch E As Exception
             MsgBox("Error in settings file, the program quits")
@@ -196,9 +196,9 @@ Module Module1
         '----------------------------------------------------------------------
         '--- Open displacement file -------------------------------------------
         '----------------------------------------------------------------------
-        If y <> "" Then
+        If checkFile <> "" Then
             Try
-                Dim sr2 As StreamReader = New StreamReader(y, True)
+                Dim sr2 As StreamReader = New StreamReader(checkFile, True)
                 Do While sr2.Peek() <> -1
                     Dim mis As New punto
                     Dim temp As String() = sr2.ReadLine().Split(";".ToCharArray(), System.StringSplitOptions.RemoveEmptyEntries)
@@ -213,9 +213,9 @@ Module Module1
             End Try
         End If
 
-        Dim out As New StreamWriter(dmis, False)
-        For now = 0 To misure.Count - 1
-            out.WriteLine(misure(now).X)
+        Dim out As New StreamWriter(displacementFile, False)
+        For n = 0 To misure.Count - 1
+            out.WriteLine(misure(n).X)
         Next
         out.Close()
 
@@ -223,9 +223,9 @@ Module Module1
         '--- Read complete line sequence for input and output files
         '----------------------------------------------------------------------
         Try
-            Dim sr As StreamReader = New StreamReader(x, True)
+            Dim sr As StreamReader = New StreamReader(templateFile, True)
             Do While sr.Peek() <> -1
-                setlist.Add(sr.ReadLine())
+                templateLines.Add(sr.ReadLine())
             Loop
             sr.Close()
         Catch E As Exception
@@ -234,77 +234,75 @@ Module Module1
         End Try
 
         For i = 1 To ncols
-            If (Deps(i).type = "independent") Then
+            If (includedParams(i).type = "independent") Then
                 '--- First calcolo per le indipendenti
-                For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(Deps(i).max - Deps(i).min) / Deps(i).stp)))
-                    val = Deps(i).min + cpntr * Deps(i).stp
-                    Dim temp As New Dictionary(Of String, Double)
+                For cpntr = 0 To CInt(Math.Truncate(CDec(Math.Abs(includedParams(i).max - includedParams(i).min) / includedParams(i).stp)))
+                    val = includedParams(i).min + cpntr * includedParams(i).stp
                     ' Each case starts from a copy of every original value, so only the scanned
                     ' parameter differs.
-                    temp = New Dictionary(Of String, Double)(origparams)
+                    Dim caseValues As New Dictionary(Of String, Double)(origparams)
                     ' CASE 0 marks an independent case and 1 a dependent one. It is also written
                     ' as a column of the result line.
-                    temp.Add("CASE", 0)
-                    temp(Deps(i).name) = val
-                    alllist.Add(temp)
+                    caseValues.Add("CASE", 0)
+                    caseValues(includedParams(i).name) = val
+                    cases.Add(caseValues)
                 Next
             End If
         Next
 
 
         '--- Ora tutti i casi delle dipendenti ----------------------------------
-        Dim ProdDiv(Dips.Count) As Long
-        For k = 0 To Dips.Count - 1
-            ProdDiv(k) = 0
+        Dim stepIndex(dependentParams.Count) As Long
+        For k = 0 To dependentParams.Count - 1
+            stepIndex(k) = 0
         Next
         Dim Quoziente As Decimal
         For Dcase = 1 To totalDcases
             ' Zero-based case index that is split into one step index per dependent parameter.
             Quoziente = Dcase - 1
             Dim prevDiv As Long = 1
-            Dim temp As New Dictionary(Of String, Double)
-            temp = New Dictionary(Of String, Double)(origparams)
-            temp.Add("CASE", 1)
-            alllist.Add(temp)
-            For j = 1 To Dips.Count
+            Dim caseValues As New Dictionary(Of String, Double)(origparams)
+            caseValues.Add("CASE", 1)
+            cases.Add(caseValues)
+            For j = 1 To dependentParams.Count
                 Try
                     ' Any exception in this step is swallowed, so that parameter keeps its value
                     ' from origparams for this case.
-                    ProdDiv(j - 1) = CLng(Quoziente Mod Dips(j).casi)
-                    prevDiv = Dips(j).casi
+                    stepIndex(j - 1) = CLng(Quoziente Mod dependentParams(j).casi)
+                    prevDiv = dependentParams(j).casi
                     Quoziente = Quoziente / prevDiv
                     Quoziente = Math.Truncate(Quoziente)
-                    temp(Dips(j).name) = Dips(j).min + Dips(j).stp * ProdDiv(j - 1)
+                    caseValues(dependentParams(j).name) = dependentParams(j).min + dependentParams(j).stp * stepIndex(j - 1)
                 Catch E As Exception
                 End Try
             Next
         Next
 
-        For cnt = 0 To alllist.Count - 1
+        For cnt = 0 To cases.Count - 1
             line = ""
-            For Each pp As KeyValuePair(Of String, Double) In alllist(cnt)
+            For Each pp As KeyValuePair(Of String, Double) In cases(cnt)
                 line = line & CStr(pp.Value) & ";"
             Next
-            If y <> "" Then
-                v = elabora(setlist, alllist(cnt), actsty, params, outfile, misure, totalEn)
+            If checkFile <> "" Then
+                caseError = elabora(templateLines, cases(cnt), inputFile, executable, outfile, misure, energyFlag)
             End If
             ' One result line holds all parameter values, then CASE, then the error.
-            constraintsset.Add(line & v)
+            resultLines.Add(line & caseError)
             comm = "IndepCase"
-            If (alllist(cnt)("CASE") = 1) Then
+            If (cases(cnt)("CASE") = 1) Then
                 comm = "DepCase"
             End If
-            Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & v)
+            Console.WriteLine(comm & " " & cnt + 1 & " sqm=" & caseError)
         Next
 
         Console.WriteLine("End")
 
         '--- Spill to std file ------------------------------------------------
-        Dim suso As StreamWriter = New StreamWriter(ciccio, False)
-        For j As Integer = 0 To constraintsset.Count - 1
-            suso.WriteLine(constraintsset(j))
+        Dim resultWriter As StreamWriter = New StreamWriter(resultFile, False)
+        For j As Integer = 0 To resultLines.Count - 1
+            resultWriter.WriteLine(resultLines(j))
         Next
-        suso.Close()
+        resultWriter.Close()
 
     End Sub
 
@@ -312,36 +310,36 @@ Module Module1
     ''' Replaces each &lt;name&gt; placeholder in the template with that case's value, writes the
     ''' solver input, runs the solver and scores its output against the measurements.
     ''' </summary>
-    Function elabora(ByVal sti As List(Of String), ByVal props As Dictionary(Of String, Double), _
-                     ByVal inpcase As String, ByVal program As String, ByVal outfile As String, _
-                     ByVal punti As List(Of punto), ByVal totalEn As Integer) As Double
-        Dim tmp As New List(Of String)
-        For i As Integer = 0 To sti.Count - 1
-            tmp.Add(sti(i))
+    Function elabora(ByVal templateLines As List(Of String), ByVal props As Dictionary(Of String, Double), _
+                     ByVal inputFile As String, ByVal program As String, ByVal outfile As String, _
+                     ByVal punti As List(Of punto), ByVal energyFlag As Integer) As Double
+        Dim inputLines As New List(Of String)
+        For i As Integer = 0 To templateLines.Count - 1
+            inputLines.Add(templateLines(i))
         Next
         For Each pp As KeyValuePair(Of String, Double) In props
-            For jj As Integer = 0 To tmp.Count - 1
-                If tmp(jj).Contains("<" & pp.Key & ">") Then
-                    tmp(jj) = tmp(jj).Replace("<" & pp.Key & ">", CStr(pp.Value))
+            For jj As Integer = 0 To inputLines.Count - 1
+                If inputLines(jj).Contains("<" & pp.Key & ">") Then
+                    inputLines(jj) = inputLines(jj).Replace("<" & pp.Key & ">", CStr(pp.Value))
                 End If
             Next
         Next
-        '--- Scrivo sul file inpcase temporaneo
-        Dim out As New StreamWriter(inpcase, False)
-        For k As Integer = 0 To tmp.Count - 1
-            out.WriteLine(tmp(k))
+        '--- Scrivo sul file inputFile temporaneo
+        Dim out As New StreamWriter(inputFile, False)
+        For k As Integer = 0 To inputLines.Count - 1
+            out.WriteLine(inputLines(k))
         Next
         out.Close()
 
         Dim myProcess As New Process
 
-        ' 2. Definisco il nome di quel processo.
+        ' Definisco il nome di quel processo.
         myProcess.StartInfo.FileName = program
 
         myProcess.StartInfo.UseShellExecute = True
         myProcess.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
-        ' 6. Avvio il processo.
+        ' Avvio il processo.
         myProcess.Start()
 
         ' Blocks with no timeout until the solver exits, so the output file is read only after it
@@ -350,7 +348,7 @@ Module Module1
         myProcess.Close()
 
         Dim sr As StreamReader = New StreamReader(outfile, True)
-        Dim misure As New List(Of punto)
+        Dim computed As New List(Of punto)
         Do While sr.Peek() <> -1
             Dim mis As New punto
             Dim temp As String() = sr.ReadLine().Split(";".ToCharArray())
@@ -364,37 +362,37 @@ Module Module1
             End If
             mis.X = CDbl(temp(0))
             mis.Y = CDbl(temp(1))
-            misure.Add(mis)
+            computed.Add(mis)
         Loop
         sr.Close()
 
         Dim val As Double = 0
-        Dim vabe As Double = 0
+        Dim measuredArea As Double = 0
         Dim j As Integer = 0
 
         '-- Integral of the original data
         For j = 1 To punti.Count - 1
             ' Trapezoid area under the measurements. Points (0,0) and (2,4) give 0.5*(0+4)*2 = 4.
-            vabe = vabe + 0.5 * (punti(j).Y + punti(j - 1).Y) * (punti(j).X - punti(j - 1).X)
+            measuredArea = measuredArea + 0.5 * (punti(j).Y + punti(j - 1).Y) * (punti(j).X - punti(j - 1).X)
         Next
 
-        If totalEn = 0 Then
+        If energyFlag = 0 Then
             Dim quantity As Double = 0
-            For j = 0 To misure.Count - 1
+            For j = 0 To computed.Count - 1
                 ' Points are paired by index and X is not compared. More solver points than
                 ' measurements throws.
-                quantity = quantity + (misure(j).Y - punti(j).Y) ^ 2
+                quantity = quantity + (computed(j).Y - punti(j).Y) ^ 2
             Next
             ' An empty solver output gives 0/0, which is NaN.
-            val = Math.Sqrt(quantity / misure.Count)
+            val = Math.Sqrt(quantity / computed.Count)
         Else
-            Dim val1 As Double = 0
-            For j = 1 To misure.Count - 1
-                val1 = val1 + 0.5 * (misure(j).Y + misure(j - 1).Y) * (misure(j).X - misure(j - 1).X)
+            Dim computedArea As Double = 0
+            For j = 1 To computed.Count - 1
+                computedArea = computedArea + 0.5 * (computed(j).Y + computed(j - 1).Y) * (computed(j).X - computed(j - 1).X)
             Next
             ' Percent relative area difference. Areas 4.4 against 4 give 10. A zero measured area
             ' divides by zero.
-            val = Math.Abs((val1 - vabe) / vabe) * 100
+            val = Math.Abs((computedArea - measuredArea) / measuredArea) * 100
         End If
 
         Return val
