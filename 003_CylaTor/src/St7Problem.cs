@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.IO;
 using ABiDFEM.ABiDSt7API;
+using ABiDGenericsLib;
 
 namespace CylaTor
 {
@@ -268,19 +269,19 @@ namespace CylaTor
             switch (tok[0])
             {
                 case "B":       // Beam sections
-                    int Shape, Dims, Props;
-                    Shape = 0;
-                    Dims = 0;
-                    Props = 0;
+                    int BeamType, SectionType, MirrorType;
+                    BeamType = 0;
+                    SectionType = 0;
+                    MirrorType = 0;
                     double[] d1 = new double[20];
                     double[] d2 = new double[8];
-                    error = St7APICall.St7GetBeamProperty(FileID, se, ref Shape, ref Dims, ref Props, ref d1[0], ref d2[0]);
+                    error = St7APICall.St7GetBeamProperty(FileID, se, ref BeamType, ref SectionType, ref MirrorType, ref d1[0], ref d2[0]);
                     if (error != 0)
                         return error;
 
-                    switch (Shape)
+                    switch (BeamType)
                     {
-                        case 9:     // Connection
+                        case (int)MemberGroupTypes.eMGtMomentConnection:
                             d1 = new double[6];
                             St7APICall.St7GetConnectionData(FileID, se, ref d1[0]);
                             switch (subsectionType)
@@ -346,7 +347,7 @@ namespace CylaTor
                             error = St7APICall.St7SetConnectionData(FileID, se, ref d1[0]);
                             return error;
 
-                        case 5:     // Point contact
+                        case (int)MemberGroupTypes.eMGtPointContact:
                             d1 = new double[4];
                             int[] contactInts = new int[2];
                             St7APICall.St7GetPointContactData(FileID, se, ref contactInts[0], ref d1[0]);
@@ -395,7 +396,7 @@ namespace CylaTor
                             error = St7APICall.St7SetPointContactData(FileID, se, ref contactInts[0], ref d1[0]);
                             return error;
 
-                        case 1:     // Spring-damper
+                        case (int)MemberGroupTypes.eMGtSpringDamper:
                             d1 = new double[7];
                             St7APICall.St7GetSpringDamperData(FileID, se, ref d1[0]);
                             switch (subsectionType)
@@ -654,9 +655,9 @@ namespace CylaTor
                                     break;
 
                                 default:
-                                    switch (Shape)
+                                    switch (BeamType)
                                     {
-                                        case 4:     // Cutoff bar
+                                        case (int)MemberGroupTypes.eMGtCutBar:
                                             d1 = new double[2];
                                             int[] cutoffInts = new int[2];
                                             St7APICall.St7GetCutoffBarData(FileID, se, ref cutoffInts[0], ref d1[0]);
@@ -687,7 +688,7 @@ namespace CylaTor
                                             error = St7APICall.St7SetCutoffBarData(FileID, se, ref d1[0]);
                                             return error;
 
-                                        case 8:     // Pipe
+                                        case (int)MemberGroupTypes.eMGtPipe:
                                             d1 = new double[4];
                                             St7APICall.St7GetPipeData(FileID, se, ref d1[0]);
                                             switch (subsectionType)
@@ -750,7 +751,7 @@ namespace CylaTor
                                 double[] sectionDims = new double[6];
                                 for (int n = 0; n < sectionDims.Length; ++n)
                                     sectionDims[n] = d1[n + 11];
-                                error = St7APICall.St7SetBeamSectionGeometry(FileID, se, Dims, ref sectionDims[0]);
+                                error = St7APICall.St7SetBeamSectionGeometry(FileID, se, SectionType, ref sectionDims[0]);
                                 if (error == 0)
                                     error = St7APICall.St7CalcBeamSectionProperties(FileID, se, 0);
                             }
