@@ -56,8 +56,7 @@ namespace CylaTor
                     }
                     if (iter >= MaxWriteIter)
                     {
-                        Exception e1 = new Exception("Impossibile scrivere su file.");
-                        throw e1;
+                        throw new Exception("Impossibile scrivere su file.");
                     }
                 }
                 catch (Exception e)
@@ -77,10 +76,10 @@ namespace CylaTor
 
         public override int RunExe()
         {
-            bool WriteFlag = false;
+            bool RetryFlag = false;
             Exception ex = new Exception();
             int iter = 0;
-            int MaxWriteIter = 5;
+            int MaxIter = 5;
             int error=0;
             do
             {
@@ -94,45 +93,44 @@ namespace CylaTor
                     if (error != 0)
                     {
                         Console.WriteLine("Impossibile lanciare il solutore. Codice di errore " + error);
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     error = St7APICall.St7CloseFile(FileID);
                     if (error != 0)
                     {
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     else
-                        WriteFlag = solverError != 0;
-                    if (iter >= MaxWriteIter)
+                        RetryFlag = solverError != 0;
+                    if (iter >= MaxIter)
                     {
-                        Exception e = new Exception("Impossibile lanciare il solutore.");
-                        throw e;
+                        throw new Exception("Impossibile lanciare il solutore.");
                     }
                 }
                 catch (Exception e)
                 {
-                    WriteFlag = true;
+                    RetryFlag = true;
                     error = St7APICall.St7Init();
                     ++iter;
                     ex = e;
-                    if (iter >= MaxWriteIter)
+                    if (iter >= MaxIter)
                         throw ex;
                 }
             }
-            while (WriteFlag);
+            while (RetryFlag);
             return error;
         }
 
         public override int ReadOutput(Dictionary<string, double> OutValues)
         {
-            bool WriteFlag = false;
+            bool RetryFlag = false;
             Exception ex = new Exception();
             int iter = 0;
-            int MaxWriteIter = 5;
+            int MaxIter = 5;
             int error=0;
             do
             {
@@ -165,29 +163,28 @@ namespace CylaTor
                     error = St7APICall.St7CloseFile(FileID);
                     if (error != 0 || readError != 0)
                     {
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     else
-                        WriteFlag = false;
-                    if (iter >= MaxWriteIter)
+                        RetryFlag = false;
+                    if (iter >= MaxIter)
                     {
-                        Exception e = new Exception("Impossibile leggere il file di output");
-                        throw e;
+                        throw new Exception("Impossibile leggere il file di output");
                     }
                 }
                 catch (Exception e)
                 {
-                    WriteFlag = true;
+                    RetryFlag = true;
                     error = St7APICall.St7Init();
                     ++iter;
                     ex = e;
                 }
-                if (iter >= MaxWriteIter)
+                if (iter >= MaxIter)
                     throw ex;
             }
-            while (WriteFlag);
+            while (RetryFlag);
             return error;
         }
 
@@ -829,9 +826,9 @@ namespace CylaTor
                             Console.WriteLine("Attributo " + subsectionType + " non riconosciuto");
                             return -1;
                     }
-                    string[] l = { "MODULUS", "POISSON", "DENSITY" };
-                    List<string> lstring = new List<string>(l);
-                    if (lstring.Contains(subsectionType))
+                    string[] plateMat = { "MODULUS", "POISSON", "DENSITY" };
+                    List<string> lplateMat = new List<string>(plateMat);
+                    if (lplateMat.Contains(subsectionType))
                         error = St7APICall.St7SetPlateIsotropicMaterial(FileID, se, ref d3[0]);
                     else
                         error = St7APICall.St7SetPlateThickness(FileID, se, ref d1[0]);
@@ -982,10 +979,10 @@ namespace CylaTor
                     }
                     int attType = -1;
 
-                    int i=0;
+                    int loadCase=0;
                     if(se2 >= 0)
-                        i = se2;
-                    error = St7APICall.St7GetAttribute(FileID, ElemResType, se, attID, attType, i, ref Attributes[0], ref valid[0], ref userAbsFlag);
+                        loadCase = se2;
+                    error = St7APICall.St7GetAttribute(FileID, ElemResType, se, attID, attType, loadCase, ref Attributes[0], ref valid[0], ref userAbsFlag);
                     if (get)
                     {
                         value = Attributes[valN];
@@ -995,23 +992,23 @@ namespace CylaTor
                     switch (attID)
                     {
                         case 2:
-                            error = St7APICall.St7SetNodeForce3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetNodeForce3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 3:
-                            error = St7APICall.St7SetNodeMoment3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetNodeMoment3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 26:
-                            error = St7APICall.St7SetBeamBeamPreTension1(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetBeamBeamPreTension1(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 53:
-                            error = St7APICall.St7SetPlatePreStress3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetPlatePreStress3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 91:
-                            error = St7APICall.St7SetBrickPreStress3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetBrickPreStress3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         default:
@@ -1116,9 +1113,9 @@ namespace CylaTor
                             break;
                     }
 
-                    int numRes = 0, num1 = 0;
+                    int numPoints = 0, numColumns = 0;
                     forceRes = new double[1024];
-                    error = St7APICall.St7GetPlateResult(FileID, PlateRType, 0, se, se2, 0, 0, ref numRes, ref num1, ref forceRes[0]);
+                    error = St7APICall.St7GetPlateResult(FileID, PlateRType, 0, se, se2, 0, 0, ref numPoints, ref numColumns, ref forceRes[0]);
                     if (error != 0)
                         return error;
 
@@ -1156,10 +1153,10 @@ namespace CylaTor
                     if (!get || se2 < 0)
                         return -1;
 
-                    numRes = 0;
-                    num1 = 0;
+                    numPoints = 0;
+                    numColumns = 0;
                     forceRes = new double[1024];
-                    error = St7APICall.St7GetBrickResult(FileID, 1, 0, se, se2, 0, ref numRes, ref num1, ref forceRes[0]);
+                    error = St7APICall.St7GetBrickResult(FileID, 1, 0, se, se2, 0, ref numPoints, ref numColumns, ref forceRes[0]);
                     if (error != 0)
                         return error;
 
