@@ -22,18 +22,18 @@ namespace CylaTor
 
             string str = "<!" + variable + "!([\\S]+)!>";
             string offsetString = "";
-            Regex x = new Regex(str);
-            if (x.IsMatch(Template))
+            Regex labelRegex = new Regex(str);
+            if (labelRegex.IsMatch(Template))
             {
-                Match y = x.Match(Template);
-                offsetString = y.Groups[1].Value;
+                Match labelMatch = labelRegex.Match(Template);
+                offsetString = labelMatch.Groups[1].Value;
 
                 str = "<!" + offsetString + "!b>([\\S\\s]+)<!"+offsetString+"!e>";
-                Regex x2 = new Regex(str);
-                if (x2.IsMatch(Template))
+                Regex textRegex = new Regex(str);
+                if (textRegex.IsMatch(Template))
                 {
-                    Match y2 = x2.Match(Template);
-                    referenceText = y2.Groups[1].Value;
+                    Match textMatch = textRegex.Match(Template);
+                    referenceText = textMatch.Groups[1].Value;
                 }
                 else
                 {
@@ -72,7 +72,7 @@ namespace CylaTor
             int index = file.IndexOf(referenceText);
             if (index < 0) return null;
 
-            string outputVarible = null;
+            string outputVariable = null;
             index += referenceText.Length;
             file = file.Substring(index);
             System.IO.StringReader reader = new System.IO.StringReader(file);
@@ -86,13 +86,13 @@ namespace CylaTor
             int k = input.IndexOf(followingChar);
             if (k != -1)
             {
-                outputVarible = input.Substring(0, k);
+                outputVariable = input.Substring(0, k);
             }
             else
             {
-                outputVarible = input;
+                outputVariable = input;
             }
-            return outputVarible;
+            return outputVariable;
         }
         #region Proprietà
         public string Label

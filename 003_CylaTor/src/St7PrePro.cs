@@ -76,7 +76,7 @@ namespace CylaTor
 		{
 			string text = "";
 			double[] NewSectionData = new double [0];
-			int[] Stuff;
+			int[] IntegerData;
 			switch (BeamType)
 			{
 					//moment connection
@@ -93,8 +93,8 @@ namespace CylaTor
 					break;
 				case ((int)(@MemberGroupTypes.eMGtPointContact)):
 					SectionData = new double[4];
-					Stuff = new int[5];
-					St7APICall.St7GetPointContactData (fileindex, Index, ref Stuff[0], ref SectionData[0]);
+					IntegerData = new int[5];
+					St7APICall.St7GetPointContactData (fileindex, Index, ref IntegerData[0], ref SectionData[0]);
 					text = text + "\n//Beam Property no. " + Index + ", Type: Point Contact";
 					text = text + "\nB_" + Index + "_KIN: " + SectionData[0];
 					text = text + "\nB_" + Index + "_FRICT1: " + SectionData[1];
@@ -246,9 +246,9 @@ namespace CylaTor
 					switch (BeamType)
 					{
 						case ((int)(@MemberGroupTypes.eMGtCutBar)):
-							Stuff = new int[2];
+							IntegerData = new int[2];
 							NewSectionData = new double[2];
-							St7APICall.St7GetCutoffBarData (fileindex, Index, ref Stuff[0], ref NewSectionData[0]);
+							St7APICall.St7GetCutoffBarData (fileindex, Index, ref IntegerData[0], ref NewSectionData[0]);
 							text += "\n//CutOff Properties";
 							text = text + "\nB_" + Index + "_TENSMAX: " + NewSectionData[0];
 							text = text + "\nB_" + Index + "_COMPRMAX: " + NewSectionData[1];
