@@ -120,8 +120,6 @@ namespace CylaTor
         /// <param name="ConstrObjFile"></param>
         public void CopyFiles(string GAFile, string RangeFile, string ConstrObjFile)
         {
-            string SolFolder = Directory.GetParent(projectLabel).ToString();
-
             File.Copy(script, projectLabel + Path.AltDirectorySeparatorChar + script);
 
             //Lavoro sui template
@@ -231,13 +229,13 @@ namespace CylaTor
             OutputProjectVariables = new List<string>();
             OutputTransfertVariables = new List<EvalParameter>();
 
-            string temp; string variable = ""; string[] data = new string[0];
+            string line; string variable = ""; string[] data = new string[0];
 
-            StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
+            StreamReader file = new StreamReader(path, true); In_Out parser = new In_Out();
 
             try
             {
-                temp = file.ReadLine(); for (; file1.recu_command(temp, ref variable, ref data) != -1; temp = file.ReadLine())
+                line = file.ReadLine(); for (; parser.recu_command(line, ref variable, ref data) != -1; line = file.ReadLine())
                     switch (data.Length)
                     {
                         case 0:
@@ -254,10 +252,10 @@ namespace CylaTor
                             OutputObjectives.Add(new EvalObj(variable, data[0], typeOfObjective));
                             break; //OBJ
                         case 4:
-                            string opt = data[0]; double limit = Convert.ToDouble(data[1]);
+                            string formula = data[0]; double factor = Convert.ToDouble(data[1]);
                             double lbound = Math.Min(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
                             double ubound = Math.Max(Convert.ToDouble(data[3]), Convert.ToDouble(data[2]));
-                            OutputConstraints.Add(new EvalConstr(variable, opt, limit, lbound, ubound)); break; 
+                            OutputConstraints.Add(new EvalConstr(variable, formula, factor, lbound, ubound)); break; 
                     }
             }
             finally
@@ -282,15 +280,15 @@ namespace CylaTor
             InputDblVariables = new Dictionary<string, List<IParameter<double>>>();
             InputTransfertVariables = new List<EvalParameter>(); //Non ci sono vincoli perche implicitamente sempre verificati
 
-            string temp1; string variable = ""; double[] arrayD = new double[0]; string[] arrayS = new string[0];
+            string line; string variable = ""; double[] arrayD = new double[0]; string[] arrayS = new string[0];
 
-            StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
+            StreamReader file = new StreamReader(path, true); In_Out parser = new In_Out();
 
             try
             {
-                temp1 = file.ReadLine(); for (; file1.recu_command(temp1, ref variable, ref arrayD) != -1; temp1 = file.ReadLine())
+                line = file.ReadLine(); for (; parser.recu_command(line, ref variable, ref arrayD) != -1; line = file.ReadLine())
                 {
-                    if (file1.recu_command(temp1, ref variable, ref arrayD) != -2)
+                    if (parser.recu_command(line, ref variable, ref arrayD) != -2)
                     {
                         if (arrayD.Length == 1 || arrayD.Length == 3)
                         {
@@ -309,10 +307,10 @@ namespace CylaTor
                             Parameter<double> v = new Parameter<double>(variable, lowBnd, step, loops); //stupido creare un'oggetto per portarmi dietro due dati ma nell'evolutionaryalgorithm devo fare mutazioni e crossover e questi vanno fatti su oggetti di tipo parameter
 
                             // Calcolo l'upper bound cosi da avere un elenco di valori standard
-                            double temp = v.LowerBound; v.UpperBound = v.LowerBound + v.Step * (v.NumberOfElements - 1);
+                            double value = v.LowerBound; v.UpperBound = v.LowerBound + v.Step * (v.NumberOfElements - 1);
 
                             v.Values.Add(v.LowerBound); for (int pp = 1; pp < v.NumberOfElements - 1; pp++)
-                            { temp = temp + v.Step; v.Values.Add(temp); }
+                            { value = value + v.Step; v.Values.Add(value); }
                             if (arrayD.Length == 3) v.Values.Add(v.UpperBound);
 
                             InputDblVariables[variable] = new List<IParameter<double>>(); InputDblVariables[variable].Add(v);
@@ -320,7 +318,7 @@ namespace CylaTor
                     }
                     else
                     {
-                        file1.recu_command(temp1, ref variable, ref arrayS);
+                        parser.recu_command(line, ref variable, ref arrayS);
 
                         if (arrayS.Length > 0)
                         {
@@ -365,29 +363,29 @@ namespace CylaTor
         List<IParameter<double>> VarsFromDB(string DB)
         {
             //Leggo il DB
-            StreamReader file = new StreamReader(DB); In_Out file1 = new In_Out();
-            string file2 = file1.cleanFromComments(file); file.Close(); TextReader file3 = new StringReader(file2);
+            StreamReader file = new StreamReader(DB); In_Out parser = new In_Out();
+            string text = parser.cleanFromComments(file); file.Close(); TextReader textReader = new StringReader(text);
 
             // Acquisisco la valenza delle colonne e le relative liste
-            string[] tempstr = file3.ReadLine().Split(','); Dictionary<string, List<double>> labels = new Dictionary<string, List<double>>();
-            for (int pp = 0; pp < tempstr.Length; pp++) { tempstr[pp] = tempstr[pp].Trim(); labels[tempstr[pp]] = new List<double>(); }
+            string[] headers = textReader.ReadLine().Split(','); Dictionary<string, List<double>> labels = new Dictionary<string, List<double>>();
+            for (int pp = 0; pp < headers.Length; pp++) { headers[pp] = headers[pp].Trim(); labels[headers[pp]] = new List<double>(); }
 
             // Acquisce il resto del DB
-            string filetemp = file3.ReadLine(); while (filetemp != null)
+            string line = textReader.ReadLine(); while (line != null)
             {
-                string[] row = filetemp.Split(','); double[] row1 = new double[row.Length]; try
+                string[] row = line.Split(','); double[] values = new double[row.Length]; try
                 {
-                    for (int pp = 0; pp < row.Length; pp++) row1[pp] = Convert.ToDouble(row[pp]);
+                    for (int pp = 0; pp < row.Length; pp++) values[pp] = Convert.ToDouble(row[pp]);
                 }
-                catch (Exception) { row1 = new double[0]; }
-                if (row1.Length == tempstr.Length)
+                catch (Exception) { values = new double[0]; }
+                if (values.Length == headers.Length)
                 {
-                    for (int pp = 0; pp < row1.Length; pp++)
-                        labels[tempstr[pp]].Add(row1[pp]);
+                    for (int pp = 0; pp < values.Length; pp++)
+                        labels[headers[pp]].Add(values[pp]);
                 }
-                filetemp = file3.ReadLine();
+                line = textReader.ReadLine();
             }
-            file3.Close();
+            textReader.Close();
 
             // Populo la lista che sarà compatibile con InputDblVariables[variable]
             List<IParameter<double>> lista = new List<IParameter<double>>();

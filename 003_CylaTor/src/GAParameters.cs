@@ -25,9 +25,9 @@ namespace CylaTor
         {
             string variable = ""; string[] data = new string[0];
 
-            StreamReader file = new StreamReader(path, true); In_Out file1 = new In_Out();
+            StreamReader file = new StreamReader(path, true); In_Out parser = new In_Out();
 
-            for (string temp = file.ReadLine(); file1.recu_command(temp, ref variable, ref data) != -1; temp = file.ReadLine())
+            for (string line = file.ReadLine(); parser.recu_command(line, ref variable, ref data) != -1; line = file.ReadLine())
             {
                 FieldInfo field = GetType().GetField(variable);
                 if (data.Length == 0) continue;
