@@ -76,7 +76,6 @@ namespace CylaTor
             }
             set
             {
-                EvolutionObjective o = value;
             }
         }
         /// <summary>
@@ -132,17 +131,17 @@ namespace CylaTor
                 Dict = new Dictionary<string, double>();
                 for (int j = 0; j < GA_Algorithm.InputIntVariables.Count; j++)
                 {
-                    int vartmp = population[i].Phenotype[j];
-                    string var = GA_Algorithm.InputIntVariables[j].Label;
+                    int geneIndex = population[i].Phenotype[j];
+                    string label = GA_Algorithm.InputIntVariables[j].Label;
 
-                    foreach (IParameter<double> param in GA_Algorithm.InputDblVariables[var])
+                    foreach (IParameter<double> param in GA_Algorithm.InputDblVariables[label])
                     {
-                        string varname = var;
-                        if (GA_Algorithm.InputDblVariables[var].Count != 1)
+                        string varname = label;
+                        if (GA_Algorithm.InputDblVariables[label].Count != 1)
                             varname += "_" + param.Label;
-                        double valueinfolder = param.Values[vartmp];
-                        Dict[varname] = valueinfolder;
-                        ind_tmp.Phenotype.Add(valueinfolder);
+                        double value = param.Values[geneIndex];
+                        Dict[varname] = value;
+                        ind_tmp.Phenotype.Add(value);
                     }
                 }
 

@@ -53,16 +53,16 @@ namespace CylaTor
             #endregion
 
             Console.Write("\nInizializzazione del problema...");
-            GAController GA1 = new GAController("GA_Parameters.txt", "InputVariables.txt", "OutputVariables.txt");
-            if (isrestart) GA1.DOE = new UserIntDOE(GA1.DOE, restartFile);
+            GAController GA = new GAController("GA_Parameters.txt", "InputVariables.txt", "OutputVariables.txt");
+            if (isrestart) GA.DOE = new UserIntDOE(GA.DOE, restartFile);
 
-            if (new FileInfo(GA1.script).Extension == ".st7")
+            if (new FileInfo(GA.script).Extension == ".st7")
             {
-                prob = new St7Problem(GA1);
+                prob = new St7Problem(GA);
             }
             else
             {
-                prob = new GenericProblem(GA1);
+                prob = new GenericProblem(GA);
             }
             Console.WriteLine("completata!");
             
@@ -139,7 +139,7 @@ namespace CylaTor
             switch (probl.GA_Algorithm.DOE.GetType().ToString())
             {
                 case "ABiDEvoCOM.EvoCOM_improved.UserIntDOE":
-                    DOE = new UserIntDOE(((UserIntDOE)(object)probl.GA_Algorithm.DOE).ExtraDOE);
+                    DOE = new UserIntDOE(((UserIntDOE)probl.GA_Algorithm.DOE).ExtraDOE);
                     break;
                 default:
                     DOE = new UserIntDOE(probl.GA_Algorithm.DOE);
