@@ -80,7 +80,7 @@ namespace CylaTor
 			switch (BeamType)
 			{
 					//moment connection
-				case ((int)(@MemberGroupTypes.eMGtMomentConnection)):
+				case (int)MemberGroupTypes.eMGtMomentConnection:
 					SectionData = new double[6];
 					St7APICall.St7GetConnectionData(fileindex, Index, ref SectionData[0]);
 					text = text + "\n//Beam Property no. " + Index + ", Type: Connection";
@@ -91,7 +91,7 @@ namespace CylaTor
 					text = text + "\nB_" + Index + "_KB2: " + SectionData[4];
 					text = text + "\nB_" + Index + "_KT: " + SectionData[5];
 					break;
-				case ((int)(@MemberGroupTypes.eMGtPointContact)):
+				case (int)MemberGroupTypes.eMGtPointContact:
 					SectionData = new double[4];
 					IntegerData = new int[5];
 					St7APICall.St7GetPointContactData (fileindex, Index, ref IntegerData[0], ref SectionData[0]);
@@ -101,7 +101,7 @@ namespace CylaTor
 					text = text + "\nB_" + Index + "_FRICT2: " + SectionData[2];
 					text = text + "\nB_" + Index + "_TENSMAX: " + SectionData[3];
 					break;
-				case ((int)(@MemberGroupTypes.eMGtSpringDamper)):
+				case (int)MemberGroupTypes.eMGtSpringDamper:
 					SectionData = new double[7];
 					St7APICall.St7GetSpringDamperData(fileindex, Index, ref SectionData[0]);
 					text = text + "\n//Beam Property no. " + Index + ", Type: Spring Damper";
@@ -113,34 +113,34 @@ namespace CylaTor
 					text = text + "\nB_" + Index + "_VISCT: " + SectionData[5];
 					text = text + "\nB_" + Index + "_MASS: " + SectionData[6];
 					break;
-				case ((int)(@MemberGroupTypes.eMGtTie)):
+				case (int)MemberGroupTypes.eMGtTie:
 					break;
 				
 				default:
 					switch (SectionType)
 					{
-						case ((int)(@BeamSectionTypes.eBSTcirc)):
+						case (int)BeamSectionTypes.eBSTcirc:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Circular Solid";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTcric)):
+						case (int)BeamSectionTypes.eBSTcric:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Circular Hollow";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_T1: " + SectionData[14];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTsq)):
+						case (int)BeamSectionTypes.eBSTsq:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Square Solid";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTsqh)):
+						case (int)BeamSectionTypes.eBSTsqh:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Square Hollow";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							text = text + "\nB_" + Index + "_T1: " + SectionData[14];
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTlic)):
+						case (int)BeamSectionTypes.eBSTlic:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Lip Channel";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -149,7 +149,7 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							text = text + "\nB_" + Index + "_T3: " + SectionData[16];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTthc)):
+						case (int)BeamSectionTypes.eBSTthc:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Top Hat Channel";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -158,7 +158,7 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							text = text + "\nB_" + Index + "_T3: " + SectionData[16];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTic)):
+						case (int)BeamSectionTypes.eBSTic:
 							text = text + "\n//Beam Property no. " + Index + ", Type: I Section";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -167,7 +167,7 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							text = text + "\nB_" + Index + "_T3: " + SectionData[16];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTtnc)):
+						case (int)BeamSectionTypes.eBSTtnc:
 							text = text + "\n//Beam Property no. " + Index + ", Type: T Section";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -176,14 +176,14 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							text = text + "\nB_" + Index + "_T3: " + SectionData[16];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTang)):
+						case (int)BeamSectionTypes.eBSTang:
 							text = text + "\n//Beam Property no. " + Index + ", Type: L Section";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							text = text + "\nB_" + Index + "_T1: " + SectionData[14];
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTzed)):
+						case (int)BeamSectionTypes.eBSTzed:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Z Section";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -192,13 +192,13 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							text = text + "\nB_" + Index + "_T3: " + SectionData[16];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTsqt)):
+						case (int)BeamSectionTypes.eBSTsqt:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Trapezoid Solid";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							text = text + "\nB_" + Index + "_D3: " + SectionData[13];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTsqth)):
+						case (int)BeamSectionTypes.eBSTsqth:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Trapezoid Hollow";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -206,19 +206,19 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_T1: " + SectionData[14];
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTtrs)):
+						case (int)BeamSectionTypes.eBSTtrs:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Triangle Solid";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTtrh)):
+						case (int)BeamSectionTypes.eBSTtrh:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Triangle Hollow";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
 							text = text + "\nB_" + Index + "_T1: " + SectionData[14];
 							text = text + "\nB_" + Index + "_T2: " + SectionData[15];
 							break;
-						case ((int)(@BeamSectionTypes.eBSTcruc)):
+						case (int)BeamSectionTypes.eBSTcruc:
 							text = text + "\n//Beam Property no. " + Index + ", Type: Cruciform";
 							text = text + "\nB_" + Index + "_D1: " + SectionData[11];
 							text = text + "\nB_" + Index + "_D2: " + SectionData[12];
@@ -245,7 +245,7 @@ namespace CylaTor
 					text = text + "\nB_" + Index + "_DENSITY: " + Material[2];
 					switch (BeamType)
 					{
-						case ((int)(@MemberGroupTypes.eMGtCutBar)):
+						case (int)MemberGroupTypes.eMGtCutBar:
 							IntegerData = new int[2];
 							NewSectionData = new double[2];
 							St7APICall.St7GetCutoffBarData (fileindex, Index, ref IntegerData[0], ref NewSectionData[0]);
@@ -253,7 +253,7 @@ namespace CylaTor
 							text = text + "\nB_" + Index + "_TENSMAX: " + NewSectionData[0];
 							text = text + "\nB_" + Index + "_COMPRMAX: " + NewSectionData[1];
 							break;
-						case ((int)(@MemberGroupTypes.eMGtPipe)):
+						case (int)MemberGroupTypes.eMGtPipe:
 							NewSectionData = new double[4];
 							St7APICall.St7GetPipeData (fileindex, Index, ref NewSectionData[0]);
 							text += "\n//Pipe Properties";
