@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.IO;
 using ABiDFEM.ABiDSt7API;
+using ABiDGenericsLib;
 
 namespace CylaTor
 {
@@ -55,8 +56,7 @@ namespace CylaTor
                     }
                     if (iter >= MaxWriteIter)
                     {
-                        Exception e1 = new Exception("Impossibile scrivere su file.");
-                        throw e1;
+                        throw new Exception("Impossibile scrivere su file.");
                     }
                 }
                 catch (Exception e)
@@ -76,10 +76,10 @@ namespace CylaTor
 
         public override int RunExe()
         {
-            bool WriteFlag = false;
+            bool RetryFlag = false;
             Exception ex = new Exception();
             int iter = 0;
-            int MaxWriteIter = 5;
+            int MaxIter = 5;
             int error=0;
             do
             {
@@ -93,45 +93,44 @@ namespace CylaTor
                     if (error != 0)
                     {
                         Console.WriteLine("Impossibile lanciare il solutore. Codice di errore " + error);
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     error = St7APICall.St7CloseFile(FileID);
                     if (error != 0)
                     {
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     else
-                        WriteFlag = solverError != 0;
-                    if (iter >= MaxWriteIter)
+                        RetryFlag = solverError != 0;
+                    if (iter >= MaxIter)
                     {
-                        Exception e = new Exception("Impossibile lanciare il solutore.");
-                        throw e;
+                        throw new Exception("Impossibile lanciare il solutore.");
                     }
                 }
                 catch (Exception e)
                 {
-                    WriteFlag = true;
+                    RetryFlag = true;
                     error = St7APICall.St7Init();
                     ++iter;
                     ex = e;
-                    if (iter >= MaxWriteIter)
+                    if (iter >= MaxIter)
                         throw ex;
                 }
             }
-            while (WriteFlag);
+            while (RetryFlag);
             return error;
         }
 
         public override int ReadOutput(Dictionary<string, double> OutValues)
         {
-            bool WriteFlag = false;
+            bool RetryFlag = false;
             Exception ex = new Exception();
             int iter = 0;
-            int MaxWriteIter = 5;
+            int MaxIter = 5;
             int error=0;
             do
             {
@@ -164,29 +163,28 @@ namespace CylaTor
                     error = St7APICall.St7CloseFile(FileID);
                     if (error != 0 || readError != 0)
                     {
-                        WriteFlag = true;
+                        RetryFlag = true;
                         error = St7APICall.St7Init();
                         ++iter;
                     }
                     else
-                        WriteFlag = false;
-                    if (iter >= MaxWriteIter)
+                        RetryFlag = false;
+                    if (iter >= MaxIter)
                     {
-                        Exception e = new Exception("Impossibile leggere il file di output");
-                        throw e;
+                        throw new Exception("Impossibile leggere il file di output");
                     }
                 }
                 catch (Exception e)
                 {
-                    WriteFlag = true;
+                    RetryFlag = true;
                     error = St7APICall.St7Init();
                     ++iter;
                     ex = e;
                 }
-                if (iter >= MaxWriteIter)
+                if (iter >= MaxIter)
                     throw ex;
             }
-            while (WriteFlag);
+            while (RetryFlag);
             return error;
         }
 
@@ -268,19 +266,19 @@ namespace CylaTor
             switch (tok[0])
             {
                 case "B":       // Beam sections
-                    int Shape, Dims, Props;
-                    Shape = 0;
-                    Dims = 0;
-                    Props = 0;
+                    int BeamType, SectionType, MirrorType;
+                    BeamType = 0;
+                    SectionType = 0;
+                    MirrorType = 0;
                     double[] d1 = new double[20];
                     double[] d2 = new double[8];
-                    error = St7APICall.St7GetBeamProperty(FileID, se, ref Shape, ref Dims, ref Props, ref d1[0], ref d2[0]);
+                    error = St7APICall.St7GetBeamProperty(FileID, se, ref BeamType, ref SectionType, ref MirrorType, ref d1[0], ref d2[0]);
                     if (error != 0)
                         return error;
 
-                    switch (Shape)
+                    switch (BeamType)
                     {
-                        case 9:     // Connection
+                        case (int)MemberGroupTypes.eMGtMomentConnection:
                             d1 = new double[6];
                             St7APICall.St7GetConnectionData(FileID, se, ref d1[0]);
                             switch (subsectionType)
@@ -346,7 +344,7 @@ namespace CylaTor
                             error = St7APICall.St7SetConnectionData(FileID, se, ref d1[0]);
                             return error;
 
-                        case 5:     // Point contact
+                        case (int)MemberGroupTypes.eMGtPointContact:
                             d1 = new double[4];
                             int[] contactInts = new int[2];
                             St7APICall.St7GetPointContactData(FileID, se, ref contactInts[0], ref d1[0]);
@@ -395,7 +393,7 @@ namespace CylaTor
                             error = St7APICall.St7SetPointContactData(FileID, se, ref contactInts[0], ref d1[0]);
                             return error;
 
-                        case 1:     // Spring-damper
+                        case (int)MemberGroupTypes.eMGtSpringDamper:
                             d1 = new double[7];
                             St7APICall.St7GetSpringDamperData(FileID, se, ref d1[0]);
                             switch (subsectionType)
@@ -654,9 +652,9 @@ namespace CylaTor
                                     break;
 
                                 default:
-                                    switch (Shape)
+                                    switch (BeamType)
                                     {
-                                        case 4:     // Cutoff bar
+                                        case (int)MemberGroupTypes.eMGtCutBar:
                                             d1 = new double[2];
                                             int[] cutoffInts = new int[2];
                                             St7APICall.St7GetCutoffBarData(FileID, se, ref cutoffInts[0], ref d1[0]);
@@ -687,7 +685,7 @@ namespace CylaTor
                                             error = St7APICall.St7SetCutoffBarData(FileID, se, ref d1[0]);
                                             return error;
 
-                                        case 8:     // Pipe
+                                        case (int)MemberGroupTypes.eMGtPipe:
                                             d1 = new double[4];
                                             St7APICall.St7GetPipeData(FileID, se, ref d1[0]);
                                             switch (subsectionType)
@@ -750,7 +748,7 @@ namespace CylaTor
                                 double[] sectionDims = new double[6];
                                 for (int n = 0; n < sectionDims.Length; ++n)
                                     sectionDims[n] = d1[n + 11];
-                                error = St7APICall.St7SetBeamSectionGeometry(FileID, se, Dims, ref sectionDims[0]);
+                                error = St7APICall.St7SetBeamSectionGeometry(FileID, se, SectionType, ref sectionDims[0]);
                                 if (error == 0)
                                     error = St7APICall.St7CalcBeamSectionProperties(FileID, se, 0);
                             }
@@ -828,9 +826,9 @@ namespace CylaTor
                             Console.WriteLine("Attributo " + subsectionType + " non riconosciuto");
                             return -1;
                     }
-                    string[] l = { "MODULUS", "POISSON", "DENSITY" };
-                    List<string> lstring = new List<string>(l);
-                    if (lstring.Contains(subsectionType))
+                    string[] plateMat = { "MODULUS", "POISSON", "DENSITY" };
+                    List<string> lplateMat = new List<string>(plateMat);
+                    if (lplateMat.Contains(subsectionType))
                         error = St7APICall.St7SetPlateIsotropicMaterial(FileID, se, ref d3[0]);
                     else
                         error = St7APICall.St7SetPlateThickness(FileID, se, ref d1[0]);
@@ -981,10 +979,10 @@ namespace CylaTor
                     }
                     int attType = -1;
 
-                    int i=0;
+                    int loadCase=0;
                     if(se2 >= 0)
-                        i = se2;
-                    error = St7APICall.St7GetAttribute(FileID, ElemResType, se, attID, attType, i, ref Attributes[0], ref valid[0], ref userAbsFlag);
+                        loadCase = se2;
+                    error = St7APICall.St7GetAttribute(FileID, ElemResType, se, attID, attType, loadCase, ref Attributes[0], ref valid[0], ref userAbsFlag);
                     if (get)
                     {
                         value = Attributes[valN];
@@ -994,23 +992,23 @@ namespace CylaTor
                     switch (attID)
                     {
                         case 2:
-                            error = St7APICall.St7SetNodeForce3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetNodeForce3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 3:
-                            error = St7APICall.St7SetNodeMoment3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetNodeMoment3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 26:
-                            error = St7APICall.St7SetBeamBeamPreTension1(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetBeamBeamPreTension1(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 53:
-                            error = St7APICall.St7SetPlatePreStress3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetPlatePreStress3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         case 91:
-                            error = St7APICall.St7SetBrickPreStress3(FileID, se, i, ref Attributes[0]);
+                            error = St7APICall.St7SetBrickPreStress3(FileID, se, loadCase, ref Attributes[0]);
                             break;
 
                         default:
@@ -1115,9 +1113,9 @@ namespace CylaTor
                             break;
                     }
 
-                    int numRes = 0, num1 = 0;
+                    int numPoints = 0, numColumns = 0;
                     forceRes = new double[1024];
-                    error = St7APICall.St7GetPlateResult(FileID, PlateRType, 0, se, se2, 0, 0, ref numRes, ref num1, ref forceRes[0]);
+                    error = St7APICall.St7GetPlateResult(FileID, PlateRType, 0, se, se2, 0, 0, ref numPoints, ref numColumns, ref forceRes[0]);
                     if (error != 0)
                         return error;
 
@@ -1155,10 +1153,10 @@ namespace CylaTor
                     if (!get || se2 < 0)
                         return -1;
 
-                    numRes = 0;
-                    num1 = 0;
+                    numPoints = 0;
+                    numColumns = 0;
                     forceRes = new double[1024];
-                    error = St7APICall.St7GetBrickResult(FileID, 1, 0, se, se2, 0, ref numRes, ref num1, ref forceRes[0]);
+                    error = St7APICall.St7GetBrickResult(FileID, 1, 0, se, se2, 0, ref numPoints, ref numColumns, ref forceRes[0]);
                     if (error != 0)
                         return error;
 
