@@ -1,5 +1,5 @@
 // Example of the Utilities library: run from the project root with
-//   csharp -r:build/app/binopt/Utilities.dll 008_Utilities/example.cs
+//   csharp -r:build/app/binopt/Utilities.dll Utilities/example.cs
 using Utilities;
 using Utilities.MathParser;
 using Utilities.SolnoLorCollections;
