@@ -3,7 +3,7 @@ Imports System.Globalization
 Imports System.IO
 Imports Xunit
 
-' ScanOpt run as the scan optimizer (AnalysisForm.14) runs it: sparam-hdm.txt, scanopt.txt,
+' ScanOpt run as the scan optimizer (AnalysisForm.ScanOptAndPivot) runs it: sparam-hdm.txt, scanopt.txt,
 ' optimorig.csv and the hold-down template in the working folder, with the routine (hd.exe).
 Public Class ScanOptTests
     Shared ReadOnly Root As String = FindRoot()
