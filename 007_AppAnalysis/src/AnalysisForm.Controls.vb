@@ -6,10 +6,6 @@ Partial Public Class AnalysisForm
 
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents StepCountBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents MinValueBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents MaxValueBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents PrecisionBox As System.Windows.Forms.NumericUpDown
     Friend WithEvents UnitsLabel As System.Windows.Forms.Label
     Friend WithEvents MinLabel As System.Windows.Forms.Label
     Friend WithEvents MaxLabel As System.Windows.Forms.Label
@@ -20,45 +16,20 @@ Partial Public Class AnalysisForm
     Friend WithEvents ProjectOpenDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents ProjectSaveDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents MainToolStrip As System.Windows.Forms.ToolStrip
-    Friend WithEvents OpenButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SaveButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ExportButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents RunButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ResultLabel As System.Windows.Forms.Label
     Friend WithEvents SecondImportDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents BrowseButton As System.Windows.Forms.Button
-    Friend WithEvents ColorSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents FileMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents HelpMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ShowLegendCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents LineWidthBox As System.Windows.Forms.NumericUpDown
     Friend WithEvents ExportAsDialog As System.Windows.Forms.SaveFileDialog
-    Friend WithEvents ViewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GraphControl As ZedGraph.ZedGraphControl
     Friend WithEvents ClearButton As System.Windows.Forms.Button
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents IntervalBox As System.Windows.Forms.NumericUpDown
     Friend WithEvents AutoScaleCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents ResetButton As System.Windows.Forms.Button
-    Friend WithEvents ToolSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents ZoomMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PanMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents UndoSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents CopyMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents PasteMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents DeleteButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ExportSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents SettingsMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents AboutMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GridCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ExitMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents GraphContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents CurveMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ToggleButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ColorPickerSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents LegendMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ScaleMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents GridMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents DataGrid As System.Windows.Forms.DataGridView
     Friend WithEvents SecondDataGrid As System.Windows.Forms.DataGridView
 

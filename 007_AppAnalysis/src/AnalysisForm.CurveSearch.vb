@@ -250,7 +250,7 @@ Partial Public Class AnalysisForm
 
 #Region " Event Functions "
 
-    Private Sub OnCalculateClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToggleButton.Click
+    Private Sub OnCalculateClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalibrateButton.Click
         RunAnalysis()
 
     End Sub

@@ -8,10 +8,10 @@ Partial Class AnalysisForm
     Private Sub InitializeComponent()
         Me.Components = New System.ComponentModel.Container
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(AnalysisForm))
-        Me.StepCountBox = New System.Windows.Forms.NumericUpDown
-        Me.MinValueBox = New System.Windows.Forms.NumericUpDown
-        Me.MaxValueBox = New System.Windows.Forms.NumericUpDown
-        Me.PrecisionBox = New System.Windows.Forms.NumericUpDown
+        Me.YMinInput = New System.Windows.Forms.NumericUpDown
+        Me.YMaxInput = New System.Windows.Forms.NumericUpDown
+        Me.XMinInput = New System.Windows.Forms.NumericUpDown
+        Me.XMaxInput = New System.Windows.Forms.NumericUpDown
         Me.UnitsLabel = New System.Windows.Forms.Label
         Me.MinLabel = New System.Windows.Forms.Label
         Me.MaxLabel = New System.Windows.Forms.Label
@@ -22,35 +22,35 @@ Partial Class AnalysisForm
         Me.ProjectOpenDialog = New System.Windows.Forms.OpenFileDialog
         Me.ProjectSaveDialog = New System.Windows.Forms.SaveFileDialog
         Me.MainToolStrip = New System.Windows.Forms.ToolStrip
-        Me.DeleteButton = New System.Windows.Forms.ToolStripButton
-        Me.UndoSplitButton = New System.Windows.Forms.ToolStripSplitButton
-        Me.CopyMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.PasteMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ExportButton = New System.Windows.Forms.ToolStripButton
+        Me.NewButton = New System.Windows.Forms.ToolStripButton
+        Me.ImportSplitButton = New System.Windows.Forms.ToolStripSplitButton
+        Me.ImportCsvMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ImportImageMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.LoadDataButton = New System.Windows.Forms.ToolStripButton
         Me.SaveButton = New System.Windows.Forms.ToolStripButton
-        Me.OpenButton = New System.Windows.Forms.ToolStripButton
-        Me.ToggleButton = New System.Windows.Forms.ToolStripButton
-        Me.ColorSplitButton = New System.Windows.Forms.ToolStripSplitButton
-        Me.FileMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.HelpMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ExitMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ViewMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ExportSplitButton = New System.Windows.Forms.ToolStripSplitButton
-        Me.SettingsMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.AboutMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.RunButton = New System.Windows.Forms.ToolStripButton
-        Me.ToolSplitButton = New System.Windows.Forms.ToolStripSplitButton
-        Me.ZoomMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.PanMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ColorPickerSplitButton = New System.Windows.Forms.ToolStripSplitButton
-        Me.LegendMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.ScaleMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.GridMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.PlotButton = New System.Windows.Forms.ToolStripButton
+        Me.CalibrateButton = New System.Windows.Forms.ToolStripButton
+        Me.ExecuteSplitButton = New System.Windows.Forms.ToolStripSplitButton
+        Me.SinusoidalDispMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ExperimentalDispMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.EnergyPlotsMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ExportNumDataMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.OptimizeSplitButton = New System.Windows.Forms.ToolStripSplitButton
+        Me.GeneticOptMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ScanOptimizerMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.ExportImageButton = New System.Windows.Forms.ToolStripButton
+        Me.AbaqusSplitButton = New System.Windows.Forms.ToolStripSplitButton
+        Me.AbaqusCodeMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.OpenSeesCodeMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.BackboneSplitButton = New System.Windows.Forms.ToolStripSplitButton
+        Me.TrilinearMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.EnvelopeEnMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.EnvelopeIsoMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ResultLabel = New System.Windows.Forms.Label
         Me.SecondImportDialog = New System.Windows.Forms.OpenFileDialog
         Me.DataGrid = New System.Windows.Forms.DataGridView
-        Me.GraphContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.Components)
-        Me.CurveMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.CopyContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.Components)
+        Me.CopyTableMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.BrowseButton = New System.Windows.Forms.Button
         Me.ShowLegendCheckBox = New System.Windows.Forms.CheckBox
         Me.LineWidthBox = New System.Windows.Forms.NumericUpDown
@@ -63,65 +63,65 @@ Partial Class AnalysisForm
         Me.ResetButton = New System.Windows.Forms.Button
         Me.GridCheckBox = New System.Windows.Forms.CheckBox
         Me.SecondDataGrid = New System.Windows.Forms.DataGridView
-        CType(Me.StepCountBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.MinValueBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.MaxValueBox, System.ComponentModel.ISupportInitialize).BeginInit()
-        CType(Me.PrecisionBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.YMinInput, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.YMaxInput, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.XMinInput, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.XMaxInput, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.MainToolStrip.SuspendLayout()
         CType(Me.DataGrid, System.ComponentModel.ISupportInitialize).BeginInit()
-        Me.GraphContextMenu.SuspendLayout()
+        Me.CopyContextMenu.SuspendLayout()
         CType(Me.LineWidthBox, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.IntervalBox, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.SecondDataGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
-        'StepCountBox
-        Me.StepCountBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.StepCountBox.DecimalPlaces = 3
-        Me.StepCountBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StepCountBox.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
-        Me.StepCountBox.Location = New System.Drawing.Point(38, 490)
-        Me.StepCountBox.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
-        Me.StepCountBox.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
-        Me.StepCountBox.Name = "ymin"
-        Me.StepCountBox.Size = New System.Drawing.Size(55, 19)
-        Me.StepCountBox.TabIndex = 31
-        Me.StepCountBox.Value = New Decimal(New Integer() {150, 0, 0, -2147483648})
-        'MinValueBox
-        Me.MinValueBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.MinValueBox.DecimalPlaces = 3
-        Me.MinValueBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MinValueBox.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
-        Me.MinValueBox.Location = New System.Drawing.Point(38, 470)
-        Me.MinValueBox.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
-        Me.MinValueBox.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
-        Me.MinValueBox.Name = "ymax"
-        Me.MinValueBox.Size = New System.Drawing.Size(55, 19)
-        Me.MinValueBox.TabIndex = 30
-        Me.MinValueBox.Value = New Decimal(New Integer() {150, 0, 0, 0})
-        'MaxValueBox
-        Me.MaxValueBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.MaxValueBox.DecimalPlaces = 3
-        Me.MaxValueBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.MaxValueBox.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
-        Me.MaxValueBox.Location = New System.Drawing.Point(38, 447)
-        Me.MaxValueBox.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
-        Me.MaxValueBox.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
-        Me.MaxValueBox.Name = "xmin"
-        Me.MaxValueBox.Size = New System.Drawing.Size(55, 19)
-        Me.MaxValueBox.TabIndex = 29
-        Me.MaxValueBox.Value = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
-        'PrecisionBox
-        Me.PrecisionBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.PrecisionBox.DecimalPlaces = 3
-        Me.PrecisionBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.PrecisionBox.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
-        Me.PrecisionBox.Location = New System.Drawing.Point(38, 427)
-        Me.PrecisionBox.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
-        Me.PrecisionBox.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
-        Me.PrecisionBox.Name = "xmax"
-        Me.PrecisionBox.Size = New System.Drawing.Size(55, 19)
-        Me.PrecisionBox.TabIndex = 28
-        Me.PrecisionBox.Value = New Decimal(New Integer() {40, 0, 0, 0})
+        'YMinInput
+        Me.YMinInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.YMinInput.DecimalPlaces = 3
+        Me.YMinInput.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.YMinInput.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
+        Me.YMinInput.Location = New System.Drawing.Point(38, 490)
+        Me.YMinInput.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
+        Me.YMinInput.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
+        Me.YMinInput.Name = "ymin"
+        Me.YMinInput.Size = New System.Drawing.Size(55, 19)
+        Me.YMinInput.TabIndex = 31
+        Me.YMinInput.Value = New Decimal(New Integer() {150, 0, 0, -2147483648})
+        'YMaxInput
+        Me.YMaxInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.YMaxInput.DecimalPlaces = 3
+        Me.YMaxInput.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.YMaxInput.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
+        Me.YMaxInput.Location = New System.Drawing.Point(38, 470)
+        Me.YMaxInput.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
+        Me.YMaxInput.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
+        Me.YMaxInput.Name = "ymax"
+        Me.YMaxInput.Size = New System.Drawing.Size(55, 19)
+        Me.YMaxInput.TabIndex = 30
+        Me.YMaxInput.Value = New Decimal(New Integer() {150, 0, 0, 0})
+        'XMinInput
+        Me.XMinInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.XMinInput.DecimalPlaces = 3
+        Me.XMinInput.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.XMinInput.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
+        Me.XMinInput.Location = New System.Drawing.Point(38, 447)
+        Me.XMinInput.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
+        Me.XMinInput.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
+        Me.XMinInput.Name = "xmin"
+        Me.XMinInput.Size = New System.Drawing.Size(55, 19)
+        Me.XMinInput.TabIndex = 29
+        Me.XMinInput.Value = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
+        'XMaxInput
+        Me.XMaxInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.XMaxInput.DecimalPlaces = 3
+        Me.XMaxInput.Font = New System.Drawing.Font("Microsoft Sans Serif", 7.5!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.XMaxInput.Increment = New Decimal(New Integer() {1, 0, 0, 65536})
+        Me.XMaxInput.Location = New System.Drawing.Point(38, 427)
+        Me.XMaxInput.Maximum = New Decimal(New Integer() {1410065408, 2, 0, 0})
+        Me.XMaxInput.Minimum = New Decimal(New Integer() {1410065408, 2, 0, -2147483648})
+        Me.XMaxInput.Name = "xmax"
+        Me.XMaxInput.Size = New System.Drawing.Size(55, 19)
+        Me.XMaxInput.TabIndex = 28
+        Me.XMaxInput.Value = New Decimal(New Integer() {40, 0, 0, 0})
         'UnitsLabel
         Me.UnitsLabel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.UnitsLabel.AutoSize = True
@@ -170,7 +170,7 @@ Partial Class AnalysisForm
         Me.MainToolStrip.BackColor = System.Drawing.SystemColors.Menu
         Me.MainToolStrip.Dock = System.Windows.Forms.DockStyle.None
         Me.MainToolStrip.GripStyle = System.Windows.Forms.ToolStripGripStyle.Hidden
-        Me.MainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeleteButton, Me.UndoSplitButton, Me.ExportButton, Me.SaveButton, Me.OpenButton, Me.ToggleButton, Me.ColorSplitButton, Me.ExportSplitButton, Me.RunButton, Me.ToolSplitButton, Me.ColorPickerSplitButton})
+        Me.MainToolStrip.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewButton, Me.ImportSplitButton, Me.LoadDataButton, Me.SaveButton, Me.PlotButton, Me.CalibrateButton, Me.ExecuteSplitButton, Me.OptimizeSplitButton, Me.ExportImageButton, Me.AbaqusSplitButton, Me.BackboneSplitButton})
         Me.MainToolStrip.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Table
         Me.MainToolStrip.Location = New System.Drawing.Point(0, 27)
         Me.MainToolStrip.Name = "ToolStrip1"
@@ -178,143 +178,143 @@ Partial Class AnalysisForm
         Me.MainToolStrip.Size = New System.Drawing.Size(129, 253)
         Me.MainToolStrip.Stretch = True
         Me.MainToolStrip.TabIndex = 0
-        'DeleteButton
-        Me.DeleteButton.Image = CType(resources.GetObject("ToolStripButton2.Image"), System.Drawing.Image)
-        Me.DeleteButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.DeleteButton.Name = "ToolStripButton2"
-        Me.DeleteButton.Size = New System.Drawing.Size(51, 20)
-        Me.DeleteButton.Tag = ""
-        Me.DeleteButton.Text = "New"
-        Me.DeleteButton.ToolTipText = "New data set"
-        'UndoSplitButton
-        Me.UndoSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyMenuItem, Me.PasteMenuItem})
-        Me.UndoSplitButton.Image = CType(resources.GetObject("importbutt.Image"), System.Drawing.Image)
-        Me.UndoSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.UndoSplitButton.Name = "importbutt"
-        Me.UndoSplitButton.Size = New System.Drawing.Size(75, 20)
-        Me.UndoSplitButton.Text = "Import"
-        'CopyMenuItem
-        Me.CopyMenuItem.Image = CType(resources.GetObject("ImportCSVToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.CopyMenuItem.Name = "ImportCSVToolStripMenuItem"
-        Me.CopyMenuItem.Size = New System.Drawing.Size(146, 22)
-        Me.CopyMenuItem.Text = "Import CSV"
-        'PasteMenuItem
-        Me.PasteMenuItem.Image = CType(resources.GetObject("ImportImageToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.PasteMenuItem.Name = "ImportImageToolStripMenuItem"
-        Me.PasteMenuItem.Size = New System.Drawing.Size(146, 22)
-        Me.PasteMenuItem.Text = "Import image"
-        'ExportButton
-        Me.ExportButton.Image = CType(resources.GetObject("loaddatabutt.Image"), System.Drawing.Image)
-        Me.ExportButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ExportButton.Name = "loaddatabutt"
-        Me.ExportButton.Size = New System.Drawing.Size(75, 20)
-        Me.ExportButton.Text = "Open file"
+        'NewButton
+        Me.NewButton.Image = CType(resources.GetObject("ToolStripButton2.Image"), System.Drawing.Image)
+        Me.NewButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.NewButton.Name = "ToolStripButton2"
+        Me.NewButton.Size = New System.Drawing.Size(51, 20)
+        Me.NewButton.Tag = ""
+        Me.NewButton.Text = "New"
+        Me.NewButton.ToolTipText = "New data set"
+        'ImportSplitButton
+        Me.ImportSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ImportCsvMenuItem, Me.ImportImageMenuItem})
+        Me.ImportSplitButton.Image = CType(resources.GetObject("importbutt.Image"), System.Drawing.Image)
+        Me.ImportSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ImportSplitButton.Name = "importbutt"
+        Me.ImportSplitButton.Size = New System.Drawing.Size(75, 20)
+        Me.ImportSplitButton.Text = "Import"
+        'ImportCsvMenuItem
+        Me.ImportCsvMenuItem.Image = CType(resources.GetObject("ImportCSVToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.ImportCsvMenuItem.Name = "ImportCSVToolStripMenuItem"
+        Me.ImportCsvMenuItem.Size = New System.Drawing.Size(146, 22)
+        Me.ImportCsvMenuItem.Text = "Import CSV"
+        'ImportImageMenuItem
+        Me.ImportImageMenuItem.Image = CType(resources.GetObject("ImportImageToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.ImportImageMenuItem.Name = "ImportImageToolStripMenuItem"
+        Me.ImportImageMenuItem.Size = New System.Drawing.Size(146, 22)
+        Me.ImportImageMenuItem.Text = "Import image"
+        'LoadDataButton
+        Me.LoadDataButton.Image = CType(resources.GetObject("loaddatabutt.Image"), System.Drawing.Image)
+        Me.LoadDataButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.LoadDataButton.Name = "loaddatabutt"
+        Me.LoadDataButton.Size = New System.Drawing.Size(75, 20)
+        Me.LoadDataButton.Text = "Open file"
         'SaveButton
         Me.SaveButton.Image = CType(resources.GetObject("savebutt.Image"), System.Drawing.Image)
         Me.SaveButton.ImageTransparentColor = System.Drawing.Color.Magenta
         Me.SaveButton.Name = "savebutt"
         Me.SaveButton.Size = New System.Drawing.Size(70, 20)
         Me.SaveButton.Text = "Save file"
-        'OpenButton
-        Me.OpenButton.Image = CType(resources.GetObject("plotbutt.Image"), System.Drawing.Image)
-        Me.OpenButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.OpenButton.Name = "plotbutt"
-        Me.OpenButton.Size = New System.Drawing.Size(74, 20)
-        Me.OpenButton.Text = "Plot data"
-        'ToggleButton
-        Me.ToggleButton.Image = CType(resources.GetObject("calibbutt.Image"), System.Drawing.Image)
-        Me.ToggleButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToggleButton.Name = "calibbutt"
-        Me.ToggleButton.Size = New System.Drawing.Size(114, 20)
-        Me.ToggleButton.Text = "Auto-calibration"
-        'ColorSplitButton
-        Me.ColorSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.FileMenuItem, Me.HelpMenuItem, Me.ExitMenuItem, Me.ViewMenuItem})
-        Me.ColorSplitButton.Image = CType(resources.GetObject("execute_butt.Image"), System.Drawing.Image)
-        Me.ColorSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ColorSplitButton.Name = "execute_butt"
-        Me.ColorSplitButton.Size = New System.Drawing.Size(79, 20)
-        Me.ColorSplitButton.Text = "Execute"
-        'FileMenuItem
-        Me.FileMenuItem.Image = CType(resources.GetObject("SinusoidalDispToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.FileMenuItem.Name = "SinusoidalDispToolStripMenuItem"
-        Me.FileMenuItem.Size = New System.Drawing.Size(170, 22)
-        Me.FileMenuItem.Text = "Sinusoidal disp."
-        'HelpMenuItem
-        Me.HelpMenuItem.Image = CType(resources.GetObject("ExperimentalDispToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.HelpMenuItem.Name = "ExperimentalDispToolStripMenuItem"
-        Me.HelpMenuItem.Size = New System.Drawing.Size(170, 22)
-        Me.HelpMenuItem.Text = "Experimental disp."
-        'ExitMenuItem
-        Me.ExitMenuItem.Name = "EnergyPlotsToolStripMenuItem"
-        Me.ExitMenuItem.Size = New System.Drawing.Size(170, 22)
-        Me.ExitMenuItem.Text = "Energy plots"
-        'ViewMenuItem
-        Me.ViewMenuItem.Image = CType(resources.GetObject("ExportNumDataToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.ViewMenuItem.Name = "ExportNumDataToolStripMenuItem"
-        Me.ViewMenuItem.Size = New System.Drawing.Size(170, 22)
-        Me.ViewMenuItem.Text = "Export num. data"
-        'ExportSplitButton
-        Me.ExportSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutMenuItem, Me.SettingsMenuItem})
-        Me.ExportSplitButton.Image = CType(resources.GetObject("optimbutton.Image"), System.Drawing.Image)
-        Me.ExportSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ExportSplitButton.Name = "optimbutton"
-        Me.ExportSplitButton.Size = New System.Drawing.Size(108, 20)
-        Me.ExportSplitButton.Text = "Optimization"
-        'SettingsMenuItem
-        Me.SettingsMenuItem.Image = CType(resources.GetObject("GeneticOptToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.SettingsMenuItem.Name = "GeneticOptToolStripMenuItem"
-        Me.SettingsMenuItem.Size = New System.Drawing.Size(167, 22)
-        Me.SettingsMenuItem.Text = "Genetic optimizer"
-        'AboutMenuItem
-        Me.AboutMenuItem.Image = CType(resources.GetObject("ScanOptimizerToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.AboutMenuItem.Name = "ScanOptimizerToolStripMenuItem"
-        Me.AboutMenuItem.Size = New System.Drawing.Size(167, 22)
-        Me.AboutMenuItem.Text = "Scan optimizer"
-        'RunButton
-        Me.RunButton.Image = CType(resources.GetObject("exportbutt.Image"), System.Drawing.Image)
-        Me.RunButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.RunButton.Name = "exportbutt"
-        Me.RunButton.Size = New System.Drawing.Size(96, 20)
-        Me.RunButton.Text = "Export image"
-        'ToolSplitButton
-        Me.ToolSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZoomMenuItem, Me.PanMenuItem})
-        Me.ToolSplitButton.Image = CType(resources.GetObject("abaqus.Image"), System.Drawing.Image)
-        Me.ToolSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ToolSplitButton.Name = "abaqus"
-        Me.ToolSplitButton.Size = New System.Drawing.Size(108, 20)
-        Me.ToolSplitButton.Text = "Abaqus code"
-        'ZoomMenuItem
-        Me.ZoomMenuItem.Image = CType(resources.GetObject("AbaqusCodeToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.ZoomMenuItem.Name = "AbaqusCodeToolStripMenuItem"
-        Me.ZoomMenuItem.Size = New System.Drawing.Size(155, 22)
-        Me.ZoomMenuItem.Text = "Abaqus code"
-        'PanMenuItem
-        Me.PanMenuItem.Image = CType(resources.GetObject("OpenSeesCodeToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.PanMenuItem.Name = "OpenSeesCodeToolStripMenuItem"
-        Me.PanMenuItem.Size = New System.Drawing.Size(155, 22)
-        Me.PanMenuItem.Text = "OpenSees code"
-        'ColorPickerSplitButton
-        Me.ColorPickerSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.LegendMenuItem, Me.ScaleMenuItem, Me.GridMenuItem})
-        Me.ColorPickerSplitButton.Image = CType(resources.GetObject("ToolStripSplitButton1.Image"), System.Drawing.Image)
-        Me.ColorPickerSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ColorPickerSplitButton.Name = "ToolStripSplitButton1"
-        Me.ColorPickerSplitButton.Size = New System.Drawing.Size(128, 20)
-        Me.ColorPickerSplitButton.Text = "Backbone curves"
-        'LegendMenuItem
-        Me.LegendMenuItem.Image = CType(resources.GetObject("ToolStripMenuItem1.Image"), System.Drawing.Image)
-        Me.LegendMenuItem.Name = "ToolStripMenuItem1"
-        Me.LegendMenuItem.Size = New System.Drawing.Size(180, 22)
-        Me.LegendMenuItem.Text = "Tri-linear curve"
-        'ScaleMenuItem
-        Me.ScaleMenuItem.Image = CType(resources.GetObject("ToolStripMenuItem2.Image"), System.Drawing.Image)
-        Me.ScaleMenuItem.Name = "ToolStripMenuItem2"
-        Me.ScaleMenuItem.Size = New System.Drawing.Size(180, 22)
-        Me.ScaleMenuItem.Text = "EN envelope curves"
-        'GridMenuItem
-        Me.GridMenuItem.Image = CType(resources.GetObject("EnvelopeCurvesISOToolStripMenuItem.Image"), System.Drawing.Image)
-        Me.GridMenuItem.Name = "EnvelopeCurvesISOToolStripMenuItem"
-        Me.GridMenuItem.Size = New System.Drawing.Size(180, 22)
-        Me.GridMenuItem.Text = "ISO envelope curves"
+        'PlotButton
+        Me.PlotButton.Image = CType(resources.GetObject("plotbutt.Image"), System.Drawing.Image)
+        Me.PlotButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.PlotButton.Name = "plotbutt"
+        Me.PlotButton.Size = New System.Drawing.Size(74, 20)
+        Me.PlotButton.Text = "Plot data"
+        'CalibrateButton
+        Me.CalibrateButton.Image = CType(resources.GetObject("calibbutt.Image"), System.Drawing.Image)
+        Me.CalibrateButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.CalibrateButton.Name = "calibbutt"
+        Me.CalibrateButton.Size = New System.Drawing.Size(114, 20)
+        Me.CalibrateButton.Text = "Auto-calibration"
+        'ExecuteSplitButton
+        Me.ExecuteSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SinusoidalDispMenuItem, Me.ExperimentalDispMenuItem, Me.EnergyPlotsMenuItem, Me.ExportNumDataMenuItem})
+        Me.ExecuteSplitButton.Image = CType(resources.GetObject("execute_butt.Image"), System.Drawing.Image)
+        Me.ExecuteSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ExecuteSplitButton.Name = "execute_butt"
+        Me.ExecuteSplitButton.Size = New System.Drawing.Size(79, 20)
+        Me.ExecuteSplitButton.Text = "Execute"
+        'SinusoidalDispMenuItem
+        Me.SinusoidalDispMenuItem.Image = CType(resources.GetObject("SinusoidalDispToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.SinusoidalDispMenuItem.Name = "SinusoidalDispToolStripMenuItem"
+        Me.SinusoidalDispMenuItem.Size = New System.Drawing.Size(170, 22)
+        Me.SinusoidalDispMenuItem.Text = "Sinusoidal disp."
+        'ExperimentalDispMenuItem
+        Me.ExperimentalDispMenuItem.Image = CType(resources.GetObject("ExperimentalDispToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.ExperimentalDispMenuItem.Name = "ExperimentalDispToolStripMenuItem"
+        Me.ExperimentalDispMenuItem.Size = New System.Drawing.Size(170, 22)
+        Me.ExperimentalDispMenuItem.Text = "Experimental disp."
+        'EnergyPlotsMenuItem
+        Me.EnergyPlotsMenuItem.Name = "EnergyPlotsToolStripMenuItem"
+        Me.EnergyPlotsMenuItem.Size = New System.Drawing.Size(170, 22)
+        Me.EnergyPlotsMenuItem.Text = "Energy plots"
+        'ExportNumDataMenuItem
+        Me.ExportNumDataMenuItem.Image = CType(resources.GetObject("ExportNumDataToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.ExportNumDataMenuItem.Name = "ExportNumDataToolStripMenuItem"
+        Me.ExportNumDataMenuItem.Size = New System.Drawing.Size(170, 22)
+        Me.ExportNumDataMenuItem.Text = "Export num. data"
+        'OptimizeSplitButton
+        Me.OptimizeSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ScanOptimizerMenuItem, Me.GeneticOptMenuItem})
+        Me.OptimizeSplitButton.Image = CType(resources.GetObject("optimbutton.Image"), System.Drawing.Image)
+        Me.OptimizeSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.OptimizeSplitButton.Name = "optimbutton"
+        Me.OptimizeSplitButton.Size = New System.Drawing.Size(108, 20)
+        Me.OptimizeSplitButton.Text = "Optimization"
+        'GeneticOptMenuItem
+        Me.GeneticOptMenuItem.Image = CType(resources.GetObject("GeneticOptToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.GeneticOptMenuItem.Name = "GeneticOptToolStripMenuItem"
+        Me.GeneticOptMenuItem.Size = New System.Drawing.Size(167, 22)
+        Me.GeneticOptMenuItem.Text = "Genetic optimizer"
+        'ScanOptimizerMenuItem
+        Me.ScanOptimizerMenuItem.Image = CType(resources.GetObject("ScanOptimizerToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.ScanOptimizerMenuItem.Name = "ScanOptimizerToolStripMenuItem"
+        Me.ScanOptimizerMenuItem.Size = New System.Drawing.Size(167, 22)
+        Me.ScanOptimizerMenuItem.Text = "Scan optimizer"
+        'ExportImageButton
+        Me.ExportImageButton.Image = CType(resources.GetObject("exportbutt.Image"), System.Drawing.Image)
+        Me.ExportImageButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.ExportImageButton.Name = "exportbutt"
+        Me.ExportImageButton.Size = New System.Drawing.Size(96, 20)
+        Me.ExportImageButton.Text = "Export image"
+        'AbaqusSplitButton
+        Me.AbaqusSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AbaqusCodeMenuItem, Me.OpenSeesCodeMenuItem})
+        Me.AbaqusSplitButton.Image = CType(resources.GetObject("abaqus.Image"), System.Drawing.Image)
+        Me.AbaqusSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.AbaqusSplitButton.Name = "abaqus"
+        Me.AbaqusSplitButton.Size = New System.Drawing.Size(108, 20)
+        Me.AbaqusSplitButton.Text = "Abaqus code"
+        'AbaqusCodeMenuItem
+        Me.AbaqusCodeMenuItem.Image = CType(resources.GetObject("AbaqusCodeToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.AbaqusCodeMenuItem.Name = "AbaqusCodeToolStripMenuItem"
+        Me.AbaqusCodeMenuItem.Size = New System.Drawing.Size(155, 22)
+        Me.AbaqusCodeMenuItem.Text = "Abaqus code"
+        'OpenSeesCodeMenuItem
+        Me.OpenSeesCodeMenuItem.Image = CType(resources.GetObject("OpenSeesCodeToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.OpenSeesCodeMenuItem.Name = "OpenSeesCodeToolStripMenuItem"
+        Me.OpenSeesCodeMenuItem.Size = New System.Drawing.Size(155, 22)
+        Me.OpenSeesCodeMenuItem.Text = "OpenSees code"
+        'BackboneSplitButton
+        Me.BackboneSplitButton.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.TrilinearMenuItem, Me.EnvelopeEnMenuItem, Me.EnvelopeIsoMenuItem})
+        Me.BackboneSplitButton.Image = CType(resources.GetObject("ToolStripSplitButton1.Image"), System.Drawing.Image)
+        Me.BackboneSplitButton.ImageTransparentColor = System.Drawing.Color.Magenta
+        Me.BackboneSplitButton.Name = "ToolStripSplitButton1"
+        Me.BackboneSplitButton.Size = New System.Drawing.Size(128, 20)
+        Me.BackboneSplitButton.Text = "Backbone curves"
+        'TrilinearMenuItem
+        Me.TrilinearMenuItem.Image = CType(resources.GetObject("ToolStripMenuItem1.Image"), System.Drawing.Image)
+        Me.TrilinearMenuItem.Name = "ToolStripMenuItem1"
+        Me.TrilinearMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.TrilinearMenuItem.Text = "Tri-linear curve"
+        'EnvelopeEnMenuItem
+        Me.EnvelopeEnMenuItem.Image = CType(resources.GetObject("ToolStripMenuItem2.Image"), System.Drawing.Image)
+        Me.EnvelopeEnMenuItem.Name = "ToolStripMenuItem2"
+        Me.EnvelopeEnMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.EnvelopeEnMenuItem.Text = "EN envelope curves"
+        'EnvelopeIsoMenuItem
+        Me.EnvelopeIsoMenuItem.Image = CType(resources.GetObject("EnvelopeCurvesISOToolStripMenuItem.Image"), System.Drawing.Image)
+        Me.EnvelopeIsoMenuItem.Name = "EnvelopeCurvesISOToolStripMenuItem"
+        Me.EnvelopeIsoMenuItem.Size = New System.Drawing.Size(180, 22)
+        Me.EnvelopeIsoMenuItem.Text = "ISO envelope curves"
         'ResultLabel
         Me.ResultLabel.AutoSize = True
         Me.ResultLabel.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -334,21 +334,21 @@ Partial Class AnalysisForm
         Me.DataGrid.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.DisplayedCellsExceptHeaders
         Me.DataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.DataGrid.ColumnHeadersVisible = False
-        Me.DataGrid.ContextMenuStrip = Me.GraphContextMenu
+        Me.DataGrid.ContextMenuStrip = Me.CopyContextMenu
         Me.DataGrid.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnKeystroke
         Me.DataGrid.Location = New System.Drawing.Point(738, 27)
         Me.DataGrid.Name = "dataview"
         Me.DataGrid.RowHeadersVisible = False
         Me.DataGrid.Size = New System.Drawing.Size(141, 462)
         Me.DataGrid.TabIndex = 33
-        'GraphContextMenu
-        Me.GraphContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CurveMenuItem})
-        Me.GraphContextMenu.Name = "copyTables"
-        Me.GraphContextMenu.Size = New System.Drawing.Size(132, 26)
-        'CurveMenuItem
-        Me.CurveMenuItem.Name = "CopyToolStripMenuItem"
-        Me.CurveMenuItem.Size = New System.Drawing.Size(131, 22)
-        Me.CurveMenuItem.Text = "Copy table"
+        'CopyContextMenu
+        Me.CopyContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.CopyTableMenuItem})
+        Me.CopyContextMenu.Name = "copyTables"
+        Me.CopyContextMenu.Size = New System.Drawing.Size(132, 26)
+        'CopyTableMenuItem
+        Me.CopyTableMenuItem.Name = "CopyToolStripMenuItem"
+        Me.CopyTableMenuItem.Size = New System.Drawing.Size(131, 22)
+        Me.CopyTableMenuItem.Text = "Copy table"
         'BrowseButton
         Me.BrowseButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.BrowseButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
@@ -457,7 +457,7 @@ Partial Class AnalysisForm
         Me.SecondDataGrid.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.DisplayedCellsExceptHeaders
         Me.SecondDataGrid.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.SecondDataGrid.ColumnHeadersVisible = False
-        Me.SecondDataGrid.ContextMenuStrip = Me.GraphContextMenu
+        Me.SecondDataGrid.ContextMenuStrip = Me.CopyContextMenu
         Me.SecondDataGrid.EditMode = System.Windows.Forms.DataGridViewEditMode.EditOnKeystroke
         Me.SecondDataGrid.Location = New System.Drawing.Point(738, 49)
         Me.SecondDataGrid.Name = "propsPivot"
@@ -483,10 +483,10 @@ Partial Class AnalysisForm
         Me.Controls.Add(Me.BrowseButton)
         Me.Controls.Add(Me.ResultLabel)
         Me.Controls.Add(Me.MainToolStrip)
-        Me.Controls.Add(Me.StepCountBox)
-        Me.Controls.Add(Me.MinValueBox)
-        Me.Controls.Add(Me.MaxValueBox)
-        Me.Controls.Add(Me.PrecisionBox)
+        Me.Controls.Add(Me.YMinInput)
+        Me.Controls.Add(Me.YMaxInput)
+        Me.Controls.Add(Me.XMinInput)
+        Me.Controls.Add(Me.XMaxInput)
         Me.Controls.Add(Me.UnitsLabel)
         Me.Controls.Add(Me.MinLabel)
         Me.Controls.Add(Me.MaxLabel)
@@ -497,14 +497,14 @@ Partial Class AnalysisForm
         Me.Name = "general"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = " module"
-        CType(Me.StepCountBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.MinValueBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.MaxValueBox, System.ComponentModel.ISupportInitialize).EndInit()
-        CType(Me.PrecisionBox, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.YMinInput, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.YMaxInput, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.XMinInput, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.XMaxInput, System.ComponentModel.ISupportInitialize).EndInit()
         Me.MainToolStrip.ResumeLayout(False)
         Me.MainToolStrip.PerformLayout()
         CType(Me.DataGrid, System.ComponentModel.ISupportInitialize).EndInit()
-        Me.GraphContextMenu.ResumeLayout(False)
+        Me.CopyContextMenu.ResumeLayout(False)
         CType(Me.LineWidthBox, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.IntervalBox, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.SecondDataGrid, System.ComponentModel.ISupportInitialize).EndInit()

@@ -110,10 +110,10 @@ Partial Public Class AnalysisForm
     End Sub
 
     Private Sub OnApplyScale(ByVal send As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
-        Pane.XAxis.Scale.Max = Convert.ToDouble(Me.PrecisionBox.Value)  'Scale X+
-        Pane.XAxis.Scale.Min = Convert.ToDouble(MaxValueBox.Value) 'Scale X-
-        Pane.YAxis.Scale.Max = Convert.ToDouble(Me.MinValueBox.Value)  'Scale Y+
-        Pane.YAxis.Scale.Min = Convert.ToDouble(Me.StepCountBox.Value) 'Scale Y-
+        Pane.XAxis.Scale.Max = Convert.ToDouble(Me.XMaxInput.Value)  'Scale X+
+        Pane.XAxis.Scale.Min = Convert.ToDouble(XMinInput.Value) 'Scale X-
+        Pane.YAxis.Scale.Max = Convert.ToDouble(Me.YMaxInput.Value)  'Scale Y+
+        Pane.YAxis.Scale.Min = Convert.ToDouble(Me.YMinInput.Value) 'Scale Y-
         UpdateGraph(Me, EventArgs.Empty)
     End Sub
 
@@ -209,12 +209,12 @@ Partial Public Class AnalysisForm
         Next
     End Sub
 
-    Private Sub OnExecuteEClick(ByVal send As Object, ByVal e As System.EventArgs) Handles HelpMenuItem.Click
+    Private Sub OnExecuteEClick(ByVal send As Object, ByVal e As System.EventArgs) Handles ExperimentalDispMenuItem.Click
         ' Needs a data series. ExecuteMode 1 makes RunAnalysis write the measured displacements
         ' and compute both energies.
         If CurrentRow = 1 Then
             ExecuteMode = 1
-            ColorSplitButton.Text = "Execute(E)"
+            ExecuteSplitButton.Text = "Execute(E)"
             RunAnalysis(Me, EventArgs.Empty)
         Else
             MsgBox("This functionality works only with data series")
@@ -224,12 +224,12 @@ Partial Public Class AnalysisForm
     ' Mono opens a split button's list from its arrow only in the tool strip's first row, so a click on
     ' the arrow opens it here; Import, Optimization and Backbone curves, whose button halves have no
     ' action, open it on a click anywhere.
-    Private Sub ShowSplitButtonList(ByVal sender As Object, ByVal e As MouseEventArgs) Handles UndoSplitButton.MouseUp, ColorSplitButton.MouseUp, ExportSplitButton.MouseUp, ToolSplitButton.MouseUp, ColorPickerSplitButton.MouseUp
+    Private Sub ShowSplitButtonList(ByVal sender As Object, ByVal e As MouseEventArgs) Handles ImportSplitButton.MouseUp, ExecuteSplitButton.MouseUp, OptimizeSplitButton.MouseUp, AbaqusSplitButton.MouseUp, BackboneSplitButton.MouseUp
         Dim button As ToolStripSplitButton = sender
-        If Not button.DropDown.Visible And (Not button.ButtonBounds.Contains(e.Location) Or (sender IsNot ColorSplitButton And sender IsNot ToolSplitButton)) Then button.ShowDropDown()
+        If Not button.DropDown.Visible And (Not button.ButtonBounds.Contains(e.Location) Or (sender IsNot ExecuteSplitButton And sender IsNot AbaqusSplitButton)) Then button.ShowDropDown()
     End Sub
 
-    Private Sub RunAnalysis(ByVal send As Object, ByVal e As System.EventArgs) Handles ColorSplitButton.ButtonClick
+    Private Sub RunAnalysis(ByVal send As Object, ByVal e As System.EventArgs) Handles ExecuteSplitButton.ButtonClick
         Dim dispName As String
         Dim labelFont As System.Drawing.Font
         Dim curveLabel As String
@@ -420,9 +420,9 @@ Partial Public Class AnalysisForm
         End If
     End Sub
 
-    Private Sub OnExecuteClick(ByVal send As Object, ByVal e As System.EventArgs) Handles FileMenuItem.Click
+    Private Sub OnExecuteClick(ByVal send As Object, ByVal e As System.EventArgs) Handles SinusoidalDispMenuItem.Click
         ExecuteMode = 0
-        ColorSplitButton.Text = "Execute"
+        ExecuteSplitButton.Text = "Execute"
         RunAnalysis(Me, EventArgs.Empty)
     End Sub
 
@@ -463,13 +463,13 @@ Partial Public Class AnalysisForm
         xLimit = Math.Max(xMinimum, Math.Max(maxX, -minX))
         ' The boxes only ever grow, with a 10% margin. For example, y from -40 to 25 with yMinimum
         ' 10 gives 44 and -44, but only if the box held less than 40.
-        If yLimit > Convert.ToDouble(Me.MinValueBox.Value) Then
-            Me.MinValueBox.Value = yLimit * 1.1  'Y+
-            Me.StepCountBox.Value = Decimal.Negate(Me.MinValueBox.Value) 'Y-
+        If yLimit > Convert.ToDouble(Me.YMaxInput.Value) Then
+            Me.YMaxInput.Value = yLimit * 1.1  'Y+
+            Me.YMinInput.Value = Decimal.Negate(Me.YMaxInput.Value) 'Y-
         End If
-        If xLimit > Convert.ToDouble(Me.PrecisionBox.Value) Then
-            Me.PrecisionBox.Value = xLimit * 1.1  'X+
-            MaxValueBox.Value = Decimal.Negate(Me.PrecisionBox.Value) 'X-
+        If xLimit > Convert.ToDouble(Me.XMaxInput.Value) Then
+            Me.XMaxInput.Value = xLimit * 1.1  'X+
+            XMinInput.Value = Decimal.Negate(Me.XMaxInput.Value) 'X-
         End If
     End Sub
 

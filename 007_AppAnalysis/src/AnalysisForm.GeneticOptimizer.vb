@@ -9,7 +9,7 @@ Partial Public Class AnalysisForm
     ''' application folder, starts the external optimizer, waits for it, then writes the
     ''' lowest-Scarto row back into the tables.
     ''' </summary>
-    Private Sub RunOptimization(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SettingsMenuItem.Click
+    Private Sub RunOptimization(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeneticOptMenuItem.Click
         RunAnalysis(Me, EventArgs.Empty)
 
         'pulisco la cartella di optimization se esiste
@@ -30,7 +30,7 @@ Partial Public Class AnalysisForm
         If CurrentRow = 1 Then
             'rende disponibile divampo
             ExecuteMode = 1
-            ColorSplitButton.Text = "Execute(E)"
+            ExecuteSplitButton.Text = "Execute(E)"
             RunAnalysis(Me, EventArgs.Empty)
         Else
             MsgBox("This functionality works only with data series")
@@ -359,7 +359,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub OnSecondaryAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AboutMenuItem.Click
+    Private Sub OnSecondaryAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanOptimizerMenuItem.Click
         RunOptimization2(Me, EventArgs.Empty)
     End Sub
 

@@ -72,13 +72,13 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CopyMenuItem.Click
+    Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportCsvMenuItem.Click
         SecondImportDialog.ShowDialog()
         ' Tables are rebuilt however the dialog was closed.
         InitializeTables()
     End Sub
 
-    Private Sub LoadBackgroundImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PasteMenuItem.Click
+    Private Sub LoadBackgroundImage(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportImageMenuItem.Click
         'Changes the background image
         ProjectOpenDialog.Title = "Open Image"
         ProjectOpenDialog.Filter = "Image files|*.bmp;*.png;*.jpg;*.jpeg;*.gif|All Files|*.*"

@@ -24,21 +24,21 @@ Partial Public Class AnalysisForm
         Pane.Fill = New geometry.Fill(System.Drawing.Color.White)
         Me.WindowState = FormWindowState.Maximized
 
-        UndoSplitButton.ToolTipText = "Import data for force-displacement plot"
-        PasteMenuItem.ToolTipText = "Open an image representing the force-displacement plot"
-        OpenButton.ToolTipText = "Plot the guide cycle over the image"
+        ImportSplitButton.ToolTipText = "Import data for force-displacement plot"
+        ImportImageMenuItem.ToolTipText = "Open an image representing the force-displacement plot"
+        PlotButton.ToolTipText = "Plot the guide cycle over the image"
         SaveButton.ToolTipText = "Save the data set for this calibration"
-        Me.ExportButton.ToolTipText = "Load a calibration data set"
-        ToggleButton.ToolTipText = "Execute automatic calibration algorithm"
-        ColorSplitButton.ToolTipText = "Runs the routine and plot the results over the graph"
-        RunButton.ToolTipText = "Export the image with guide cycle and routine plot"
+        Me.LoadDataButton.ToolTipText = "Load a calibration data set"
+        CalibrateButton.ToolTipText = "Execute automatic calibration algorithm"
+        ExecuteSplitButton.ToolTipText = "Runs the routine and plot the results over the graph"
+        ExportImageButton.ToolTipText = "Export the image with guide cycle and routine plot"
 
         ConnectionType = My.Forms.MainWindow.CurveName
 
-        PrecisionBox.Value = My.Forms.MainWindow.PlotXMax
-        MaxValueBox.Value = My.Forms.MainWindow.PlotXMin
-        MinValueBox.Value = My.Forms.MainWindow.PlotYMax
-        StepCountBox.Value = My.Forms.MainWindow.PlotYMin
+        XMaxInput.Value = My.Forms.MainWindow.PlotXMax
+        XMinInput.Value = My.Forms.MainWindow.PlotXMin
+        YMaxInput.Value = My.Forms.MainWindow.PlotYMax
+        YMinInput.Value = My.Forms.MainWindow.PlotYMin
 
         ' A leftover image named after the connection type is removed on every load.
         If File.Exists(ConnectionType + "temp.bmp") Then

@@ -114,7 +114,7 @@ Partial Public Class AnalysisForm
         AddCurveToPlot(GraphControl, reloadingL, "", "", "", ReloadingColor, 3, 0, "Reloading")
     End Sub
 
-    Private Sub UpdateGraph(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenButton.Click
+    Private Sub UpdateGraph(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PlotButton.Click
         Me.Cursor = Cursors.WaitCursor
         ' Clears old curves so repeated updates do not stack them.
         Pane.CurveList.Clear()
@@ -137,17 +137,17 @@ Partial Public Class AnalysisForm
         If CurrentRow = 1 Then
             ' Inside a case the axis boxes are only widened, never narrowed, to 1.2 times the
             ' ultimate displacement Rows(8) and the maximum force Rows(3).
-            If Me.PrecisionBox.Value < ParameterTable.Rows(8)(1) * 1.2 Then
-                Me.PrecisionBox.Value = ParameterTable.Rows(8)(1) * 1.2
+            If Me.XMaxInput.Value < ParameterTable.Rows(8)(1) * 1.2 Then
+                Me.XMaxInput.Value = ParameterTable.Rows(8)(1) * 1.2
             End If
-            If MaxValueBox.Value > -ParameterTable.Rows(8)(1) * 1.2 Then
-                MaxValueBox.Value = -ParameterTable.Rows(8)(1) * 1.2
+            If XMinInput.Value > -ParameterTable.Rows(8)(1) * 1.2 Then
+                XMinInput.Value = -ParameterTable.Rows(8)(1) * 1.2
             End If
-            If Me.MinValueBox.Value < ParameterTable.Rows(3)(1) * 1.2 Then
-                Me.MinValueBox.Value = ParameterTable.Rows(3)(1) * 1.2
+            If Me.YMaxInput.Value < ParameterTable.Rows(3)(1) * 1.2 Then
+                Me.YMaxInput.Value = ParameterTable.Rows(3)(1) * 1.2
             End If
-            If ConnectionType <> "Hold-down" AndAlso Me.StepCountBox.Value > -ParameterTable.Rows(3)(1) * 1.2 Then
-                Me.StepCountBox.Value = -ParameterTable.Rows(3)(1) * 1.2
+            If ConnectionType <> "Hold-down" AndAlso Me.YMinInput.Value > -ParameterTable.Rows(3)(1) * 1.2 Then
+                Me.YMinInput.Value = -ParameterTable.Rows(3)(1) * 1.2
             End If
         End If
 
@@ -160,7 +160,7 @@ Partial Public Class AnalysisForm
         SaveFile()
     End Sub
 
-    Private Sub OpenButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportButton.Click
+    Private Sub OpenButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoadDataButton.Click
         Dim flname As String = ""
 
         'open file 
@@ -246,10 +246,10 @@ Partial Public Class AnalysisForm
             Next
 
             'read loading protocol parameters
-            Me.PrecisionBox.Value = myStream.ReadLine
-            MaxValueBox.Value = myStream.ReadLine
-            Me.MinValueBox.Value = myStream.ReadLine
-            Me.StepCountBox.Value = myStream.ReadLine
+            Me.XMaxInput.Value = myStream.ReadLine
+            XMinInput.Value = myStream.ReadLine
+            Me.YMaxInput.Value = myStream.ReadLine
+            Me.YMinInput.Value = myStream.ReadLine
         Finally
             myStream.Close()
         End Try
@@ -280,7 +280,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub SaveGraphButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RunButton.Click
+    Private Sub SaveGraphButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportImageButton.Click
         If SecondImportDialog.FileName <> "" Then
             'start from the directory on the same path where the image has been saved before
             ProjectSaveDialog.InitialDirectory = Path.GetDirectoryName(SecondImportDialog.FileName)

@@ -11,7 +11,7 @@ Partial Public Class AnalysisForm
     Public Sub RunAnalysis()
         ' In this mode the work goes to OnPlaceholderClick2 and nothing below runs, not even the
         ' empty-table check.
-        If ToggleButton.Text = "Auto-calib.(ep)" Then Me.OnPlaceholderClick2(Me, EventArgs.Empty) : Exit Sub
+        If CalibrateButton.Text = "Auto-calib.(ep)" Then Me.OnPlaceholderClick2(Me, EventArgs.Empty) : Exit Sub
         If CurveTable.Rows.Count > 0 Then
             Try
                 'initialize
@@ -52,11 +52,11 @@ Partial Public Class AnalysisForm
                 Else  'if not use maximum cycle disp
 
                     Dim maxdisp As Double
-                    ' The entered displacement may not exceed PrecisionBox. If it does, it is
-                    ' replaced by 0.67 of PrecisionBox and written back, so 40 against 30 becomes
+                    ' The entered displacement may not exceed XMaxInput. If it does, it is
+                    ' replaced by 0.67 of XMaxInput and written back, so 40 against 30 becomes
                     ' 20.1.
-                    If LineWidthBox.Value > PrecisionBox.Value Then
-                        maxdisp = 0.67 * PrecisionBox.Value
+                    If LineWidthBox.Value > XMaxInput.Value Then
+                        maxdisp = 0.67 * XMaxInput.Value
                         LineWidthBox.Value = maxdisp
                     Else
                         maxdisp = LineWidthBox.Value

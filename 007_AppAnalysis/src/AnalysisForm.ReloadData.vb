@@ -49,10 +49,10 @@ Partial Public Class AnalysisForm
 
         'ECRITURE DES DONNEES DANS LE TABLEAU DE BORNES
         RefreshCurves()
-        PrecisionBox.Value = Pane.XAxis.Scale.Max
-        MaxValueBox.Value = Pane.XAxis.Scale.Min
-        MinValueBox.Value = Pane.YAxis.Scale.Max
-        StepCountBox.Value = Pane.YAxis.Scale.Min
+        XMaxInput.Value = Pane.XAxis.Scale.Max
+        XMinInput.Value = Pane.XAxis.Scale.Min
+        YMaxInput.Value = Pane.YAxis.Scale.Max
+        YMinInput.Value = Pane.YAxis.Scale.Min
 
     End Sub
 

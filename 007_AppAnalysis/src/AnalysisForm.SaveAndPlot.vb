@@ -56,10 +56,10 @@ Partial Public Class AnalysisForm
             For i = 0 To Me.ParameterTable.Rows.Count - 1
                 writer.WriteLine(Me.ParameterTable.Rows(i).Item(1))
             Next
-            writer.WriteLine(PrecisionBox.Value)
-            writer.WriteLine(MaxValueBox.Value)
-            writer.WriteLine(MinValueBox.Value)
-            writer.WriteLine(StepCountBox.Value)
+            writer.WriteLine(XMaxInput.Value)
+            writer.WriteLine(XMinInput.Value)
+            writer.WriteLine(YMaxInput.Value)
+            writer.WriteLine(YMinInput.Value)
 
             writer.Close()
             Dim encoders As System.Drawing.Imaging.ImageCodecInfo() = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()

@@ -290,7 +290,7 @@ Partial Public Class AnalysisForm
             DataGrid.Enabled = False
             DataGrid.Visible = False
             ' Export and save stay disabled while the pivot grid is shown.
-            ExportButton.Enabled = False
+            LoadDataButton.Enabled = False
             SaveButton.Enabled = False
             ' Switching pivot on always rebuilds the summary from the current DataGrid values.
             RefreshSummaryTable()
@@ -305,7 +305,7 @@ Partial Public Class AnalysisForm
             SecondDataGrid.Visible = False
             DataGrid.Enabled = True
             DataGrid.Visible = True
-            ExportButton.Enabled = True
+            LoadDataButton.Enabled = True
             SaveButton.Enabled = True
 
             If CurrentRow = 1 Then
@@ -374,12 +374,12 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub PlotCurves(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMenuItem.Click
+    Private Sub PlotCurves(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnergyPlotsMenuItem.Click
 
         If CurrentRow = 1 Then
 
             ExecuteMode = 1
-            ColorSplitButton.Text = "Execute(E)"
+            ExecuteSplitButton.Text = "Execute(E)"
 
             _executed = True
             RunAnalysis(Me, System.EventArgs.Empty)
@@ -403,7 +403,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub CopyActiveGrid(ByVal sender As Object, ByVal e As System.EventArgs) Handles CurveMenuItem.Click
+    Private Sub CopyActiveGrid(ByVal sender As Object, ByVal e As System.EventArgs) Handles CopyTableMenuItem.Click
 
         ' This copies whichever grid is shown, so pivot mode copies the summary grid.
         If SecondDataGrid.Visible = True Then
@@ -432,7 +432,7 @@ Partial Public Class AnalysisForm
     ''' <summary>
     ''' Backbone curves > Tri-linear curve: the backbone points of the module's parameters.
     ''' </summary>
-    Private Sub ShowBackbone(ByVal sender As Object, ByVal e As System.EventArgs) Handles LegendMenuItem.Click
+    Private Sub ShowBackbone(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrilinearMenuItem.Click
         Dim data As String = If(GridCheckBox.Checked, "Pivot", ConnectionType) & ";" & ParameterTable.Rows.Count
         For Each row As DataRow In ParameterTable.Rows
             data &= ";" & row(1)
@@ -446,8 +446,8 @@ Partial Public Class AnalysisForm
     ''' Backbone curves > EN / ISO envelope curves. The index is the number of single cycles that
     ''' come before the first triplet in each protocol: 2 in EN 12512, 5 in ISO 16670.
     ''' </summary>
-    Private Sub ShowEnvelopes(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScaleMenuItem.Click, GridMenuItem.Click
-        My.Forms.EnvelopeForm.EnvelopeIndex = If(sender Is ScaleMenuItem, 2, 5)
+    Private Sub ShowEnvelopes(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnvelopeEnMenuItem.Click, EnvelopeIsoMenuItem.Click
+        My.Forms.EnvelopeForm.EnvelopeIndex = If(sender Is EnvelopeEnMenuItem, 2, 5)
         If Not My.Forms.EnvelopeForm.Visible Then My.Forms.EnvelopeForm.Show(My.Forms.MainWindow)
     End Sub
 

@@ -11,7 +11,7 @@ Partial Public Class AnalysisForm
 #Region "Menu e cosi via"
 
     'Nuovo File
-    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewButton.Click
         CurveTable.Rows.Clear()
         ' CurrentRow goes back to the start of the emptied table.
         CurrentRow = 0 'imposta origine dati
@@ -47,7 +47,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Data importing method
-    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewMenuItem.Click
+    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportNumDataMenuItem.Click
         ' Cancel exports nothing, though the name of an earlier export is still in the dialog.
         If Me.ExportAsDialog.ShowDialog() = DialogResult.OK Then
             ' IsImporting marks the OnExecuteEClick run as an import and is cleared after it
@@ -287,21 +287,21 @@ Partial Public Class AnalysisForm
         Call SyncRowCount()
     End Sub
     'Code engine (Complete)
-    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolSplitButton.ButtonClick
+    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AbaqusSplitButton.ButtonClick
         Call Export()
     End Sub
     'Code engine (Abaqus)
-    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomMenuItem.Click
+    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AbaqusCodeMenuItem.Click
 
         ' The text is set before Export because Export reads it to choose the solver.
-        Me.ToolSplitButton.Text = "Abaqus code"
+        Me.AbaqusSplitButton.Text = "Abaqus code"
         Export()
     End Sub
     'Code engine (Complete)
     Public Sub Export()
         ' The button text picks the solver and must equal "Abaqus code" exactly; any other text
         ' exports OpenSees.
-        If Me.ToolSplitButton.Text = "Abaqus code" Then
+        If Me.AbaqusSplitButton.Text = "Abaqus code" Then
             ' ExportPath is set before the writer runs.
             ExportPath = "abaqus"
             ' Only the Abaqus path writes to pivot; OpenSees output always goes to abtemp.
@@ -327,8 +327,8 @@ Partial Public Class AnalysisForm
         My.Forms.InpExportForm.ShowDialog()
     End Sub
     'Code engine (Opensees)
-    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanMenuItem.Click
-        Me.ToolSplitButton.Text = "OpenSees code"
+    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenSeesCodeMenuItem.Click
+        Me.AbaqusSplitButton.Text = "OpenSees code"
         Export()
     End Sub
 

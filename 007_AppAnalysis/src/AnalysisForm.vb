@@ -30,13 +30,13 @@ Partial Public Class AnalysisForm
     Friend WithEvents PlotButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents SaveButton2 As System.Windows.Forms.ToolStripButton
     Friend WithEvents LoadDataButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents ExportButton2 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ExportImageButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents StatusLabel2 As System.Windows.Forms.Label
     Friend WithEvents ImportCsvDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents RefreshButton As System.Windows.Forms.Button
     Friend WithEvents ExecuteSplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents SinusoidalDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExperimentalDisplayMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SinusoidalDispMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ExperimentalDispMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MaxLoadCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents UmdInput As System.Windows.Forms.NumericUpDown
     Friend WithEvents ExportCsvDialog As System.Windows.Forms.SaveFileDialog
@@ -53,18 +53,18 @@ Partial Public Class AnalysisForm
     Friend WithEvents ImportSplitButton As System.Windows.Forms.ToolStripSplitButton
     Friend WithEvents ImportCsvMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ImportImageMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ExtraToolButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents NewButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents OptimizeSplitButton As System.Windows.Forms.ToolStripSplitButton
     Friend WithEvents GeneticOptMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ScanOptimizerMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PivotCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents EnergyPlotsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CopyContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents CopyMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CopyTableMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents CalibrateButton As System.Windows.Forms.ToolStripButton
-    Friend WithEvents SecondarySplitButton As System.Windows.Forms.ToolStripSplitButton
-    Friend WithEvents MiscMenuItemOne As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents MiscMenuItemTwo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BackboneSplitButton As System.Windows.Forms.ToolStripSplitButton
+    Friend WithEvents TrilinearMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EnvelopeEnMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents EnvelopeIsoMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ResultsGrid As System.Windows.Forms.DataGridView
     Friend WithEvents PivotPropertiesGrid As System.Windows.Forms.DataGridView

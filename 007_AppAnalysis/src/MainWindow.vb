@@ -139,19 +139,19 @@ Public Class MainWindow
                     Me.AngleBracketMenuItem_Click(Me, EventArgs.Empty)
                     Me.AngleBracketWindow.SecondImportDialog.FileName = d + "\" + s(1)
                     Me.AngleBracketWindow.InitializeTables()
-                    Me.AngleBracketWindow.ToggleButton.Text = "Auto-calib.(m)"
+                    Me.AngleBracketWindow.CalibrateButton.Text = "Auto-calib.(m)"
                     Me.AngleBracketWindow.RunAnalysis()
                 ElseIf s(0) = "hd" Then
                     Me.HoldDownMenuItem_Click(Me, EventArgs.Empty)
                     Me.HoldDownWindow.SecondImportDialog.FileName = d + "\" + s(1)
                     Me.HoldDownWindow.InitializeTables()
-                    Me.HoldDownWindow.ToggleButton.Text = "Auto-calib.(m)"
+                    Me.HoldDownWindow.CalibrateButton.Text = "Auto-calib.(m)"
                     Me.HoldDownWindow.RunAnalysis()
                 ElseIf s(0) = "screw" Then
                     Me.OpenScrewWindow()
                     Me.ScrewHorizontalWindow.SecondImportDialog.FileName = d + "\" + s(1)
                     Me.ScrewHorizontalWindow.InitializeTables()
-                    Me.ScrewHorizontalWindow.ToggleButton.Text = "Auto-calib.(m)"
+                    Me.ScrewHorizontalWindow.CalibrateButton.Text = "Auto-calib.(m)"
                     Me.ScrewHorizontalWindow.RunAnalysis()
                 End If
             Next

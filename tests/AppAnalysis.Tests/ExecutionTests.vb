@@ -55,7 +55,7 @@ Public Class ExecutionTests
                 Dim main As MainWindow = Sophi.Forms.MainWindow
                 ' the input and 999 written, the guide cycle, then the routine's curve from the origin
                 Dim check = Sub(w As AnalysisForm, inp As String, values As String, disp As String, output As String)
-                                w.FileMenuItem.PerformClick()
+                                w.SinusoidalDispMenuItem.PerformClick()
                                 Assert.Equal("999", File.ReadAllText(App(disp)).Trim())
                                 Assert.StartsWith(values, File.ReadAllLines(App(inp)).First(Function(l) Not l.StartsWith("**")))
                                 Dim curves = w.GraphControl.GraphPane.CurveList
@@ -90,10 +90,10 @@ Public Class ExecutionTests
         Gui(Sub()
                 Dim w As AnalysisForm = Open(Sophi.Forms.MainWindow.AngleBracketMenuItem)
                 Reply()
-                w.HelpMenuItem.PerformClick()
+                w.ExperimentalDispMenuItem.PerformClick()
                 Assert.Equal({"This functionality works only with data series"}, Said)
                 ImportCsv(w, Curve)
-                w.HelpMenuItem.PerformClick()
+                w.ExperimentalDispMenuItem.PerformClick()
                 Assert.Equal(File.ReadAllLines(Curve).Select(Function(l) l.Split(";"c)(0)), File.ReadAllLines(App("spostang.txt")))
                 Dim exp As Double = Energy(Points(Curve)), num As Double = Energy(Points(App("angular8.txt")), True)
                 Assert.Equal(927.86, Math.Round(exp, 2))
@@ -110,7 +110,7 @@ Public Class ExecutionTests
         ShowMain()
         Gui(Sub()
                 Dim w As AnalysisForm = Open(Sophi.Forms.MainWindow.AngleBracketMenuItem, Curve)
-                w.ExitMenuItem.PerformClick()
+                w.EnergyPlotsMenuItem.PerformClick()
                 Dim curves = w.GraphControl.GraphPane.CurveList
                 Assert.Equal({"Experimental", "Numerical"}, curves.Select(Function(c) c.Label.Text))
                 Dim exp = curves(0).Points, num = curves(1).Points
@@ -132,7 +132,7 @@ Public Class ExecutionTests
             Gui(Sub()
                     Dim w As AnalysisForm = Open(Sophi.Forms.MainWindow.AngleBracketMenuItem, Curve)
                     Choose(w.ExportAsDialog, report)
-                    w.ViewMenuItem.PerformClick()
+                    w.ExportNumDataMenuItem.PerformClick()
                     CloseModule(w)
                 End Sub)
             Dim rows = File.ReadAllLines(report)
@@ -188,7 +188,7 @@ Public Class ExecutionTests
                                     Reply(If(byEnergy, DialogResult.No, DialogResult.Yes))
                                     editor.okbutt.PerformClick()
                                 End Sub)
-                        w.AboutMenuItem.PerformClick()
+                        w.ScanOptimizerMenuItem.PerformClick()
                         Assert.Equal({"Kel" & vbTab & "18" & vbTab & "independent" & vbTab & "16" & vbTab & "20" & vbTab & "2",
                                       "Fy" & vbTab & "18.6" & vbTab & "dependent" & vbTab & "18.6" & vbTab & "20.6" & vbTab & "1"},
                                      File.ReadLines(App("sparam-ang.txt")).Take(2))
@@ -225,7 +225,7 @@ Public Class ExecutionTests
                                     Reply(DialogResult.Yes)
                                     CType(f, ParameterEditorForm).okbutt.PerformClick()
                                 End Sub)
-                        d.AboutMenuItem.PerformClick()
+                        d.ScanOptimizerMenuItem.PerformClick()
                         Dim cases = File.ReadAllLines(App("res.csv")).Select(Function(l) l.Split(";"c)).ToArray()
                         Assert.Equal(4, cases.Length)
                         Assert.All(cases, Sub(c) Assert.Equal(m.Item5, c.Length))

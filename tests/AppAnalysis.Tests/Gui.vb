@@ -131,6 +131,6 @@ Public Class GuiTest
     Public Shared Sub ImportCsv(ByVal window As Form, ByVal csv As String)
         Dim m As AnalysisForm = window
         Choose(m.SecondImportDialog, csv)
-        m.CopyMenuItem.PerformClick()
+        m.ImportCsvMenuItem.PerformClick()
     End Sub
 End Class

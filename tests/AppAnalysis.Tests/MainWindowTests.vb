@@ -200,7 +200,7 @@ Public Class MainWindowTests
                 Sophi.Forms.MainWindow.ExitMenuItem.PerformClick()
                 ShowMain(sph)
                 Reply()
-                Sophi.Forms.MainWindow.HoldDownWindow.ZoomMenuItem.PerformClick()
+                Sophi.Forms.MainWindow.HoldDownWindow.AbaqusCodeMenuItem.PerformClick()
                 Threading.Thread.CurrentThread.CurrentCulture = culture
             End Sub)
         Assert.Contains("31 , 63.6 , 3.3 , 125.25 , ", IO.File.ReadAllText(IO.Path.Combine(AppDir, "abtemp.inp")))
@@ -209,7 +209,7 @@ Public Class MainWindowTests
                 Dim module1 As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
                 Assert.Equal("Hold-down module - test.csv", module1.Text)
                 Assert.Equal(31.0, module1.ParameterTable.Rows(0)(1))
-                Assert.Equal(-150D, module1.StepCountBox.Value)
+                Assert.Equal(-150D, module1.YMinInput.Value)
             End Sub)
         restart({screwSph})
         Gui(Sub()

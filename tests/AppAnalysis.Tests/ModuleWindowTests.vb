@@ -44,7 +44,7 @@ Public Class ModuleWindowTests
                 Assert.Equal(50, curve.Points.Count)
                 Assert.Equal({-0.618, 1.56}, {curve.Points(49).X, curve.Points(49).Y})
 
-                m.DeleteButton.PerformClick()
+                m.NewButton.PerformClick()
                 Assert.Equal(0, m.CurveTable.Rows.Count)
                 Assert.Empty(m.Pane.CurveList)
                 Assert.Equal("", m.SecondImportDialog.FileName)
@@ -67,7 +67,7 @@ Public Class ModuleWindowTests
                     Sophi.Forms.MainWindow.HoldDownMenuItem.PerformClick()
                     Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
                     Choose(m.ProjectOpenDialog, picture, andThen:=Sub() Reply())
-                    m.PasteMenuItem.PerformClick()
+                    m.ImportImageMenuItem.PerformClick()
                     Assert.Equal(New Drawing.Size(40, 30), CType(m.Pane.Chart.Fill.Brush, Drawing.TextureBrush).Image.Size)
                     Assert.Equal("Hold-down module - test.png", m.Text)
                     Assert.Equal("ATTENTION: Axis limits may need to be corrected by hand", Said.Last())
@@ -76,13 +76,13 @@ Public Class ModuleWindowTests
                     IO.File.Delete("Hold-downtemp.bmp")
 
                     Choose(m.ProjectSaveDialog, IO.Path.Combine(dir, "plot.jpg"), 1)
-                    m.RunButton.PerformClick()
+                    m.ExportImageButton.PerformClick()
                     Choose(m.ProjectSaveDialog, IO.Path.Combine(dir, "plot.bmp"), 2)
-                    m.RunButton.PerformClick()
+                    m.ExportImageButton.PerformClick()
                     ' After an import the dialog starts with the curve's name: Cancel saves nothing.
                     ImportCsv(m, Csv)
                     Reply(DialogResult.Cancel)
-                    m.RunButton.PerformClick()
+                    m.ExportImageButton.PerformClick()
                     Assert.False(IO.File.Exists("bracket-cycles") Or IO.File.Exists(IO.Path.ChangeExtension(Csv, Nothing)))
                     Reply(DialogResult.No)
                     m.Close()
@@ -103,7 +103,7 @@ Public Class ModuleWindowTests
             Gui(Sub()
                     Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                     Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
-                    Dim limits = {m.PrecisionBox, m.MaxValueBox, m.MinValueBox, m.StepCountBox}
+                    Dim limits = {m.XMaxInput, m.XMinInput, m.YMaxInput, m.YMinInput}
                     ' A .sph in the temp folder itself is opened as any other, not deleted first.
                     For Each name In {"plain.sph", "packed.sph.zip", IO.Path.Combine(IO.Path.GetTempPath(), "sophi-loose.sph")}
                         Dim file As String = IO.Path.Combine(dir, name)
@@ -120,7 +120,7 @@ Public Class ModuleWindowTests
                             box.Value = 5
                         Next
                         Choose(m.ImportDialog, file)
-                        m.ExportButton.PerformClick()
+                        m.LoadDataButton.PerformClick()
                         Assert.Equal({21.5, 0.65}, {CDbl(m.ParameterTable.Rows(0)(1)), CDbl(m.ParameterTable.Rows(19)(1))})
                         Assert.Equal({33D, -31D, 44D, -42D}, limits.Select(Function(b) b.Value))
                         Assert.Equal({33.0, -31.0}, {m.Pane.XAxis.Scale.Max, m.Pane.XAxis.Scale.Min})
@@ -131,7 +131,7 @@ Public Class ModuleWindowTests
                     Sophi.Forms.MainWindow.HoldDownMenuItem.PerformClick()
                     Dim other As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
                     Choose(other.ImportDialog, IO.Path.Combine(dir, "plain.sph"), andThen:=Sub() Reply())
-                    other.ExportButton.PerformClick()
+                    other.LoadDataButton.PerformClick()
                     Assert.Equal("Attention: choose the proper module to load this data", Said.Last())
                     Assert.Equal(30.0, CDbl(other.ParameterTable.Rows(0)(1)))
                     other.Close()
@@ -159,16 +159,16 @@ Public Class ModuleWindowTests
                 Dim rows = m.ParameterTable.Rows
                 rows(1)(1) = 50
                 Reply()
-                m.OpenButton.PerformClick()
+                m.PlotButton.PerformClick()
                 Assert.Empty(m.Pane.CurveList)
                 rows(1)(1) = 18.6
                 rows(8)(1) = 5
                 Reply()
-                m.OpenButton.PerformClick()
+                m.PlotButton.PerformClick()
                 Assert.Empty(m.Pane.CurveList)
 
                 rows(8)(1) = 15.5
-                m.OpenButton.PerformClick()
+                m.PlotButton.PerformClick()
                 Assert.Equal({"Backbone", "Unloading", "Reloading"}, m.Pane.CurveList.Select(Function(c) c.Label.Text))
                 Dim backbone = m.Pane.CurveList(0).Points
                 Dim dmax As Double = 18.6 / 18 + (40.25 - 18.6) / 2.6
@@ -205,10 +205,10 @@ Public Class ModuleWindowTests
         Gui(Sub()
                 Sophi.Forms.MainWindow.HoldDownMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
-                m.PrecisionBox.Value = 50
-                m.MaxValueBox.Value = -10
-                m.MinValueBox.Value = 150
-                m.StepCountBox.Value = -120
+                m.XMaxInput.Value = 50
+                m.XMinInput.Value = -10
+                m.YMaxInput.Value = 150
+                m.YMinInput.Value = -120
                 m.BrowseButton.PerformClick()
                 Dim x = m.Pane.XAxis.Scale, y = m.Pane.YAxis.Scale
                 Assert.Equal({50.0, -10.0, 150.0, -120.0}, {x.Max, x.Min, y.Max, y.Min})
@@ -231,7 +231,7 @@ Public Class ModuleWindowTests
                 Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
                 ImportCsv(m, Csv)
-                m.ToggleButton.PerformClick()
+                m.CalibrateButton.PerformClick()
                 Dim t = m.ParameterTable.Rows.Cast(Of DataRow)().Select(Function(r) CDbl(r(1))).ToArray()
                 Assert.InRange(t(0), 17.5, 18.5)
                 Assert.InRange(t(1), 17.5, 19.5)
@@ -239,7 +239,7 @@ Public Class ModuleWindowTests
                 Assert.Equal(12.0, t(8))
                 Assert.Equal({"", "Backbone", "Unloading", "Reloading"}, m.Pane.CurveList.Select(Function(c) If(c.Label.Text, "")))
 
-                m.LegendMenuItem.PerformClick()
+                m.TrilinearMenuItem.PerformClick()
                 Dim backbone As BackboneForm = Sophi.Forms.BackboneForm
                 Assert.Equal("Tri-linear backbone - Angle bracket", backbone.Text)
                 Dim dmax As Double = t(1) / t(0) + (t(3) - t(1)) / t(2)
@@ -275,7 +275,7 @@ Public Class ModuleWindowTests
                 Sophi.Forms.MainWindow.AngleBracketMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.AngleBracketWindow
                 ImportCsv(m, Csv)
-                m.ScaleMenuItem.PerformClick()
+                m.EnvelopeEnMenuItem.PerformClick()
                 Dim env As EnvelopeForm = Sophi.Forms.EnvelopeForm
                 Assert.True(env.Visible)
                 Assert.Same(Sophi.Forms.MainWindow, env.Owner)
@@ -303,7 +303,7 @@ Public Class ModuleWindowTests
                 Assert.Equal(13, lines.Length)
                 Assert.Equal(String.Join(vbTab, force(12)).TrimEnd(CChar(vbTab)), lines(12))
 
-                m.GridMenuItem.PerformClick()
+                m.EnvelopeIsoMenuItem.PerformClick()
                 Assert.Equal(5, env.EnvelopeIndex)
                 env.PlotButton.PerformClick()
                 ' ISO: five single cycles come first, so the 1st envelope holds eight peaks a side.
@@ -332,13 +332,13 @@ Public Class ModuleWindowTests
                                     GetType(ToolStrip).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m.MainToolStrip, {at})
                                 Next
                             End Sub
-                For Each b In {m.UndoSplitButton, m.ColorSplitButton, m.ExportSplitButton, m.ToolSplitButton, m.ColorPickerSplitButton}
+                For Each b In {m.ImportSplitButton, m.ExecuteSplitButton, m.OptimizeSplitButton, m.AbaqusSplitButton, m.BackboneSplitButton}
                     click(b, b.Width - 3)
                     Assert.True(b.DropDown.Visible, b.Text)
                     b.HideDropDown()
-                    If b Is m.ToolSplitButton Then Reply()
+                    If b Is m.AbaqusSplitButton Then Reply()
                     click(b, 3)
-                    Assert.Equal(b IsNot m.ColorSplitButton And b IsNot m.ToolSplitButton, b.DropDown.Visible)
+                    Assert.Equal(b IsNot m.ExecuteSplitButton And b IsNot m.AbaqusSplitButton, b.DropDown.Visible)
                     b.HideDropDown()
                 Next
                 Assert.Equal(161, m.Pane.CurveList.Last().Points.Count)
@@ -360,7 +360,7 @@ Public Class ModuleWindowTests
                     Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
                     version = Sophi.Forms.MainWindow.VersionCode
                     Dim rows = m.ParameterTable.Rows
-                    For Each item In {m.ZoomMenuItem, m.PanMenuItem}
+                    For Each item In {m.AbaqusCodeMenuItem, m.OpenSeesCodeMenuItem}
                         For i = 0 To 19
                             rows(i)(1) = i + 0.25
                         Next
@@ -374,7 +374,7 @@ Public Class ModuleWindowTests
                                     export.OkButton.PerformClick()
                                 End Sub)
                         item.PerformClick()
-                        Assert.Equal(item.Text, m.ToolSplitButton.Text)
+                        Assert.Equal(item.Text, m.AbaqusSplitButton.Text)
                         Assert.Equal(IO.File.ReadAllText(IO.Path.Combine(AppDir, "abtemp.inp")).Replace(vbCr, "").Trim(), shown.Last().Replace(vbCr, "").Trim())
 
                         For i = 0 To 19
@@ -415,13 +415,13 @@ Public Class ModuleWindowTests
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
                 m.GridCheckBox.Checked = True
                 Assert.True(m.SecondDataGrid.Visible)
-                Assert.False(m.DataGrid.Visible Or m.SaveButton.Enabled Or m.ExportButton.Enabled)
+                Assert.False(m.DataGrid.Visible Or m.SaveButton.Enabled Or m.LoadDataButton.Enabled)
                 Dim pivot = m.SecondDataGrid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CDbl(r.Cells(1).Value))
                 Assert.Equal(16, pivot.Count)
                 ' Negative side of a hold-down: Kel times Knfact, -3 Fy, -3.1 Fmax, FmaxC over the negative stiffness.
                 Assert.Equal({30, 63.6, 3.3, 125.25, -1, 120, -3 * 63.6, 120, -3.1 * 125.25, 120, 34.55, -11000 / 120.0},
                              {"KelP", "FyP", "Kp1P", "FmaxP", "Kp2P", "KelN", "FyN", "Kp1N", "FmaxN", "Kp2N", "UuP", "UuN"}.Select(Function(k) pivot(k)))
-                m.CurveMenuItem.PerformClick()
+                m.CopyTableMenuItem.PerformClick()
                 Dim lines = Clipboard.GetText().Split({vbNewLine}, StringSplitOptions.RemoveEmptyEntries)
                 Assert.Equal(16, lines.Length)
                 Assert.Equal("KelP" & vbTab & "30", lines(0))
@@ -431,17 +431,17 @@ Public Class ModuleWindowTests
                             shown = CType(f, InpExportForm).ContentBox.Text
                             f.Close()
                         End Sub)
-                m.ZoomMenuItem.PerformClick()
+                m.AbaqusCodeMenuItem.PerformClick()
                 ' OpenSees code has no pivot layout: it shows the abtemp.inp that it writes.
                 OnModal(Sub(f)
                             openSees = CType(f, InpExportForm).ContentBox.Text
                             f.Close()
                         End Sub)
-                m.PanMenuItem.PerformClick()
+                m.OpenSeesCodeMenuItem.PerformClick()
 
                 m.GridCheckBox.Checked = False
-                Assert.True(m.DataGrid.Visible And m.SaveButton.Enabled And m.ExportButton.Enabled)
-                m.CurveMenuItem.PerformClick()
+                Assert.True(m.DataGrid.Visible And m.SaveButton.Enabled And m.LoadDataButton.Enabled)
+                m.CopyTableMenuItem.PerformClick()
                 Assert.StartsWith("Kel" & vbTab & "30" & vbNewLine & "Fy" & vbTab & "63.6", Clipboard.GetText())
                 m.Close()
             End Sub)

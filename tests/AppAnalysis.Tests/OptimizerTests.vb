@@ -14,7 +14,7 @@ Public Class OptimizerTests
                 Dim w As AnalysisForm = main.HoldDownWindow
                 Said.Clear()
                 Reply()
-                w.SettingsMenuItem.PerformClick()
+                w.GeneticOptMenuItem.PerformClick()
                 Assert.Equal({"This functionality works only with data series"}, Said)
                 ImportCsv(w, csv)
                 progress = Sophi.Forms.OptimizationForm
@@ -24,12 +24,12 @@ Public Class OptimizerTests
                 ' 0.1 s instead of 3 s, and read when the optimizer's window closes.
                 w.RefreshTimer.Interval = 100
                 AddHandler progress.FormClosing, Sub() chart = progress.box.ImageLocation
-                w.SettingsMenuItem.PerformClick()
+                w.GeneticOptMenuItem.PerformClick()
                 table = w.ParameterTable.Copy()
                 ' Terminate pressed as the optimizer's window opens: no result yet, and nothing changes.
                 Dim stopped As OptimizationForm = Sophi.Forms.OptimizationForm
                 AddHandler stopped.Load, Sub() stopped.terButt.PerformClick()
-                w.SettingsMenuItem.PerformClick()
+                w.GeneticOptMenuItem.PerformClick()
                 Assert.True(stopped.IsDisposed)
                 Assert.Equal(table.Rows.Cast(Of DataRow).Select(Function(r) r(1)), w.ParameterTable.Rows.Cast(Of DataRow).Select(Function(r) r(1)))
                 Reply(DialogResult.No)
