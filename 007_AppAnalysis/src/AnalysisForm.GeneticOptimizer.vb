@@ -9,7 +9,7 @@ Partial Public Class AnalysisForm
     ''' application folder, starts the external optimizer, waits for it, then writes the
     ''' lowest-Scarto row back into the tables.
     ''' </summary>
-    Private Sub RunOptimization(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeneticOptMenuItem.Click
+    Private Sub RunGeneticOptimizer(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GeneticOptMenuItem.Click
         RunAnalysis(Me, EventArgs.Empty)
 
         'pulisco la cartella di optimization se esiste
@@ -359,8 +359,8 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub OnSecondaryAction(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanOptimizerMenuItem.Click
-        RunOptimization2(Me, EventArgs.Empty)
+    Private Sub ScanOptimizerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ScanOptimizerMenuItem.Click
+        RunScanOptimizer(Me, EventArgs.Empty)
     End Sub
 
 End Class

@@ -72,7 +72,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub ShowSettingsDialog(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportCsvMenuItem.Click
+    Private Sub ImportCsvClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportCsvMenuItem.Click
         SecondImportDialog.ShowDialog()
         ' Tables are rebuilt however the dialog was closed.
         InitializeTables()

@@ -156,7 +156,7 @@ Partial Public Class AnalysisForm
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub ResetButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
+    Private Sub SaveButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveButton.Click
         SaveFile()
     End Sub
 

@@ -1,7 +1,7 @@
 Partial Public Class AnalysisForm
     Inherits Form
 
-    Private Sub RunOptimization2(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub RunScanOptimizer(ByVal sender As Object, ByVal e As System.EventArgs)
 
         Dim paramFile As String = ""
         If ConnectionType = "Hold-down" Then
@@ -374,7 +374,7 @@ Partial Public Class AnalysisForm
 
     End Sub
 
-    Private Sub PlotCurves(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnergyPlotsMenuItem.Click
+    Private Sub EnergyPlotsClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles EnergyPlotsMenuItem.Click
 
         If CurrentRow = 1 Then
 

@@ -47,7 +47,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Data importing method
-    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportNumDataMenuItem.Click
+    Private Sub ExportNumDataClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportNumDataMenuItem.Click
         ' Cancel exports nothing, though the name of an earlier export is still in the dialog.
         If Me.ExportAsDialog.ShowDialog() = DialogResult.OK Then
             ' IsImporting marks the OnExecuteEClick run as an import and is cleared after it
@@ -62,7 +62,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'IO FILE DI TESTO
-    Public Sub RunOptimization() Handles RefreshTimer.Tick
+    Public Sub PlotOptimizerProgress() Handles RefreshTimer.Tick
         ' If Optimization.txt is absent nothing runs and the picture is not changed.
         If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization.txt") Then
             Dim myProcess As New System.Diagnostics.Process
