@@ -19,16 +19,10 @@ Partial Public Class AnalysisForm
     Friend WithEvents SaveButton As System.Windows.Forms.ToolStripButton
     Friend WithEvents ResultLabel As System.Windows.Forms.Label
     Friend WithEvents SecondImportDialog As System.Windows.Forms.OpenFileDialog
-    Friend WithEvents BrowseButton As System.Windows.Forms.Button
-    Friend WithEvents ShowLegendCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents LineWidthBox As System.Windows.Forms.NumericUpDown
     Friend WithEvents ExportAsDialog As System.Windows.Forms.SaveFileDialog
     Friend WithEvents GraphControl As ZedGraph.ZedGraphControl
-    Friend WithEvents ClearButton As System.Windows.Forms.Button
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents IntervalBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents AutoScaleCheckBox As System.Windows.Forms.CheckBox
-    Friend WithEvents ResetButton As System.Windows.Forms.Button
     Friend WithEvents GridCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents DataGrid As System.Windows.Forms.DataGridView
     Friend WithEvents SecondDataGrid As System.Windows.Forms.DataGridView

@@ -51,16 +51,16 @@ Partial Class AnalysisForm
         Me.DataGrid = New System.Windows.Forms.DataGridView
         Me.CopyContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.Components)
         Me.CopyTableMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.BrowseButton = New System.Windows.Forms.Button
-        Me.ShowLegendCheckBox = New System.Windows.Forms.CheckBox
-        Me.LineWidthBox = New System.Windows.Forms.NumericUpDown
+        Me.RefreshButton = New System.Windows.Forms.Button
+        Me.MaxLoadCheckBox = New System.Windows.Forms.CheckBox
+        Me.UmdInput = New System.Windows.Forms.NumericUpDown
         Me.GraphControl = New ZedGraph.ZedGraphControl
         Me.ExportAsDialog = New System.Windows.Forms.SaveFileDialog
-        Me.ClearButton = New System.Windows.Forms.Button
+        Me.ImportTextButton = New System.Windows.Forms.Button
         Me.RefreshTimer = New System.Windows.Forms.Timer(Me.Components)
         Me.IntervalBox = New System.Windows.Forms.NumericUpDown
-        Me.AutoScaleCheckBox = New System.Windows.Forms.CheckBox
-        Me.ResetButton = New System.Windows.Forms.Button
+        Me.LimitCsvCheckBox = New System.Windows.Forms.CheckBox
+        Me.CutButton = New System.Windows.Forms.Button
         Me.GridCheckBox = New System.Windows.Forms.CheckBox
         Me.SecondDataGrid = New System.Windows.Forms.DataGridView
         CType(Me.YMinInput, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -70,7 +70,7 @@ Partial Class AnalysisForm
         Me.MainToolStrip.SuspendLayout()
         CType(Me.DataGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.CopyContextMenu.SuspendLayout()
-        CType(Me.LineWidthBox, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.UmdInput, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.IntervalBox, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.SecondDataGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.SuspendLayout()
@@ -349,37 +349,37 @@ Partial Class AnalysisForm
         Me.CopyTableMenuItem.Name = "CopyToolStripMenuItem"
         Me.CopyTableMenuItem.Size = New System.Drawing.Size(131, 22)
         Me.CopyTableMenuItem.Text = "Copy table"
-        'BrowseButton
-        Me.BrowseButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.BrowseButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.BrowseButton.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.BrowseButton.Image = CType(resources.GetObject("refreshButt.Image"), System.Drawing.Image)
-        Me.BrowseButton.Location = New System.Drawing.Point(12, 512)
-        Me.BrowseButton.Name = "refreshButt"
-        Me.BrowseButton.Size = New System.Drawing.Size(109, 19)
-        Me.BrowseButton.TabIndex = 36
-        Me.BrowseButton.Text = "Refresh"
-        Me.BrowseButton.UseVisualStyleBackColor = True
-        'ShowLegendCheckBox
-        Me.ShowLegendCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.ShowLegendCheckBox.AutoSize = True
-        Me.ShowLegendCheckBox.Location = New System.Drawing.Point(12, 291)
-        Me.ShowLegendCheckBox.Name = "maxload"
-        Me.ShowLegendCheckBox.Size = New System.Drawing.Size(88, 17)
-        Me.ShowLegendCheckBox.TabIndex = 37
-        Me.ShowLegendCheckBox.Text = "User d(Fmax)"
-        Me.ShowLegendCheckBox.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.ShowLegendCheckBox.UseVisualStyleBackColor = True
-        'LineWidthBox
-        Me.LineWidthBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.LineWidthBox.DecimalPlaces = 2
-        Me.LineWidthBox.Enabled = False
-        Me.LineWidthBox.Location = New System.Drawing.Point(33, 308)
-        Me.LineWidthBox.Maximum = New Decimal(New Integer() {100000000, 0, 0, 0})
-        Me.LineWidthBox.Name = "umd"
-        Me.LineWidthBox.Size = New System.Drawing.Size(61, 20)
-        Me.LineWidthBox.TabIndex = 38
-        Me.LineWidthBox.Value = New Decimal(New Integer() {30, 0, 0, 0})
+        'RefreshButton
+        Me.RefreshButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.RefreshButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.RefreshButton.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.RefreshButton.Image = CType(resources.GetObject("refreshButt.Image"), System.Drawing.Image)
+        Me.RefreshButton.Location = New System.Drawing.Point(12, 512)
+        Me.RefreshButton.Name = "refreshButt"
+        Me.RefreshButton.Size = New System.Drawing.Size(109, 19)
+        Me.RefreshButton.TabIndex = 36
+        Me.RefreshButton.Text = "Refresh"
+        Me.RefreshButton.UseVisualStyleBackColor = True
+        'MaxLoadCheckBox
+        Me.MaxLoadCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.MaxLoadCheckBox.AutoSize = True
+        Me.MaxLoadCheckBox.Location = New System.Drawing.Point(12, 291)
+        Me.MaxLoadCheckBox.Name = "maxload"
+        Me.MaxLoadCheckBox.Size = New System.Drawing.Size(88, 17)
+        Me.MaxLoadCheckBox.TabIndex = 37
+        Me.MaxLoadCheckBox.Text = "User d(Fmax)"
+        Me.MaxLoadCheckBox.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.MaxLoadCheckBox.UseVisualStyleBackColor = True
+        'UmdInput
+        Me.UmdInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.UmdInput.DecimalPlaces = 2
+        Me.UmdInput.Enabled = False
+        Me.UmdInput.Location = New System.Drawing.Point(33, 308)
+        Me.UmdInput.Maximum = New Decimal(New Integer() {100000000, 0, 0, 0})
+        Me.UmdInput.Name = "umd"
+        Me.UmdInput.Size = New System.Drawing.Size(61, 20)
+        Me.UmdInput.TabIndex = 38
+        Me.UmdInput.Value = New Decimal(New Integer() {30, 0, 0, 0})
         'GraphControl
         Me.GraphControl.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
@@ -399,15 +399,15 @@ Partial Class AnalysisForm
         Me.ExportAsDialog.DefaultExt = "csv"
         Me.ExportAsDialog.Filter = "CSV File|*.csv"
         Me.ExportAsDialog.Title = "Export CSV file"
-        'ClearButton
-        Me.ClearButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ClearButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.ClearButton.Location = New System.Drawing.Point(738, 495)
-        Me.ClearButton.Name = "impText"
-        Me.ClearButton.Size = New System.Drawing.Size(141, 36)
-        Me.ClearButton.TabIndex = 40
-        Me.ClearButton.Text = "Import parameters"
-        Me.ClearButton.UseVisualStyleBackColor = True
+        'ImportTextButton
+        Me.ImportTextButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.ImportTextButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.ImportTextButton.Location = New System.Drawing.Point(738, 495)
+        Me.ImportTextButton.Name = "impText"
+        Me.ImportTextButton.Size = New System.Drawing.Size(141, 36)
+        Me.ImportTextButton.TabIndex = 40
+        Me.ImportTextButton.Text = "Import parameters"
+        Me.ImportTextButton.UseVisualStyleBackColor = True
         'RefreshTimer
         Me.RefreshTimer.Interval = 3000
         'IntervalBox
@@ -419,26 +419,26 @@ Partial Class AnalysisForm
         Me.IntervalBox.Size = New System.Drawing.Size(61, 20)
         Me.IntervalBox.TabIndex = 42
         Me.IntervalBox.Value = New Decimal(New Integer() {1, 0, 0, 0})
-        'AutoScaleCheckBox
-        Me.AutoScaleCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.AutoScaleCheckBox.AutoSize = True
-        Me.AutoScaleCheckBox.Location = New System.Drawing.Point(12, 334)
-        Me.AutoScaleCheckBox.Name = "limcsv"
-        Me.AutoScaleCheckBox.Size = New System.Drawing.Size(66, 17)
-        Me.AutoScaleCheckBox.TabIndex = 41
-        Me.AutoScaleCheckBox.Text = "Cut CSV"
-        Me.AutoScaleCheckBox.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
-        Me.AutoScaleCheckBox.UseVisualStyleBackColor = True
-        'ResetButton
-        Me.ResetButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.ResetButton.Enabled = False
-        Me.ResetButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
-        Me.ResetButton.Location = New System.Drawing.Point(33, 375)
-        Me.ResetButton.Name = "cutb"
-        Me.ResetButton.Size = New System.Drawing.Size(60, 20)
-        Me.ResetButton.TabIndex = 43
-        Me.ResetButton.Text = "Cut"
-        Me.ResetButton.UseVisualStyleBackColor = True
+        'LimitCsvCheckBox
+        Me.LimitCsvCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.LimitCsvCheckBox.AutoSize = True
+        Me.LimitCsvCheckBox.Location = New System.Drawing.Point(12, 334)
+        Me.LimitCsvCheckBox.Name = "limcsv"
+        Me.LimitCsvCheckBox.Size = New System.Drawing.Size(66, 17)
+        Me.LimitCsvCheckBox.TabIndex = 41
+        Me.LimitCsvCheckBox.Text = "Cut CSV"
+        Me.LimitCsvCheckBox.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        Me.LimitCsvCheckBox.UseVisualStyleBackColor = True
+        'CutButton
+        Me.CutButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.CutButton.Enabled = False
+        Me.CutButton.FlatStyle = System.Windows.Forms.FlatStyle.Popup
+        Me.CutButton.Location = New System.Drawing.Point(33, 375)
+        Me.CutButton.Name = "cutb"
+        Me.CutButton.Size = New System.Drawing.Size(60, 20)
+        Me.CutButton.TabIndex = 43
+        Me.CutButton.Text = "Cut"
+        Me.CutButton.UseVisualStyleBackColor = True
         'GridCheckBox
         Me.GridCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.GridCheckBox.AutoSize = True
@@ -472,15 +472,15 @@ Partial Class AnalysisForm
         Me.ClientSize = New System.Drawing.Size(881, 534)
         Me.Controls.Add(Me.SecondDataGrid)
         Me.Controls.Add(Me.GridCheckBox)
-        Me.Controls.Add(Me.ResetButton)
+        Me.Controls.Add(Me.CutButton)
         Me.Controls.Add(Me.IntervalBox)
-        Me.Controls.Add(Me.AutoScaleCheckBox)
-        Me.Controls.Add(Me.ClearButton)
+        Me.Controls.Add(Me.LimitCsvCheckBox)
+        Me.Controls.Add(Me.ImportTextButton)
         Me.Controls.Add(Me.GraphControl)
-        Me.Controls.Add(Me.LineWidthBox)
-        Me.Controls.Add(Me.ShowLegendCheckBox)
+        Me.Controls.Add(Me.UmdInput)
+        Me.Controls.Add(Me.MaxLoadCheckBox)
         Me.Controls.Add(Me.DataGrid)
-        Me.Controls.Add(Me.BrowseButton)
+        Me.Controls.Add(Me.RefreshButton)
         Me.Controls.Add(Me.ResultLabel)
         Me.Controls.Add(Me.MainToolStrip)
         Me.Controls.Add(Me.YMinInput)
@@ -505,7 +505,7 @@ Partial Class AnalysisForm
         Me.MainToolStrip.PerformLayout()
         CType(Me.DataGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.CopyContextMenu.ResumeLayout(False)
-        CType(Me.LineWidthBox, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.UmdInput, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.IntervalBox, System.ComponentModel.ISupportInitialize).EndInit()
         CType(Me.SecondDataGrid, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ResumeLayout(False)

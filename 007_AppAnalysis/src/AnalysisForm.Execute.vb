@@ -109,7 +109,7 @@ Partial Public Class AnalysisForm
         AddCurveToPlot(GraphControl, points, "", "", "", Color.Brown, 1, 0, Nothing)
     End Sub
 
-    Private Sub OnApplyScale(ByVal send As Object, ByVal e As System.EventArgs) Handles BrowseButton.Click
+    Private Sub OnApplyScale(ByVal send As Object, ByVal e As System.EventArgs) Handles RefreshButton.Click
         Pane.XAxis.Scale.Max = Convert.ToDouble(Me.XMaxInput.Value)  'Scale X+
         Pane.XAxis.Scale.Min = Convert.ToDouble(XMinInput.Value) 'Scale X-
         Pane.YAxis.Scale.Max = Convert.ToDouble(Me.YMaxInput.Value)  'Scale Y+
@@ -426,11 +426,11 @@ Partial Public Class AnalysisForm
         RunAnalysis(Me, EventArgs.Empty)
     End Sub
 
-    Private Sub OnCheckChanged(ByVal send As Object, ByVal e As System.EventArgs) Handles ShowLegendCheckBox.CheckedChanged
-        If ShowLegendCheckBox.Checked Then
-            LineWidthBox.Enabled = True
+    Private Sub MaxLoadCheckChanged(ByVal send As Object, ByVal e As System.EventArgs) Handles MaxLoadCheckBox.CheckedChanged
+        If MaxLoadCheckBox.Checked Then
+            UmdInput.Enabled = True
         Else
-            LineWidthBox.Enabled = False
+            UmdInput.Enabled = False
         End If
     End Sub
 

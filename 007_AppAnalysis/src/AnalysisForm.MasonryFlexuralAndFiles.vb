@@ -233,7 +233,7 @@ Partial Public Class AnalysisForm
             Dim pfilename As String = myStream.ReadLine
             ' Any value other than "no" must parse as an integer or CInt throws.
             If pfilename <> "no" Then
-                AutoScaleCheckBox.Checked = True
+                LimitCsvCheckBox.Checked = True
                 IntervalBox.Enabled = True
                 IntervalBox.Value = CInt(pfilename)
                 SyncRowCount()

@@ -45,8 +45,8 @@ Partial Public Class AnalysisForm
                 End If
 
                 ' Unchecked, the peak row comes from FindMaxRowIndex on the force column. Checked,
-                ' it comes from the displacement entered in LineWidthBox.
-                If Not ShowLegendCheckBox.Checked Then 'if automatic peak search
+                ' it comes from the displacement entered in UmdInput.
+                If Not MaxLoadCheckBox.Checked Then 'if automatic peak search
                     imax = Me.FindMaxRowIndex(1)
 
                 Else  'if not use maximum cycle disp
@@ -55,11 +55,11 @@ Partial Public Class AnalysisForm
                     ' The entered displacement may not exceed XMaxInput. If it does, it is
                     ' replaced by 0.67 of XMaxInput and written back, so 40 against 30 becomes
                     ' 20.1.
-                    If LineWidthBox.Value > XMaxInput.Value Then
+                    If UmdInput.Value > XMaxInput.Value Then
                         maxdisp = 0.67 * XMaxInput.Value
-                        LineWidthBox.Value = maxdisp
+                        UmdInput.Value = maxdisp
                     Else
-                        maxdisp = LineWidthBox.Value
+                        maxdisp = UmdInput.Value
                     End If
                     imax = Me.FindCrossingIndex(0, maxdisp, 0, 1, 1)
                 End If

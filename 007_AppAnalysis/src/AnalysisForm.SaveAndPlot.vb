@@ -45,7 +45,7 @@ Partial Public Class AnalysisForm
             writer.WriteLine(ConnectionType)
             writer.WriteLine(fileName)
             ' Writing "no" keeps the line count the same whether or not auto scaling is on.
-            If AutoScaleCheckBox.Checked = True Then
+            If LimitCsvCheckBox.Checked = True Then
                 writer.WriteLine(IntervalBox.Value)
             Else
                 writer.WriteLine("no")

@@ -95,7 +95,7 @@ Partial Public Class AnalysisForm
 #End Region
 
     'DROP DOWN MENU
-    Private Sub OnLoadSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearButton.Click
+    Private Sub ImportParametersClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportTextButton.Click
         ' Material is set before the modal dialog opens; Values is read only after it closes.
         My.Forms.LoadParametersForm.Material = ConnectionType
         My.Forms.LoadParametersForm.FileNameBox.Text = ""
@@ -223,8 +223,8 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Dat measure addition to grid
-    Private Sub OnModeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoScaleCheckBox.CheckedChanged
-        If Me.AutoScaleCheckBox.Checked Then
+    Private Sub LimitCsvChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LimitCsvCheckBox.CheckedChanged
+        If Me.LimitCsvCheckBox.Checked Then
             ' Checking rebuilds the backup from the full current curve; the first three columns
             ' are copied.
             BackupTable.Clear()
@@ -240,7 +240,7 @@ Partial Public Class AnalysisForm
             ' The interval starts at the full length, so trimming begins from the complete curve.
             Me.IntervalBox.Value = CurveTable.Rows.Count
             Me.IntervalBox.Enabled = True
-            Me.ResetButton.Enabled = True
+            Me.CutButton.Enabled = True
         Else
 
             ' Unchecking restores the untrimmed curve from the backup and throws away any trim.
@@ -251,7 +251,7 @@ Partial Public Class AnalysisForm
             Next
 
             Me.IntervalBox.Enabled = False
-            Me.ResetButton.Enabled = False
+            Me.CutButton.Enabled = False
             Call ReloadData(False)
         End If
     End Sub
@@ -283,7 +283,7 @@ Partial Public Class AnalysisForm
         Call ReloadData(False)
     End Sub
     'Dat removal (click)
-    Private Sub OnSyncClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
+    Private Sub CutClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CutButton.Click
         Call SyncRowCount()
     End Sub
     'Code engine (Complete)

@@ -34,11 +34,11 @@ Public Class ModuleWindowTests
                 Assert.Equal(140, m.Pane.CurveList.Single().Points.Count)
                 Assert.Equal("Angle bracket module - bracket-cycles.csv", m.Text)
 
-                m.AutoScaleCheckBox.Checked = True
-                Assert.True(m.IntervalBox.Enabled And m.ResetButton.Enabled)
+                m.LimitCsvCheckBox.Checked = True
+                Assert.True(m.IntervalBox.Enabled And m.CutButton.Enabled)
                 Assert.Equal(140D, m.IntervalBox.Value)
                 m.IntervalBox.Value = 50
-                m.ResetButton.PerformClick()
+                m.CutButton.PerformClick()
                 Assert.Equal(50, m.CurveTable.Rows.Count)
                 Dim curve = m.Pane.CurveList.Single()
                 Assert.Equal(50, curve.Points.Count)
@@ -209,16 +209,16 @@ Public Class ModuleWindowTests
                 m.XMinInput.Value = -10
                 m.YMaxInput.Value = 150
                 m.YMinInput.Value = -120
-                m.BrowseButton.PerformClick()
+                m.RefreshButton.PerformClick()
                 Dim x = m.Pane.XAxis.Scale, y = m.Pane.YAxis.Scale
                 Assert.Equal({50.0, -10.0, 150.0, -120.0}, {x.Max, x.Min, y.Max, y.Min})
                 Assert.Equal({"Backbone", "Unloading", "Reloading"}, m.Pane.CurveList.Select(Function(c) c.Label.Text))
 
-                Assert.False(m.LineWidthBox.Enabled)
-                m.ShowLegendCheckBox.Checked = True
-                Assert.True(m.LineWidthBox.Enabled)
-                m.ShowLegendCheckBox.Checked = False
-                Assert.False(m.LineWidthBox.Enabled)
+                Assert.False(m.UmdInput.Enabled)
+                m.MaxLoadCheckBox.Checked = True
+                Assert.True(m.UmdInput.Enabled)
+                m.MaxLoadCheckBox.Checked = False
+                Assert.False(m.UmdInput.Enabled)
                 Reply(DialogResult.No)
                 m.Close()
             End Sub)
@@ -386,7 +386,7 @@ Public Class ModuleWindowTests
                                     load.FileNameBox.Text = saved
                                     load.OkButton.PerformClick()
                                 End Sub)
-                        m.ClearButton.PerformClick()
+                        m.ImportTextButton.PerformClick()
                         ' Every value that the layouts hold comes back to its row; "free" (19) is not read.
                         For i = 0 To 18
                             Assert.Equal(i + 0.25, CDbl(rows(i)(1)))
