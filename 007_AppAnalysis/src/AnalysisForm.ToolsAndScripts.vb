@@ -11,7 +11,7 @@ Partial Public Class AnalysisForm
 #Region "Menu e cosi via"
 
     'Nuovo File
-    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteButton.Click
+    Private Sub ResetPlot(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewButton.Click
         CurveTable.Rows.Clear()
         ' CurrentRow goes back to the start of the emptied table.
         CurrentRow = 0 'imposta origine dati
@@ -47,7 +47,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Data importing method
-    Private Sub OnOpenFileClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ViewMenuItem.Click
+    Private Sub ExportNumDataClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportNumDataMenuItem.Click
         ' Cancel exports nothing, though the name of an earlier export is still in the dialog.
         If Me.ExportAsDialog.ShowDialog() = DialogResult.OK Then
             ' IsImporting marks the OnExecuteEClick run as an import and is cleared after it
@@ -62,7 +62,7 @@ Partial Public Class AnalysisForm
     End Sub
 
     'IO FILE DI TESTO
-    Public Sub RunOptimization() Handles RefreshTimer.Tick
+    Public Sub PlotOptimizerProgress() Handles RefreshTimer.Tick
         ' If Optimization.txt is absent nothing runs and the picture is not changed.
         If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Optimization" & "\Optimization.txt") Then
             Dim myProcess As New System.Diagnostics.Process
@@ -95,7 +95,7 @@ Partial Public Class AnalysisForm
 #End Region
 
     'DROP DOWN MENU
-    Private Sub OnLoadSettingsClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearButton.Click
+    Private Sub ImportParametersClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportTextButton.Click
         ' Material is set before the modal dialog opens; Values is read only after it closes.
         My.Forms.LoadParametersForm.Material = ConnectionType
         My.Forms.LoadParametersForm.FileNameBox.Text = ""
@@ -223,8 +223,8 @@ Partial Public Class AnalysisForm
     End Sub
 
     'Dat measure addition to grid
-    Private Sub OnModeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoScaleCheckBox.CheckedChanged
-        If Me.AutoScaleCheckBox.Checked Then
+    Private Sub LimitCsvChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LimitCsvCheckBox.CheckedChanged
+        If Me.LimitCsvCheckBox.Checked Then
             ' Checking rebuilds the backup from the full current curve; the first three columns
             ' are copied.
             BackupTable.Clear()
@@ -240,7 +240,7 @@ Partial Public Class AnalysisForm
             ' The interval starts at the full length, so trimming begins from the complete curve.
             Me.IntervalBox.Value = CurveTable.Rows.Count
             Me.IntervalBox.Enabled = True
-            Me.ResetButton.Enabled = True
+            Me.CutButton.Enabled = True
         Else
 
             ' Unchecking restores the untrimmed curve from the backup and throws away any trim.
@@ -251,7 +251,7 @@ Partial Public Class AnalysisForm
             Next
 
             Me.IntervalBox.Enabled = False
-            Me.ResetButton.Enabled = False
+            Me.CutButton.Enabled = False
             Call ReloadData(False)
         End If
     End Sub
@@ -283,25 +283,25 @@ Partial Public Class AnalysisForm
         Call ReloadData(False)
     End Sub
     'Dat removal (click)
-    Private Sub OnSyncClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ResetButton.Click
+    Private Sub CutClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles CutButton.Click
         Call SyncRowCount()
     End Sub
     'Code engine (Complete)
-    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ToolSplitButton.ButtonClick
+    Private Sub OnExportClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AbaqusSplitButton.ButtonClick
         Call Export()
     End Sub
     'Code engine (Abaqus)
-    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomMenuItem.Click
+    Private Sub OnAbaqusClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles AbaqusCodeMenuItem.Click
 
         ' The text is set before Export because Export reads it to choose the solver.
-        Me.ToolSplitButton.Text = "Abaqus code"
+        Me.AbaqusSplitButton.Text = "Abaqus code"
         Export()
     End Sub
     'Code engine (Complete)
     Public Sub Export()
         ' The button text picks the solver and must equal "Abaqus code" exactly; any other text
         ' exports OpenSees.
-        If Me.ToolSplitButton.Text = "Abaqus code" Then
+        If Me.AbaqusSplitButton.Text = "Abaqus code" Then
             ' ExportPath is set before the writer runs.
             ExportPath = "abaqus"
             ' Only the Abaqus path writes to pivot; OpenSees output always goes to abtemp.
@@ -327,8 +327,8 @@ Partial Public Class AnalysisForm
         My.Forms.InpExportForm.ShowDialog()
     End Sub
     'Code engine (Opensees)
-    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanMenuItem.Click
-        Me.ToolSplitButton.Text = "OpenSees code"
+    Private Sub OnOpenSeesClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles OpenSeesCodeMenuItem.Click
+        Me.AbaqusSplitButton.Text = "OpenSees code"
         Export()
     End Sub
 

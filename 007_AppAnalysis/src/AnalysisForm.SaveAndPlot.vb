@@ -45,7 +45,7 @@ Partial Public Class AnalysisForm
             writer.WriteLine(ConnectionType)
             writer.WriteLine(fileName)
             ' Writing "no" keeps the line count the same whether or not auto scaling is on.
-            If AutoScaleCheckBox.Checked = True Then
+            If LimitCsvCheckBox.Checked = True Then
                 writer.WriteLine(IntervalBox.Value)
             Else
                 writer.WriteLine("no")
@@ -56,10 +56,10 @@ Partial Public Class AnalysisForm
             For i = 0 To Me.ParameterTable.Rows.Count - 1
                 writer.WriteLine(Me.ParameterTable.Rows(i).Item(1))
             Next
-            writer.WriteLine(PrecisionBox.Value)
-            writer.WriteLine(MaxValueBox.Value)
-            writer.WriteLine(MinValueBox.Value)
-            writer.WriteLine(StepCountBox.Value)
+            writer.WriteLine(XMaxInput.Value)
+            writer.WriteLine(XMinInput.Value)
+            writer.WriteLine(YMaxInput.Value)
+            writer.WriteLine(YMinInput.Value)
 
             writer.Close()
             Dim encoders As System.Drawing.Imaging.ImageCodecInfo() = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
