@@ -38,7 +38,7 @@ Public Class ScanOptTests
         Dim dir As String = Path.Combine(Path.GetTempPath(), "scanopt-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(dir)
         File.Copy(Path.Combine(App, "hd.exe"), Path.Combine(dir, "hd.exe"))
-        Dim tem As String = File.ReadAllText(Path.Combine(Root, "007_AppAnalysis", "data", "TEMhdin.inp"))
+        Dim tem As String = File.ReadAllText(Path.Combine(Root, "AppAnalysis", "data", "TEMhdin.inp"))
         File.WriteAllText(Path.Combine(dir, "TEMhdin.inp"), tem)
         For Each kv In {"Kel=30", "Fy=62", "K1pl=3.3", "Fmax=125.25", "K2pl=-1"}
             tem = tem.Replace("<" & kv.Split("="c)(0) & ">", kv.Split("="c)(1))
