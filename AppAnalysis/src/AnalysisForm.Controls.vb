@@ -23,7 +23,6 @@ Partial Public Class AnalysisForm
     Friend WithEvents GraphControl As ZedGraph.ZedGraphControl
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
     Friend WithEvents IntervalBox As System.Windows.Forms.NumericUpDown
-    Friend WithEvents GridCheckBox As System.Windows.Forms.CheckBox
     Friend WithEvents DataGrid As System.Windows.Forms.DataGridView
     Friend WithEvents SecondDataGrid As System.Windows.Forms.DataGridView
 

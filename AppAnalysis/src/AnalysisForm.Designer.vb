@@ -61,7 +61,7 @@ Partial Class AnalysisForm
         Me.IntervalBox = New System.Windows.Forms.NumericUpDown
         Me.LimitCsvCheckBox = New System.Windows.Forms.CheckBox
         Me.CutButton = New System.Windows.Forms.Button
-        Me.GridCheckBox = New System.Windows.Forms.CheckBox
+        Me.PivotCheckBox = New System.Windows.Forms.CheckBox
         Me.SecondDataGrid = New System.Windows.Forms.DataGridView
         CType(Me.YMinInput, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.YMaxInput, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -439,15 +439,15 @@ Partial Class AnalysisForm
         Me.CutButton.TabIndex = 43
         Me.CutButton.Text = "Cut"
         Me.CutButton.UseVisualStyleBackColor = True
-        'GridCheckBox
-        Me.GridCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.GridCheckBox.AutoSize = True
-        Me.GridCheckBox.Location = New System.Drawing.Point(12, 401)
-        Me.GridCheckBox.Name = "piv"
-        Me.GridCheckBox.Size = New System.Drawing.Size(81, 17)
-        Me.GridCheckBox.TabIndex = 44
-        Me.GridCheckBox.Text = "Pivot model"
-        Me.GridCheckBox.UseVisualStyleBackColor = True
+        'PivotCheckBox
+        Me.PivotCheckBox.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.PivotCheckBox.AutoSize = True
+        Me.PivotCheckBox.Location = New System.Drawing.Point(12, 401)
+        Me.PivotCheckBox.Name = "piv"
+        Me.PivotCheckBox.Size = New System.Drawing.Size(81, 17)
+        Me.PivotCheckBox.TabIndex = 44
+        Me.PivotCheckBox.Text = "Pivot model"
+        Me.PivotCheckBox.UseVisualStyleBackColor = True
         'SecondDataGrid
         Me.SecondDataGrid.AllowUserToAddRows = False
         Me.SecondDataGrid.AllowUserToDeleteRows = False
@@ -471,7 +471,7 @@ Partial Class AnalysisForm
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(881, 534)
         Me.Controls.Add(Me.SecondDataGrid)
-        Me.Controls.Add(Me.GridCheckBox)
+        Me.Controls.Add(Me.PivotCheckBox)
         Me.Controls.Add(Me.CutButton)
         Me.Controls.Add(Me.IntervalBox)
         Me.Controls.Add(Me.LimitCsvCheckBox)

@@ -267,7 +267,7 @@ Partial Public Class AnalysisForm
         End If
         ' The grid option overrides the file set of every connection type. An unrecognised type
         ' keeps the "none" names and an empty program name.
-        If GridCheckBox.Checked Then
+        If PivotCheckBox.Checked Then
             inputName = "pivot"
             exeName = "pivotExe.exe"
             outputName = "pivotOUT.txt"
@@ -275,7 +275,7 @@ Partial Public Class AnalysisForm
         End If
         ' WriteInputFile has no masonry or pivot layout: Impostamolle writes those (pivot.inp from the
         ' pivot table), in the layout of the routines' TEM templates.
-        If GridCheckBox.Checked Or ConnectionType.StartsWith("Masonry") Then Impostamolle(My.Application.Info.DirectoryPath & "\" & inputName, 1) Else WriteInputFile(My.Application.Info.DirectoryPath & "\" & inputName, 1)
+        If PivotCheckBox.Checked Or ConnectionType.StartsWith("Masonry") Then Impostamolle(My.Application.Info.DirectoryPath & "\" & inputName, 1) Else WriteInputFile(My.Application.Info.DirectoryPath & "\" & inputName, 1)
         Dim experimentalPoints As List(Of PointF) = New List(Of PointF)
         Dim experimentalEnergy As List(Of Double) = New List(Of Double)
         ' The leading 0 keeps experimentalEnergy index-aligned with experimentalPoints, one entry

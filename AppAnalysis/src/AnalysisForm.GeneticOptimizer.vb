@@ -69,7 +69,7 @@ Partial Public Class AnalysisForm
 
         ' Applied after the connection-type branch, so a checked grid always overrides those file
         ' names.
-        If GridCheckBox.Checked = True Then
+        If PivotCheckBox.Checked = True Then
             inpts = "pivot"
             inpex = "pivot"
             inp = "pivotExe.exe"
@@ -141,7 +141,7 @@ Partial Public Class AnalysisForm
 
         ' Fixed line indices are overwritten, so the template needs at least 4 lines in pivot mode
         ' and 8 otherwise.
-        If GridCheckBox.Checked = True Then
+        If PivotCheckBox.Checked = True Then
             varList(1) = "alpha: 1"
             varList(2) = "beta: 0"
             varList(3) = "gamma: 0"
@@ -176,7 +176,7 @@ Partial Public Class AnalysisForm
 
         For i As Integer = 0 To inpf1.Count - 1
 
-            If GridCheckBox.Checked = True Then
+            If PivotCheckBox.Checked = True Then
                 ' The <!name!> placeholders are left for the optimizer to fill in; pivot mode also
                 ' rewrites line i+3, so three lines must follow the marker.
                 If (inpf1(i) = "** FmaxN , Kp2N , UuP , UuN , alpha1 , beta1 , gamma1 , alpha2 , ") Then
@@ -309,7 +309,7 @@ Partial Public Class AnalysisForm
             ' rr(0) is taken as the best fit for everything written back below.
             MsgBox("Standard deviation: " & rr(0)(8), MsgBoxStyle.Information)
 
-            If GridCheckBox.Checked = True Then
+            If PivotCheckBox.Checked = True Then
                 ' View columns 4-7 (Alpha1, Beta1, Alpha2, Beta2) go to grid rows 12-15.
                 SecondDataGrid.Rows(12).Cells(1).Value = rr(0)(4)
                 SecondDataGrid.Rows(13).Cells(1).Value = rr(0)(5)

@@ -274,7 +274,7 @@ Partial Public Class AnalysisForm
         End If
 
         'Once the file is opened, update the summary
-        If Me.GridCheckBox.Checked = True Then
+        If Me.PivotCheckBox.Checked = True Then
             RefreshSummaryTable()
         End If
 

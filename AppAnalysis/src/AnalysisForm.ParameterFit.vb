@@ -599,7 +599,7 @@ Partial Public Class AnalysisForm
                 MsgBox("Can't handle data, please report this bug to developer" & vbCrLf & _
                 "or select a proper module." & vbCrLf & ex.Message)
                 ValidateInputs()
-                If GridCheckBox.Checked Then RefreshSummaryTable()
+                If PivotCheckBox.Checked Then RefreshSummaryTable()
             End Try
         Else
             MsgBox("No data loaded!" & vbCrLf & "Please load some data and retry", _

@@ -29,7 +29,7 @@ Partial Public Class AnalysisForm
         paramWriter.Close()
         ParameterEditorForm.AnalysisType = "no"
 
-        If GridCheckBox.Checked = True Then
+        If PivotCheckBox.Checked = True Then
             Dim pivotWriter As New System.IO.StreamWriter(My.Application.Info.DirectoryPath & "\sparam-piv.txt", False)
             For j = 0 To SecondDataGrid.Rows.Count - 1
                 pivotWriter.WriteLine(SecondDataGrid.Rows(j).Cells(0).Value & vbTab & SecondDataGrid.Rows(j).Cells(1).Value & vbTab & "exclude" & vbTab & vbTab & vbTab)
@@ -93,7 +93,7 @@ Partial Public Class AnalysisForm
 
             ' Pivot mode replaces every per-type setting. The suffix "piv" therefore makes ScanOpt
             ' read sparam-piv.txt, written above.
-            If GridCheckBox.Checked = True Then
+            If PivotCheckBox.Checked = True Then
                 inputName = "pivot"
                 executable = "pivotExe.exe"
                 exeOutput = "pivotOUT.txt"
@@ -188,7 +188,7 @@ Partial Public Class AnalysisForm
                 ' index paramCount + 1, after P1..Pn and INdep; for Screw (16 parameters) that is
                 ' index 17.
                 If MsgBox(("Best case: " & sortedView(0)(paramCount + 1)) & vbNewLine & "Accept parameters?", MsgBoxStyle.YesNo, "Accept parameters?") = MsgBoxResult.Yes Then
-                    If GridCheckBox.Checked = True Then
+                    If PivotCheckBox.Checked = True Then
                         ' Pivot mode copies 16 values into the 16 rows built by
                         ' RefreshSummaryTable, in the same order.
                         SecondDataGrid.Rows(0).Cells(1).Value = sortedView(0)(0)
@@ -282,9 +282,9 @@ Partial Public Class AnalysisForm
         InitializeTables()
     End Sub
 
-    Private Sub PivotModeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles GridCheckBox.CheckedChanged
+    Private Sub PivotModeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PivotCheckBox.CheckedChanged
 
-        If GridCheckBox.Checked = True Then
+        If PivotCheckBox.Checked = True Then
 
             SecondDataGrid.Visible = True
             DataGrid.Enabled = False
@@ -433,7 +433,7 @@ Partial Public Class AnalysisForm
     ''' Backbone curves > Tri-linear curve: the backbone points of the module's parameters.
     ''' </summary>
     Private Sub ShowBackbone(ByVal sender As Object, ByVal e As System.EventArgs) Handles TrilinearMenuItem.Click
-        Dim data As String = If(GridCheckBox.Checked, "Pivot", ConnectionType) & ";" & ParameterTable.Rows.Count
+        Dim data As String = If(PivotCheckBox.Checked, "Pivot", ConnectionType) & ";" & ParameterTable.Rows.Count
         For Each row As DataRow In ParameterTable.Rows
             data &= ";" & row(1)
         Next

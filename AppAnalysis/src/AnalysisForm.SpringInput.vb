@@ -20,7 +20,7 @@ Partial Public Class AnalysisForm
         Dim skewangle As Double
 
         'CASO DI PIVOT3
-        If GridCheckBox.Checked = True Then
+        If PivotCheckBox.Checked = True Then
 
             ' The pivot file always goes to the application folder under a fixed name, ignoring
             ' actualfilename. Passing False overwrites any earlier pivot file instead of

@@ -305,7 +305,7 @@ Partial Public Class AnalysisForm
             ' ExportPath is set before the writer runs.
             ExportPath = "abaqus"
             ' Only the Abaqus path writes to pivot; OpenSees output always goes to abtemp.
-            If Me.GridCheckBox.Checked Then
+            If Me.PivotCheckBox.Checked Then
                 Call Impostamolle(My.Application.Info.DirectoryPath + "\pivot", 0)
             Else
                 Call Impostamolle(My.Application.Info.DirectoryPath + "\abtemp", 0)
@@ -318,7 +318,7 @@ Partial Public Class AnalysisForm
         If ConnectionType = "Diagonal" Then
             MsgBox("Remember to define W.panel and H.panel in parameters list!")
         End If
-        If Me.GridCheckBox.Checked And ExportPath = "abaqus" Then
+        If Me.PivotCheckBox.Checked And ExportPath = "abaqus" Then
             My.Forms.InpExportForm.InpBaseName = "pivot"
         Else
             My.Forms.InpExportForm.InpBaseName = "abtemp"

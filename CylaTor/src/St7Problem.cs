@@ -827,8 +827,8 @@ namespace CylaTor
                             return -1;
                     }
                     string[] plateMat = { "MODULUS", "POISSON", "DENSITY" };
-                    List<string> lplateMat = new List<string>(plateMat);
-                    if (lplateMat.Contains(subsectionType))
+                    List<string> plateMatList = new List<string>(plateMat);
+                    if (plateMatList.Contains(subsectionType))
                         error = St7APICall.St7SetPlateIsotropicMaterial(FileID, se, ref d3[0]);
                     else
                         error = St7APICall.St7SetPlateThickness(FileID, se, ref d1[0]);

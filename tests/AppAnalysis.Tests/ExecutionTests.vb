@@ -68,11 +68,11 @@ Public Class ExecutionTests
                 Dim ab As AnalysisForm = Open(main.AngleBracketMenuItem)
                 check(ab, "ang8in.inp", "18  18.6  2.6  40.25  -1.2  ", "spostang.txt", "angular8.txt")
                 ' Pivot model: the routine reads the pivot table
-                ab.GridCheckBox.Checked = True
+                ab.PivotCheckBox.Checked = True
                 ab.SecondDataGrid.Rows(3).Cells(1).Value = 45
                 check(ab, "pivot.inp", "18 , 18.6 , 2.6 , 45 , -1.2 , 18 , -18.6 , 2.6 , ", "spostpiv.txt", "pivotOUT.txt")
                 Assert.Equal("** pivot spring", File.ReadLines(App("pivot.inp")).First())
-                ab.GridCheckBox.Checked = False
+                ab.PivotCheckBox.Checked = False
                 CloseModule(ab)
                 For Each m In {Tuple.Create(main.MasonryShearMenuItem, "masonryT.inp", "spostmast.txt", "masTOUT.txt"),
                                Tuple.Create(main.MasonryFlexuralMenuItem, "masonryF.inp", "spostmasf.txt", "masFOUT.txt")}

@@ -413,7 +413,7 @@ Public Class ModuleWindowTests
         Gui(Sub()
                 Sophi.Forms.MainWindow.HoldDownMenuItem.PerformClick()
                 Dim m As AnalysisForm = Sophi.Forms.MainWindow.HoldDownWindow
-                m.GridCheckBox.Checked = True
+                m.PivotCheckBox.Checked = True
                 Assert.True(m.SecondDataGrid.Visible)
                 Assert.False(m.DataGrid.Visible Or m.SaveButton.Enabled Or m.LoadDataButton.Enabled)
                 Dim pivot = m.SecondDataGrid.Rows.Cast(Of DataGridViewRow)().ToDictionary(Function(r) CStr(r.Cells(0).Value), Function(r) CDbl(r.Cells(1).Value))
@@ -439,7 +439,7 @@ Public Class ModuleWindowTests
                         End Sub)
                 m.OpenSeesCodeMenuItem.PerformClick()
 
-                m.GridCheckBox.Checked = False
+                m.PivotCheckBox.Checked = False
                 Assert.True(m.DataGrid.Visible And m.SaveButton.Enabled And m.LoadDataButton.Enabled)
                 m.CopyTableMenuItem.PerformClick()
                 Assert.StartsWith("Kel" & vbTab & "30" & vbNewLine & "Fy" & vbTab & "63.6", Clipboard.GetText())
